@@ -1,0 +1,363 @@
+Option Explicit On
+Imports System.Drawing.Drawing2D
+
+Partial Public Class ActiveForm
+    Inherits Form
+
+    Public WithEvents pboxActive As PictureBox
+
+    ''' <summary>
+    ''' This handles mouse release on the canvas. A release at the press point is treated as a
+    ''' click, and anywhere else as the end of a drag. Zoom and frame location run after either one.
+    ''' </summary>
+    Private Sub pboxActive_MouseUp(sender As Object, e As MouseEventArgs)
+
+        Data.pointMouseUpPositionToActive = e.Location
+        If Data.bolMouseDownStatue = True Then
+            ' Press and release points must match exactly to count as a click. Any movement makes
+            ' it a drag, so placing objects and moving the machine only happen on a still click.
+            If Data.pointMouseUpPositionToActive = Data.pointMouseDownPositionToActive Then
+                Select Case Data.intButtonClickStatue
+                    Case 1                       '放置图片
+                        ' The per-object arrays are resized for the current count before anything
+                        ' is written at index intPictureCount.
+                        RedimPreData(Data.intPictureCount)
+
+                        Data.intContainType(intPictureCount) = 0
+                        ' The position comes from the pointer's current position, converted from
+                        ' display pixels to drawing units, rather than from e.Location.
+                        RefreshPictureLocation(ShowDistanceToDrawDistance(Data.pointMouseNowPositionToActive.X), ShowDistanceToDrawDistance(Data.pointMouseNowPositionToActive.Y), intPictureCount)
+                        Data.bitmapActivePicture(intPictureCount) = My.Resources.xuegulogo
+                        ' The logo is fitted to half the canvas's shorter side, keeping its aspect
+                        ' ratio. Example: on an 800x600 canvas, a 200x100 logo becomes 600x300
+                        ' display pixels before conversion to drawing units.
+                        If pboxActive.Width > pboxActive.Height Then  '根据长宽比分别缩小
+                            RefreshPictureSize(ShowDistanceToDrawDistance(Data.bitmapActivePicture(Data.intPictureCount).Width * pboxActive.Height / 2 / Data.bitmapActivePicture(Data.intPictureCount).Height), ShowDistanceToDrawDistance(pboxActive.Height / 2), intPictureCount)
+                        Else
+                            RefreshPictureSize(ShowDistanceToDrawDistance(pboxActive.Width / 2), ShowDistanceToDrawDistance(Data.bitmapActivePicture(Data.intPictureCount).Height * pboxActive.Width / 2 / Data.bitmapActivePicture(Data.intPictureCount).Width), intPictureCount)
+                        End If
+
+                        ' The selection points at the new object before the count is incremented.
+                        ' After the increment, count - 1 is that same object.
+                        Data.intSelectedPictureTotal = 1
+                        Data.intSelectedPictureCount(0) = Data.intPictureCount
+                        Data.intPictureCount = Data.intPictureCount + 1
+                        RefreshActive()
+                        Data.intActiveContainObject = 0
+                        ' The mode returns to 0 so the next click does not place another object.
+                        Data.intButtonClickStatue = 0
+                        Data.intSelectObject = 0
+                        ' The index is count - 1 because the count was already incremented above.
+                        Data.bolKeepScale(Data.intPictureCount - 1) = True
+                        
+                    Case 2  '添加文字
+                        RedimPreData(Data.intPictureCount)
+
+                            Data.intContainType(intPictureCount) = 1
+                            Data.bitmapActivePicture(intPictureCount) = New Bitmap(500, 500)
+                            Dim g As Graphics = Graphics.FromImage(Data.bitmapActivePicture(intPictureCount))
+                            RefreshPictureLocation(ShowDistanceToDrawDistance(Data.pointMouseNowPositionToActive.X), ShowDistanceToDrawDistance(Data.pointMouseNowPositionToActive.Y), intPictureCount)
+                        ' Language 1 gets the Chinese font at 50 pt and language 0 gets Arial at
+                        ' 15 pt. Any other value sets neither font nor text.
+                        Select Case Data.intLanguage
+                            Case 1                       '初始化文字内容
+                                Data.fontTextFont(intPictureCount) = New System.Drawing.Font("宋体", 50)
+                                Data.strTextString(intPictureCount) = "VELBEVEX"
+                            Case 0
+                                Data.fontTextFont(intPictureCount) = New System.Drawing.Font("Arial", 15)
+                                Data.strTextString(intPictureCount) = "Easy Engrave"
+                        End Select
+                            ' The text's width and height stretch ratios both start at 1.
+                            Data.sigTextHeightPro(intPictureCount) = 1
+                            Data.sigTextWidthPro(intPictureCount) = 1
+
+                        Data.intSelectedPictureTotal = 1
+                        Data.intSelectedPictureCount(0) = Data.intPictureCount
+                            Data.intPictureCount = Data.intPictureCount + 1
+                            RefreshActive()
+                            Data.intActiveContainObject = 0
+                            Data.intButtonClickStatue = 0
+
+                        ' This disposes the Graphics made from the bitmap. The bitmap itself stays
+                        ' in bitmapActivePicture.
+                        g.Dispose()
+                        Data.intSelectObject = 0
+                        Data.bolKeepScale(Data.intPictureCount - 1) = True
+
+                    Case 0
+                    Case 6
+                        ' In modes 6 to 8, a click without a drag drops the last object. The
+                        ' arrays are resized for count - 1 and the selection is cleared. This
+                        ' expects at least one object to exist.
+                        RedimPreData(Data.intPictureCount - 1)
+                        Data.intSelectedPictureTotal = 0
+                        Data.intPictureCount = Data.intPictureCount - 1
+
+                        Data.intButtonClickStatue = 0
+                    Case 7
+                        RedimPreData(Data.intPictureCount - 1)
+                        Data.intSelectedPictureTotal = 0
+                        Data.intPictureCount = Data.intPictureCount - 1
+
+                        Data.intButtonClickStatue = 0
+
+                    Case 8
+                        RedimPreData(Data.intPictureCount - 1)
+                        Data.intSelectedPictureTotal = 0
+                        Data.intPictureCount = Data.intPictureCount - 1
+
+                        Data.intButtonClickStatue = 0
+                    Case 9
+                        ' The machine head is only moved when both coordinates are within machine
+                        ' travel. Travel is parsed with Val, which reads non-numeric text as 0, so
+                        ' then any positive coordinate is refused. Only the upper bounds are
+                        ' checked.
+                        If ShowDistanceToDrawDistance(e.X) > Val(Data.ReadData.strMachineTravelX) Or ShowDistanceToDrawDistance(e.Y) > Val(Data.ReadData.strMachineTravelY) Then
+                            SendMassageBox(Data.strlarge)
+                        Else
+                            ' Drawing units are multiplied by intAccurance to get the values the
+                            ' machine receives. Example: 12.5 × 10 = 125.
+                            SendAnyLocationData(ShowDistanceToDrawDistance(e.X) * Data.intAccurance, ShowDistanceToDrawDistance(e.Y) * Data.intAccurance)
+                        End If
+                End Select
+            Else
+                Select Case Data.intButtonClickStatue
+                    Case 1  '放置图片
+
+                    Case 2 '放置文字
+                    Case 0  '原始视图
+                        ' A drag in the default mode enforces a minimum size on the first selected
+                        ' object. Each dimension whose magnitude is at most the line width becomes
+                        ' line width + 0.1, and keeps its sign. Larger dimensions stay as they
+                        ' are. Example: line width 1, width 0.6, height -3 gives width 1.1 and
+                        ' height -3. A width or height of exactly 0 matches no branch and is left
+                        ' unchanged.
+                        Dim sigChangeSize As Single = 0.1
+
+                        If Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)) > 0 And Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)) > 0 Then
+                            If Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)) - Data.sigLineWidth(Data.intSelectedPictureCount(0)) <= 0 And Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)) - Data.sigLineWidth(Data.intSelectedPictureCount(0)) <= 0 Then
+                                RefreshPictureSize(Data.sigLineWidth(Data.intSelectedPictureCount(0)) + sigChangeSize, Data.sigLineWidth(Data.intSelectedPictureCount(0)) + sigChangeSize, Data.intSelectedPictureCount(0))
+                                RefreshActive()
+                            ElseIf Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)) - Data.sigLineWidth(Data.intSelectedPictureCount(0)) > 0 And Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)) - Data.sigLineWidth(Data.intSelectedPictureCount(0)) <= 0 Then
+                                RefreshPictureSize(Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)), Data.sigLineWidth(Data.intSelectedPictureCount(0)) + sigChangeSize, Data.intSelectedPictureCount(0))
+                                RefreshActive()
+                            ElseIf Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)) - Data.sigLineWidth(Data.intSelectedPictureCount(0)) <= 0 And Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)) - Data.sigLineWidth(Data.intSelectedPictureCount(0)) > 0 Then
+                                RefreshPictureSize(Data.sigLineWidth(Data.intSelectedPictureCount(0)) + sigChangeSize, Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)), Data.intSelectedPictureCount(0))
+                                RefreshActive()
+                            ElseIf Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)) - Data.sigLineWidth(Data.intSelectedPictureCount(0)) > 0 And Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)) - Data.sigLineWidth(Data.intSelectedPictureCount(0)) > 0 Then
+                            End If
+                        ElseIf Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)) > 0 And Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)) < 0 Then
+                            ' A negative height is compared by its magnitude. Its replacement is
+                            ' -(line width + 0.1), so the drag direction survives for the sign
+                            ' normalisation below.
+                            If Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)) - Data.sigLineWidth(Data.intSelectedPictureCount(0)) <= 0 And -Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)) - Data.sigLineWidth(Data.intSelectedPictureCount(0)) <= 0 Then
+                                RefreshPictureSize(Data.sigLineWidth(Data.intSelectedPictureCount(0)) + sigChangeSize, -Data.sigLineWidth(Data.intSelectedPictureCount(0)) - sigChangeSize, Data.intSelectedPictureCount(0))
+                                RefreshActive()
+                            ElseIf Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)) - Data.sigLineWidth(Data.intSelectedPictureCount(0)) > 0 And -Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)) - Data.sigLineWidth(Data.intSelectedPictureCount(0)) <= 0 Then
+                                RefreshPictureSize(Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)), -Data.sigLineWidth(Data.intSelectedPictureCount(0)) - sigChangeSize, Data.intSelectedPictureCount(0))
+                                RefreshActive()
+                            ElseIf Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)) - Data.sigLineWidth(Data.intSelectedPictureCount(0)) <= 0 And -Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)) - Data.sigLineWidth(Data.intSelectedPictureCount(0)) > 0 Then
+                                RefreshPictureSize(Data.sigLineWidth(Data.intSelectedPictureCount(0)) + sigChangeSize, Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)), Data.intSelectedPictureCount(0))
+                                RefreshActive()
+                            ElseIf Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)) - Data.sigLineWidth(Data.intSelectedPictureCount(0)) > 0 And -Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)) - Data.sigLineWidth(Data.intSelectedPictureCount(0)) > 0 Then
+                            End If
+                        ElseIf Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)) < 0 And Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)) > 0 Then
+                            If -Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)) - Data.sigLineWidth(Data.intSelectedPictureCount(0)) <= 0 And Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)) - Data.sigLineWidth(Data.intSelectedPictureCount(0)) <= 0 Then
+                                RefreshPictureSize(-Data.sigLineWidth(Data.intSelectedPictureCount(0)) - sigChangeSize, Data.sigLineWidth(Data.intSelectedPictureCount(0)) + sigChangeSize, Data.intSelectedPictureCount(0))
+                                RefreshActive()
+                            ElseIf -Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)) - Data.sigLineWidth(Data.intSelectedPictureCount(0)) > 0 And Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)) - Data.sigLineWidth(Data.intSelectedPictureCount(0)) <= 0 Then
+                                RefreshPictureSize(Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)), Data.sigLineWidth(Data.intSelectedPictureCount(0)) + sigChangeSize, Data.intSelectedPictureCount(0))
+                                RefreshActive()
+                            ElseIf -Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)) - Data.sigLineWidth(Data.intSelectedPictureCount(0)) <= 0 And Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)) - Data.sigLineWidth(Data.intSelectedPictureCount(0)) > 0 Then
+                                RefreshPictureSize(-Data.sigLineWidth(Data.intSelectedPictureCount(0)) - sigChangeSize, Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)), Data.intSelectedPictureCount(0))
+                                RefreshActive()
+                            ElseIf -Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)) - Data.sigLineWidth(Data.intSelectedPictureCount(0)) > 0 And Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)) - Data.sigLineWidth(Data.intSelectedPictureCount(0)) > 0 Then
+                            End If
+                        ElseIf Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)) < 0 And Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)) < 0 Then
+                            If -Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)) - Data.sigLineWidth(Data.intSelectedPictureCount(0)) <= 0 And -Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)) - Data.sigLineWidth(Data.intSelectedPictureCount(0)) <= 0 Then
+                                RefreshPictureSize(-Data.sigLineWidth(Data.intSelectedPictureCount(0)) - sigChangeSize, -Data.sigLineWidth(Data.intSelectedPictureCount(0)) - sigChangeSize, Data.intSelectedPictureCount(0))
+                                RefreshActive()
+                            ElseIf -Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)) - Data.sigLineWidth(Data.intSelectedPictureCount(0)) > 0 And -Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)) - Data.sigLineWidth(Data.intSelectedPictureCount(0)) <= 0 Then
+                                RefreshPictureSize(Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)), -Data.sigLineWidth(Data.intSelectedPictureCount(0)) - sigChangeSize, Data.intSelectedPictureCount(0))
+                                RefreshActive()
+                            ElseIf -Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)) - Data.sigLineWidth(Data.intSelectedPictureCount(0)) <= 0 And -Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)) - Data.sigLineWidth(Data.intSelectedPictureCount(0)) > 0 Then
+                                RefreshPictureSize(-Data.sigLineWidth(Data.intSelectedPictureCount(0)) - sigChangeSize, Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)), Data.intSelectedPictureCount(0))
+                                RefreshActive()
+                            ElseIf -Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)) - Data.sigLineWidth(Data.intSelectedPictureCount(0)) > 0 And -Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)) - Data.sigLineWidth(Data.intSelectedPictureCount(0)) > 0 Then
+                            End If
+                        End If
+
+                    Case 6
+                        Data.intButtonClickStatue = 0
+                    Case 7
+                        Data.intButtonClickStatue = 0
+                    Case 8
+                        Data.intButtonClickStatue = 0
+                    Case 9
+
+                End Select
+            End If
+
+            ' After the click or drag, negative sizes of the first selected object are turned
+            ' positive. The start point is moved by the negative extent so the box covers the same
+            ' area. Example: start X 50 and width -20 become start X 30 and width 20. The sign is
+            ' tested on sizePictureSize, while the shift uses the sigDraw values.
+            If Data.intSelectedPictureTotal > 0 Then
+                Select Case Data.intContainType(Data.intSelectedPictureCount(0))
+                    Case 3
+
+                        If Data.sizePictureSize(Data.intSelectedPictureCount(0)).Width > 0 And Data.sizePictureSize(Data.intSelectedPictureCount(0)).Height > 0 Then
+                        ElseIf Data.sizePictureSize(Data.intSelectedPictureCount(0)).Width < 0 And Data.sizePictureSize(Data.intSelectedPictureCount(0)).Height > 0 Then
+
+                            RefreshPictureLocation(Data.sigPictureDrawStartPositionX(Data.intSelectedPictureCount(0)) + Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)), Data.sigPictureDrawStartPositiony(Data.intSelectedPictureCount(0)), Data.intSelectedPictureCount(0))
+                            RefreshPictureSize(-Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)), Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)), Data.intSelectedPictureCount(0))
+                            RefreshActive()
+
+                        ElseIf Data.sizePictureSize(Data.intSelectedPictureCount(0)).Width > 0 And Data.sizePictureSize(Data.intSelectedPictureCount(0)).Height < 0 Then
+
+                            RefreshPictureLocation(Data.sigPictureDrawStartPositionX(Data.intSelectedPictureCount(0)), Data.sigPictureDrawStartPositiony(Data.intSelectedPictureCount(0)) + Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)), Data.intSelectedPictureCount(0))
+                            RefreshPictureSize(Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)), -Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)), Data.intSelectedPictureCount(0))
+                            RefreshActive()
+                        ElseIf Data.sizePictureSize(Data.intSelectedPictureCount(0)).Width < 0 And Data.sizePictureSize(Data.intSelectedPictureCount(0)).Height < 0 Then
+
+                            RefreshPictureLocation(Data.sigPictureDrawStartPositionX(Data.intSelectedPictureCount(0)) + Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)), Data.sigPictureDrawStartPositiony(Data.intSelectedPictureCount(0)) + Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)), Data.intSelectedPictureCount(0))
+                            RefreshPictureSize(-Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)), -Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)), Data.intSelectedPictureCount(0))
+                            RefreshActive()
+                        End If
+                    Case 4
+                        If Data.sizePictureSize(Data.intSelectedPictureCount(0)).Width > 0 And Data.sizePictureSize(Data.intSelectedPictureCount(0)).Height > 0 Then
+                        ElseIf Data.sizePictureSize(Data.intSelectedPictureCount(0)).Width < 0 And Data.sizePictureSize(Data.intSelectedPictureCount(0)).Height > 0 Then
+                            RefreshPictureLocation(Data.sigPictureDrawStartPositionX(Data.intSelectedPictureCount(0)) + Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)), Data.sigPictureDrawStartPositiony(Data.intSelectedPictureCount(0)), Data.intSelectedPictureCount(0))
+                            RefreshPictureSize(-Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)), Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)), Data.intSelectedPictureCount(0))
+                            RefreshActive()
+
+                        ElseIf Data.sizePictureSize(Data.intSelectedPictureCount(0)).Width > 0 And Data.sizePictureSize(Data.intSelectedPictureCount(0)).Height < 0 Then
+                            RefreshPictureLocation(Data.sigPictureDrawStartPositionX(Data.intSelectedPictureCount(0)), Data.sigPictureDrawStartPositiony(Data.intSelectedPictureCount(0)) + Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)), Data.intSelectedPictureCount(0))
+                            RefreshPictureSize(Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)), -Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)), Data.intSelectedPictureCount(0))
+                            RefreshActive()
+                        ElseIf Data.sizePictureSize(Data.intSelectedPictureCount(0)).Width < 0 And Data.sizePictureSize(Data.intSelectedPictureCount(0)).Height < 0 Then
+                            RefreshPictureLocation(Data.sigPictureDrawStartPositionX(Data.intSelectedPictureCount(0)) + Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)), Data.sigPictureDrawStartPositiony(Data.intSelectedPictureCount(0)) + Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)), Data.intSelectedPictureCount(0))
+                            RefreshPictureSize(-Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)), -Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)), Data.intSelectedPictureCount(0))
+                            RefreshActive()
+                        End If
+                    ' Type 2 follows its own rule. When only the width is negative, both axes are
+                    ' shifted and negated. When only the height is negative, nothing is changed.
+                    Case 2
+                        If Data.sizePictureSize(Data.intSelectedPictureCount(0)).Width > 0 And Data.sizePictureSize(Data.intSelectedPictureCount(0)).Height > 0 Then
+                        ElseIf Data.sizePictureSize(Data.intSelectedPictureCount(0)).Width < 0 And Data.sizePictureSize(Data.intSelectedPictureCount(0)).Height > 0 Then
+
+                            RefreshPictureLocation(Data.sigPictureDrawStartPositionX(Data.intSelectedPictureCount(0)) + Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)), Data.sigPictureDrawStartPositiony(Data.intSelectedPictureCount(0)) + Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)), Data.intSelectedPictureCount(0))
+                            RefreshPictureSize(-Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)), -Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)), Data.intSelectedPictureCount(0))
+                            RefreshActive()
+                        ElseIf Data.sizePictureSize(Data.intSelectedPictureCount(0)).Width > 0 And Data.sizePictureSize(Data.intSelectedPictureCount(0)).Height < 0 Then
+
+                        ElseIf Data.sizePictureSize(Data.intSelectedPictureCount(0)).Width < 0 And Data.sizePictureSize(Data.intSelectedPictureCount(0)).Height < 0 Then
+
+                            RefreshPictureLocation(Data.sigPictureDrawStartPositionX(Data.intSelectedPictureCount(0)) + Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)), Data.sigPictureDrawStartPositiony(Data.intSelectedPictureCount(0)) + Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)), Data.intSelectedPictureCount(0))
+                            RefreshPictureSize(-Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)), -Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)), Data.intSelectedPictureCount(0))
+                            RefreshActive()
+                        End If
+                End Select
+            End If
+
+            ' The arrays are sized to the current object count. With a count of 0, New Single(-1)
+            ' {} makes an empty array.
+            Dim sizeActiveSize() As Single = New Single(Data.intPictureCount - 1) {}
+            Dim sizeActivePicsize() As Single = New Single(Data.intPictureCount - 1) {}
+            Dim sizeActiveLocation() As Single = New Single(Data.intPictureCount - 1) {}
+            Dim sizeActiveLocationY() As Single = New Single(Data.intPictureCount - 1) {}
+            Select Case Data.intButtonClickStatue
+                Case 4  '放大视图
+                    ' Zooming in only happens while the result stays below 150. A click that would
+                    ' reach 150 or more changes nothing, not even the fonts.
+                    If Data.intShowAccurance + 10 < 150 Then
+                        If Data.intPictureCount > 0 Then
+                            For intI As Integer = 0 To Data.intPictureCount - 1
+                                sizeActiveSize(intI) = ShowDistanceToDrawDistance(Data.pointPictureStartPosition(intI).X)
+                                sizeActiveLocationY(intI) = ShowDistanceToDrawDistance(Data.pointPictureStartPosition(intI).Y)
+                                sizeActivePicsize(intI) = ShowDistanceToDrawDistance(Data.sizePictureSize(intI).Width)
+                                sizeActiveLocation(intI) = ShowDistanceToDrawDistance(Data.sizePictureSize(intI).Height)
+                            Next
+                        End If
+                        ' The scale changes before RefreshActiveSizeLocation and before each
+                        ' object's drawing-unit position and size are re-applied. This order makes
+                        ' the display values be recomputed at the new scale.
+                        Data.intShowAccurance = Data.intShowAccurance + 10
+                        RefreshActiveSizeLocation()
+
+                        If Data.intPictureCount > 0 Then
+                            For intI As Integer = 0 To Data.intPictureCount - 1
+                                RefreshPictureLocation(Data.sigPictureDrawStartPositionX(intI), Data.sigPictureDrawStartPositiony(intI), intI)
+                                RefreshPictureSize(Data.sigDrawPictureSizeWidth(intI), Data.sigDrawPictureSizeHeight(intI), intI)
+
+                                If Data.intContainType(intI) = 1 Then  '文字增大
+                                    Dim sigSize As Single
+                                    ' The font is scaled by new scale over old scale. In Visual
+                                    ' Basic, / is floating-point division, so 30 / 20 gives 1.5,
+                                    ' not 1. Example: a 50 pt font zoomed from 20 to 30 becomes 75
+                                    ' pt, and zooming back from 30 to 20 returns it to 50 pt.
+                                    sigSize = Data.fontTextFont(intI).Size * (Data.intShowAccurance / (Data.intShowAccurance - 10))
+                                    Data.fontTextFont(intI) = New System.Drawing.Font(Data.fontTextFont(intI).Name, sigSize, Data.fontTextFont(intI).Style)
+                                End If
+                            Next
+                        End If
+
+                        RefreshActive()
+                    End If
+
+                Case 5  '缩小视图
+                    If Data.intPictureCount > 0 Then
+                        For intI As Integer = 0 To Data.intPictureCount - 1
+                            sizeActiveSize(intI) = ShowDistanceToDrawDistance(Data.pointPictureStartPosition(intI).X)
+                            sizeActiveLocationY(intI) = ShowDistanceToDrawDistance(Data.pointPictureStartPosition(intI).Y)
+                            sizeActivePicsize(intI) = ShowDistanceToDrawDistance(Data.sizePictureSize(intI).Width)
+                            sizeActiveLocation(intI) = ShowDistanceToDrawDistance(Data.sizePictureSize(intI).Height)
+                        Next
+                    End If
+                    ' The scale is only lowered while it stays above zero. The zoom-in ratio
+                    ' divides by the previous scale, so that scale must stay positive.
+                    If Data.intShowAccurance - 10 > 0 Then
+                        Data.intShowAccurance = Data.intShowAccurance - 10
+                    End If
+                    RefreshActiveSizeLocation()
+
+                    If Data.intPictureCount > 0 Then
+                        For intI As Integer = 0 To Data.intPictureCount - 1
+                            RefreshPictureLocation(Data.sigPictureDrawStartPositionX(intI), Data.sigPictureDrawStartPositiony(intI), intI)
+                            RefreshPictureSize(Data.sigDrawPictureSizeWidth(intI), Data.sigDrawPictureSizeHeight(intI), intI)
+
+                            If Data.intContainType(intI) = 1 Then
+                                Dim sigSize As Single
+                                ' The ratio assumes the scale just dropped by 10. When the guard
+                                ' above held the scale unchanged, the font is still multiplied by
+                                ' scale / (scale + 10).
+                                sigSize = Data.fontTextFont(intI).Size * (Data.intShowAccurance / (Data.intShowAccurance + 10))
+                                Data.fontTextFont(intI) = New System.Drawing.Font(Data.fontTextFont(intI).Name, sigSize, Data.fontTextFont(intI).Style)
+                            End If
+                        Next
+                    End If
+                    RefreshActive()
+
+            End Select
+        End If
+
+        ' Frame location is attempted on every release, even without a press on the canvas. It is
+        ' skipped for the two firmware builds named here and in draw mode 2. If StartFramLocation
+        ' returns False, the option is unchecked.
+        If MachionControlForm.rbtnFramLocation.Checked = True And Data.ReadData.strFirmwareVision <> "V1.1.2.201812_release" And Data.ReadData.strFirmwareVision <> "V1.1.3.201812_release" Then
+            If Data.intDrawMode <> 2 Then
+                If MachionControlForm.StartFramLocation = True Then
+                Else
+                    MachionControlForm.rbtnFramLocation.Checked = False
+                End If
+            End If
+        End If
+        MainForm.RefreshButton()
+        ' The press flag is cleared only after all the handling above. A later release with no
+        ' press on the canvas then skips the main block.
+        Data.bolMouseDownStatue = False
+
+        RefreshSelectOject()
+
+    End Sub
+End Class

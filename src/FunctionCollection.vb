@@ -1,0 +1,109 @@
+Imports System.Drawing.Imaging
+Imports System.Drawing.Drawing2D
+Imports System.Reflection
+
+
+Partial Module FunctionCollection
+
+    ''' <summary>
+    ''' 获取指针
+    ''' </summary>
+    ''' <param name="a"></param>
+    ''' <returns></returns>
+    ''' <remarks></remarks>
+    Public Function GetCursor(ByVal a)
+        ' Any failure while building a pointer, such as a missing resource or a failed icon
+        ' conversion, is caught and ignored, so the function returns Nothing and callers must
+        ' handle Nothing.
+        Try
+            ' Modes not listed here fall out of the Select and also return Nothing.
+            Select Case a
+                Case Data.CursorStatue.AddPicture
+                    Dim image As Bitmap
+                    Dim handle As IntPtr
+                    Dim newCursor As Cursor
+                    ' Image modes build a new Bitmap and icon handle on every call, so each call
+                    ' returns a separate Cursor object rather than a reused one.
+                    image = New Bitmap(My.Resources.image)
+                    handle = image.GetHicon()
+                    newCursor = New Cursor(handle)
+                    Return newCursor
+                Case Data.CursorStatue.AddText
+                    Dim image As Bitmap
+                    Dim handle As IntPtr
+                    Dim newCursor As Cursor
+                    image = New Bitmap(My.Resources.base_text)
+                    handle = image.GetHicon()
+                    newCursor = New Cursor(handle)
+                    Return newCursor
+                Case Data.CursorStatue.Normal
+                    ' Resize, move and normal modes return the shared system pointers from Cursors
+                    ' instead of building new ones.
+                    Return Cursors.Default
+                Case Data.CursorStatue.LeftBottomToRightTop
+                    Return Cursors.SizeNESW
+                Case Data.CursorStatue.LeftTopToRightBottom
+                    Return Cursors.SizeNWSE
+                Case Data.CursorStatue.LeftToRight
+                    Return Cursors.SizeWE
+                Case Data.CursorStatue.Move
+                    Return Cursors.SizeAll
+                Case Data.CursorStatue.TopToBottom
+                    Return Cursors.SizeNS
+                ' Enlarge and Shrink use separate image resources, so the zoom direction is shown
+                ' by the pointer alone.
+                Case Data.CursorStatue.Enlarge
+                    Dim image As Bitmap
+                    Dim handle As IntPtr
+                    Dim newCursor As Cursor
+                    image = New Bitmap(My.Resources.d)
+                    handle = image.GetHicon()
+                    newCursor = New Cursor(handle)
+                    Return newCursor
+                Case Data.CursorStatue.Shrink
+                    Dim image As Bitmap
+                    Dim handle As IntPtr
+                    Dim newCursor As Cursor
+                    image = New Bitmap(My.Resources.x)
+                    handle = image.GetHicon()
+                    newCursor = New Cursor(handle)
+                    Return newCursor
+                Case Data.CursorStatue.AddLine
+                    Dim image As Bitmap
+                    Dim handle As IntPtr
+                    Dim newCursor As Cursor
+                    image = New Bitmap(My.Resources.LineControl_10293)
+                    handle = image.GetHicon()
+                    newCursor = New Cursor(handle)
+                    Return newCursor
+                Case Data.CursorStatue.AddRec
+                    Dim image As Bitmap
+                    Dim handle As IntPtr
+                    Dim newCursor As Cursor
+                    image = New Bitmap(My.Resources.RectangleElement_10723)
+                    handle = image.GetHicon()
+                    newCursor = New Cursor(handle)
+                    Return newCursor
+                Case Data.CursorStatue.AddEllipse
+                    Dim image As Bitmap
+                    Dim handle As IntPtr
+                    Dim newCursor As Cursor
+                    image = New Bitmap(My.Resources.EllipseElement_10707)
+                    handle = image.GetHicon()
+                    newCursor = New Cursor(handle)
+                    Return newCursor
+                Case Data.CursorStatue.AnyLocation
+                    Dim image As Bitmap
+                    Dim handle As IntPtr
+                    Dim newCursor As Cursor
+                    image = New Bitmap(My.Resources._1859961616)
+                    handle = image.GetHicon()
+                    newCursor = New Cursor(handle)
+                    Return newCursor
+            End Select
+        Catch e As Exception
+        End Try
+    End Function
+
+
+End Module
