@@ -22,7 +22,7 @@ Partial Public Class ActiveForm
         ' With no button held, only the cursor is chosen. Nothing is moved or resized.
         If bolMouseDownStatue = False Then
             Select Case intButtonClickStatue
-                Case ButtonClickStatue.ClickOrignial
+                Case enumButtonClickStatue.Selected
                     ' Held as Object, so each = test below is a late-bound comparison, which
                     ' Option Strict On would refuse. The tests run top to bottom and the first
                     ' match wins.
@@ -64,21 +64,21 @@ Partial Public Class ActiveForm
                         Me.Cursor = GetCursor(CursorStatue.Normal)
                     End If
                 ' A drawing or zoom tool sets its own cursor whatever lies under the pointer.
-                Case ButtonClickStatue.AddText
+                Case enumButtonClickStatue.AddText
                     Me.Cursor = GetCursor(CursorStatue.AddText)
-                Case ButtonClickStatue.AddPic
+                Case enumButtonClickStatue.AddPicture
                     Me.Cursor = GetCursor(CursorStatue.AddPicture)
-                Case ButtonClickStatue.Enlarge
+                Case enumButtonClickStatue.Enlarge
                     Me.Cursor = GetCursor(CursorStatue.Enlarge)
-                Case ButtonClickStatue.Shrink
+                Case enumButtonClickStatue.Shrink
                     Me.Cursor = GetCursor(CursorStatue.Shrink)
-                Case ButtonClickStatue.Line
+                Case enumButtonClickStatue.AddLine
                     Me.Cursor = GetCursor(CursorStatue.AddLine)
-                Case ButtonClickStatue.Rectangle
+                Case enumButtonClickStatue.AddRec
                     Me.Cursor = GetCursor(CursorStatue.AddRec)
-                Case ButtonClickStatue.Ellipse
+                Case enumButtonClickStatue.AddEllipse
                     Me.Cursor = GetCursor(CursorStatue.AddEllipse)
-                Case ButtonClickStatue.Polygon
+                Case enumButtonClickStatue.AnyLocation
                     ' The polygon tool uses the AnyLocation cursor.
                     Me.Cursor = GetCursor(CursorStatue.AnyLocation)
             End Select
@@ -87,7 +87,7 @@ Partial Public Class ActiveForm
             ' nothing while dragging.
             If bolMouseDownStatue = True Then
                 Select Case intButtonClickStatue
-                    Case ButtonClickStatue.ClickOrignial
+                    Case enumButtonClickStatue.Selected
                         ' A single selected object gets handle resizing and moving. Two or more go
                         ' to the branch further down, which can only move them.
                         If intSelectedPictureTotal = 1 Then
@@ -114,7 +114,7 @@ Partial Public Class ActiveForm
                                         Select Case intContainType(intSelectedPictureCount(0))
                                             Case ContainType.Text
                                                 Select Case intTextType(intSelectedPictureCount(0))
-                                                    Case TextType.HorizontalText
+                                                    Case TextType.Multiline
                                                         ' New height = mouse-down height + vertical pointer
                                                         ' offset. Example: 40 px and a 20 px drag down give
                                                         ' 60.
@@ -131,7 +131,7 @@ Partial Public Class ActiveForm
                                                             ' compound.
                                                             fontTextFont(intSelectedPictureCount(0)) = New Font(fontMouseDownTextFont(intSelectedPictureCount(0)).Name, fontMouseDownTextFont(intSelectedPictureCount(0)).Size * sigScaleBottomMiddle / sizeMouseDownPictureSize(intSelectedPictureCount(0)).Height, fontMouseDownTextFont(intSelectedPictureCount(0)).Style)
                                                         End If
-                                                    Case TextType.VerticalText
+                                                    Case TextType.Circle
                                                         ' Vertical text changes sigTextR rather than the
                                                         ' font. It adds half the vertical offset, converted,
                                                         ' to the mouse-down value: a 20 px drag down adds
@@ -1394,7 +1394,7 @@ Partial Public Class ActiveForm
                             ' Zero or several selected objects: only moving is possible. Resizing
                             ' needs exactly one selection.
                             Select Case intMouseDownMousePositionStatue
-                                Case MousePositionStatue.InFunctionCreateSelectedObject
+                                Case MousePositionStatue.InMultiSelectedObject
                                     ' Each selected object moves by the same pointer offset from
                                     ' its own mouse-down start, so their relative layout stays
                                     ' fixed. With a total of 0 the loop does not run, but the
@@ -1409,7 +1409,7 @@ Partial Public Class ActiveForm
                         End If
                     ' Line tool: the drawn object is the one in slot 0 of intSelectedPictureCount,
                     ' anchored at the mouse-down point.
-                    Case ButtonClickStatue.Line
+                    Case enumButtonClickStatue.AddLine
                         ' A nonzero And result counts as True. Shift is tested first, so
                         ' Shift+Ctrl draws the vertical form.
                         If (ModifierKeys And Keys.Shift) Then
@@ -1429,7 +1429,7 @@ Partial Public Class ActiveForm
                             RefreshPictureLocation(ShowDistanceToDrawDistance(pointMouseDownPositionToActive.X), ShowDistanceToDrawDistance(pointMouseDownPositionToActive.Y), intSelectedPictureCount(0))
                         End If
                         RefreshActive()
-                    Case ButtonClickStatue.Rectangle
+                    Case enumButtonClickStatue.AddRec
                         ' Rectangle with Shift: both sides come from the vertical offset alone,
                         ' giving a square that ignores sideways movement. A drag 47 px down gives
                         ' 50 x 50 px before conversion.
@@ -1443,7 +1443,7 @@ Partial Public Class ActiveForm
                             RefreshPictureLocation(ShowDistanceToDrawDistance(pointMouseDownPositionToActive.X), ShowDistanceToDrawDistance(pointMouseDownPositionToActive.Y), intSelectedPictureCount(0))
                         End If
                         RefreshActive()
-                    Case ButtonClickStatue.Ellipse
+                    Case enumButtonClickStatue.AddEllipse
                         ' Ellipse with Shift: both sides come from the vertical offset, as for the
                         ' rectangle, which gives a circle.
                         If (ModifierKeys And Keys.Shift) Then

@@ -117,7 +117,7 @@ Partial Public Class ActiveForm
                         Else
                             ' Drawing units are multiplied by intAccurance to get the values the
                             ' machine receives. Example: 12.5 × 10 = 125.
-                            SendAnyLocationData(ShowDistanceToDrawDistance(e.X) * Data.intAccurance, ShowDistanceToDrawDistance(e.Y) * Data.intAccurance)
+                            MachionControlForm.SendAnyLocationData(ShowDistanceToDrawDistance(e.X) * Data.intAccurance, ShowDistanceToDrawDistance(e.Y) * Data.intAccurance)
                         End If
                 End Select
             Else
@@ -359,5 +359,20 @@ Partial Public Class ActiveForm
 
         RefreshSelectOject()
 
+    End Sub
+
+    '判断鼠标相对于容器的状态
+    Public Function Judgemousepositionstatue(ByVal p As Point) As Integer
+        Throw New NotImplementedException()
+    End Function
+
+    '画标尺
+    Public Sub DrawRuler()
+        Throw New NotImplementedException()
+    End Sub
+
+    '按当前精度和缩放重新设定画布大小和位置
+    Public Sub RefreshActiveSizeLocation()
+        Throw New NotImplementedException()
     End Sub
 End Class

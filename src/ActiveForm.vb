@@ -84,7 +84,7 @@ Partial Public Class ActiveForm
                                 ' Each character gets its own bitmap, sized by MeasureString for
                                 ' that single character and rounded to whole pixels, so characters
                                 ' can be spaced and stretched one by one.
-                                bitmapLineTotalCharacter(intFillLineCount)(intFillTotalCount) = New Bitmap(gpaintActive.MeasureString(strTextString(intFor)(intWhile), fontTextFont(intFor)).Width, gpaintActive.MeasureString(strTextString(intFor)(intWhile), fontTextFont(intFor)).Height)
+                                bitmapLineTotalCharacter(intFillLineCount)(intFillTotalCount) = New Bitmap(CInt(gpaintActive.MeasureString(strTextString(intFor)(intWhile), fontTextFont(intFor)).Width), CInt(gpaintActive.MeasureString(strTextString(intFor)(intWhile), fontTextFont(intFor)).Height))
                                 gdrawPicture = Graphics.FromImage(bitmapLineTotalCharacter(intFillLineCount)(intFillTotalCount))
                                 ' Normal text is black on the transparent background a new Bitmap
                                 ' starts with. With bolTextOpposite each character is white on a

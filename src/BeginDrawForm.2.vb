@@ -58,4 +58,47 @@ Partial Public Class BeginDrawForm
             Return False
         End If
     End Function
+
+    Private Function SendData(ByVal data As String) As Boolean
+        Throw New NotImplementedException()
+    End Function
+    Private Function _SendDateE20(ByVal data As String) As Boolean
+        Throw New NotImplementedException()
+    End Function
+    Private Function SendFinishDrawInThread(ByVal data As String) As Boolean
+        Throw New NotImplementedException()
+    End Function
+    Private Function SendFinishSendDataInThread(ByVal data As String) As Boolean
+        Throw New NotImplementedException()
+    End Function
+    Private Function GetEngravingScheduleInThread(ByVal data As String) As Boolean
+        Throw New NotImplementedException()
+    End Function
+    Private Function SendGRBLDataByte(ByVal data As String) As Boolean
+        Throw New NotImplementedException()
+    End Function
+    Public Function SendSpeed() As Boolean
+        Throw New NotImplementedException()
+    End Function
+    Public Function SendPower() As Boolean
+        Throw New NotImplementedException()
+    End Function
+    Public Function SendRollingRotation(ByVal x As String) As Boolean
+        Throw New NotImplementedException()
+    End Function
+    Public Function SendDPI(ByVal x As Integer) As Boolean
+        Throw New NotImplementedException()
+    End Function
+    Public Function StopDraw() As Boolean
+        Throw New NotImplementedException()
+    End Function
+    Public Function PaulseDraw() As Boolean
+        Throw New NotImplementedException()
+    End Function
+    Public Sub RefreshPreview()
+        Throw New NotImplementedException()
+    End Sub
+    Public Sub RefreshButton()
+        Throw New NotImplementedException()
+    End Sub
 End Class

@@ -92,7 +92,7 @@ Partial Public Class BeginDrawForm
                                 size = DrawPicture.MeasureString(strTextString(l)(iTextString), fontTextFont(l))
                                 ' The cell is the size MeasureString reports for this one
                                 ' character, converted to whole pixels.
-                                bitmapTextItem(iLineOfFou)(iColumeOfFou) = New Bitmap(size.Width, size.Height)
+                                bitmapTextItem(iLineOfFou)(iColumeOfFou) = New Bitmap(CInt(size.Width), CInt(size.Height))
                                 NewPicture = Graphics.FromImage(bitmapTextItem(iLineOfFou)(iColumeOfFou))
                                 ' A new Bitmap starts fully transparent. Normal glyphs are black
                                 ' on transparent, and inverted cells are filled black with white

@@ -19,7 +19,7 @@ Partial Public Class BeginDrawForm
     ''' </summary>
     Private Sub tsbSendOffLineData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Select Case intDrawPictureStatue
-            Case enumDrawPictureStatue.SendData
+            Case DrawPictureStatue.StopDraw
                 ' Any language other than English gets the Chinese prompt.
                 If intLanguage = enumLanguage.English Then
                     MassageBoxForm.Text = "Note"
@@ -30,7 +30,7 @@ Partial Public Class BeginDrawForm
                         MachionControlForm.Close()
                         ' State is reset before the thread starts, so the next click re-enters
                         ' send mode instead of sending again.
-                        intDrawPictureStatue = enumDrawPictureStatue.OpenPicture
+                        intDrawPictureStatue = DrawPictureStatue.SendOffLineData
                         RefreshButton()
                         ' A mode outside these three starts no thread, yet the form has already
                         ' left send mode.
@@ -62,7 +62,7 @@ Partial Public Class BeginDrawForm
                     MassageBoxForm.Label1.Text = strSendOffLineData
                     If MassageBoxForm.ShowDialog() = Windows.Forms.DialogResult.OK Then
                         MachionControlForm.Close()
-                        intDrawPictureStatue = enumDrawPictureStatue.OpenPicture
+                        intDrawPictureStatue = DrawPictureStatue.SendOffLineData
                         RefreshButton()
                         Select Case intDrawMode
                             Case enumDrawMode.Grbl
@@ -83,14 +83,14 @@ Partial Public Class BeginDrawForm
                         End Select
                     End If
                 End If
-            Case enumDrawPictureStatue.OpenPicture
-                intDrawPictureStatue = enumDrawPictureStatue.SendData
+            Case DrawPictureStatue.SendOffLineData
+                intDrawPictureStatue = DrawPictureStatue.StopDraw
                 RefreshButton()
                 ' The download icon marks send mode; starting a send swaps it for the stop icon.
                 Dim imgStartDrawHC As New Bitmap(My.Resources.download)
                 tsbSendOffLineData.Image = imgStartDrawHC
-            Case enumDrawPictureStatue.PauseDrawing
-            Case enumDrawPictureStatue.DrawingPicture
+            Case DrawPictureStatue.Paulse
+            Case DrawPictureStatue.StartDraw
         End Select
     End Sub
 

@@ -11,8 +11,8 @@ Module Data
 
 
     Public intRulerWidth As Integer '标尺的BorderWidth
-    Public intAccurance As Integer 'DrawJPGAll时允许的误差
-    Public intShowAccurance As Integer '在显示画布上的放大率
+    Public intAccurance As Integer = DPIMIDDLE 'DrawJPGAll时允许的误差
+    Public intShowAccurance As Integer = 100 '在显示画布上的放大率
     Public intRulerAccurance As Integer '标尺控件画布上的方法率
     Public intActiveToRuler As Integer '画布画布和标尺的距离
     Public sigGRBLSizeX As Single
@@ -89,7 +89,7 @@ Module Data
     ''' worker thread, so those handlers run off the UI thread whenever they touch these fields or
     ''' any control.
     ''' </summary>
-    Public WithEvents SerialPort1 As SerialPort
+    Public WithEvents SerialPort1 As New SerialPort
     Public bolConnectSeriesSucess As Boolean
     Public intDrawMode As Integer
     Public pointDrawStartPoint() As Point
@@ -98,32 +98,32 @@ Module Data
     Public intDrawCount As Integer
     Public strGRBLCommand() As strNCCommand
     Public intSeriesStatue As Integer
-    Public strMniature As String
-    Public strMniatureEnglish As String
-    Public strSendWrong As String
-    Public strSendWrongEnglish As String
-    Public strSaveFileSucceed As String
-    Public strSaveFileSucceedEnglish As String
+    Public strMniature As String = "图片太小，无法雕刻。"
+    Public strMniatureEnglish As String = "The picture is too small to engrave."
+    Public strSendWrong As String = "发送数据失败，请检查连接。"
+    Public strSendWrongEnglish As String = "Sending data failed. Please check the connection."
+    Public strSaveFileSucceed As String = "文件保存成功。"
+    Public strSaveFileSucceedEnglish As String = "The file was saved."
     Public strSaveFileNote As String
     Public strSaveFileNoteEnglish As String
-    Public strlarge As String
-    Public strlargeEnglish As String
-    Public strStopDraw As String
-    Public strStopDrawEnglish As String
-    Public strFile As String
-    Public strFileEnglish As String
-    Public strSendOffLineData As String
-    Public strSendOffLineDataEnglish As String
-    Public strSendPower As String
-    Public strSendPowerEnglish As String
-    Public strResetHelp As String
-    Public strResetHelpEnglish As String
-    Public strRotationHelp As String
-    Public strRotationHelpEnglish As String
-    Public strApartHelp As String
-    Public strApartHelpEnglish As String
-    Public intDrawPictureStatue As Integer
-    Public intPicPackageCount As Integer
+    Public strlarge As String = "雕刻尺寸超出机器行程。"
+    Public strlargeEnglish As String = "The engraving is larger than the machine's travel."
+    Public strStopDraw As String = "雕刻已停止。"
+    Public strStopDrawEnglish As String = "Engraving stopped."
+    Public strFile As String = "文件保存失败。"
+    Public strFileEnglish As String = "The file could not be saved."
+    Public strSendOffLineData As String = "确定将当前雕刻数据发送到机器脱机保存吗？"
+    Public strSendOffLineDataEnglish As String = "Send the current job to the machine as off-line data?"
+    Public strSendPower As String = "功率设置失败。"
+    Public strSendPowerEnglish As String = "Setting the power failed."
+    Public strResetHelp As String = "复位：机器回到原点。"
+    Public strResetHelpEnglish As String = "Reset: the machine returns to its origin."
+    Public strRotationHelp As String = "旋转轴：使用旋转轴雕刻圆柱形物体。"
+    Public strRotationHelpEnglish As String = "Rotary: engrave round objects on the rotary axis."
+    Public strApartHelp As String = "分离雕刻：各个对象分别雕刻，跳过空白区域。"
+    Public strApartHelpEnglish As String = "Separate: each item is engraved on its own, skipping the empty space between them."
+    Public intDrawPictureStatue As Integer = DrawPictureStatue.StopDraw
+    Public intPicPackageCount As Integer = 63
     ''' <summary>
     ''' These four are Single despite the prefix, so fractional coordinates are kept.
     ''' </summary>
@@ -156,10 +156,10 @@ Module Data
     Public bolThread As Boolean
     Public bytIncoming() As Byte
     Public strGRBL() As String
-    Public strShakeHandWrong As String
-    Public strShakeHandWrongEnglish As String
-    Public strUnconnect As String
-    Public strUnconnectEnglish As String
+    Public strShakeHandWrong As String = "连接设备失败，请检查机器和数据线。"
+    Public strShakeHandWrongEnglish As String = "No engraver answered. Please check the machine and its cable."
+    Public strUnconnect As String = "未连接"
+    Public strUnconnectEnglish As String = "Machine is offline"
     Public intGetEngravingSchedule As Integer
     Public intLanguage As Integer
     Public GRBLWidth As Single
@@ -201,13 +201,17 @@ Module Data
         InSelectedObjetAndInTopObject = 12
         InMultiSelectedObject = 13
         OutOfMultiSelectedObjectAndInOtherObject = 14
+        InOtherObjetAndInNowPicture = 15
+        InOtherObjetAndInTopObject = 16
+        InOtherObjetAndOutTopObject = 17
+        NUll = 18
     End Enum
 
     Public Enum ContainType '容器类型
         Picture
         Text
         Line
-        Rectengle
+        Rectangle
         Ellipse
     End Enum
 

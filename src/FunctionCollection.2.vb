@@ -15,6 +15,20 @@ Partial Module FunctionCollection
     End Function
 
 
+    '刷新容器大小：绘图大小（毫米）与显示大小同步
+    Public Sub RefreshPictureSize(ByVal w As Single, ByVal h As Single, ByVal index As Integer)
+        sigDrawPictureSizeWidth(index) = w
+        sigDrawPictureSizeHeight(index) = h
+        sizePictureSize(index) = New Size(CInt(DrawDistanceToShowDistance(w)), CInt(DrawDistanceToShowDistance(h)))
+    End Sub
+
+    '刷新容器位置：绘图位置（毫米）与显示位置同步
+    Public Sub RefreshPictureLocation(ByVal x As Single, ByVal y As Single, ByVal index As Integer)
+        sigPictureDrawStartPositionX(index) = x
+        sigPictureDrawStartPositiony(index) = y
+        pointPictureStartPosition(index) = New Point(CInt(DrawDistanceToShowDistance(x)), CInt(DrawDistanceToShowDistance(y)))
+    End Sub
+
     '把绘图距离转化为整数距离
     Public Function DrawDistanceToDrawAccDistance(ByVal x As Single)
         Return x * intAccurance

@@ -75,18 +75,18 @@ Partial Module FunctionCollection
                         ' machine angle. Example: I = -3, J = -3 puts the start at 45 degrees,
                         ' giving 315.02. The sweep is start machine angle minus end machine angle,
                         ' which is positive going clockwise.
-                        grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan(x.I / x.J) / 3.14 * 180 + 270, (Math.Atan(x.J / x.I) - Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I))) / 3.14 * 180)
+                        grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(x.I / x.J) / 3.14 * 180 + 270), CSng((Math.Atan(x.J / x.I) - Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I))) / 3.14 * 180))
                     ElseIf x.X < currentX + x.I And x.Y >= currentY + x.J Then
-                        grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan(x.I / x.J) / 3.14 * 180 + 270, CSng((Math.Atan(x.J / x.I) + Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I))) / 3.14 * 180) + 180)
+                        grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(x.I / x.J) / 3.14 * 180 + 270), CSng(CSng((Math.Atan(x.J / x.I) + Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I))) / 3.14 * 180) + 180))
                     ElseIf x.X > currentX + x.I And x.Y < currentY + x.J Then
-                        grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan(x.I / x.J) / 3.14 * 180 + 270, (Math.Atan(x.J / x.I) + Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I))) / 3.14 * 180)
+                        grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(x.I / x.J) / 3.14 * 180 + 270), CSng((Math.Atan(x.J / x.I) + Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I))) / 3.14 * 180))
                     ElseIf x.X < currentX + x.I And x.Y < currentY + x.J Then
-                        grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan(x.I / x.J) / 3.14 * 180 + 270, CSng((Math.Atan(x.J / x.I) + Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J))) / 3.14 * 180) + 90)
+                        grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(x.I / x.J) / 3.14 * 180 + 270), CSng(CSng((Math.Atan(x.J / x.I) + Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J))) / 3.14 * 180) + 90))
                     End If
                 ElseIf x.I >= 0 And x.J < 0 Then
                     If x.I = 0 Then
                         If x.X >= currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), 270, Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180)
+                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(270), CSng(Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180))
                         ElseIf x.X < currentX + x.I And x.Y >= currentY + x.J Then
                             grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), 270, CSng(Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180) + 270)
                         ElseIf x.X > currentX + x.I And x.Y < currentY + x.J Then
@@ -100,13 +100,13 @@ Partial Module FunctionCollection
                         ' to the sweep count the whole quarters passed on the way to the end
                         ' point.
                         If x.X >= currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan(-x.J / x.I) / 3.14 * 180 + 180, (Math.Atan(-x.I / x.J) + Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J))) / 3.14 * 180)
+                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(-x.J / x.I) / 3.14 * 180 + 180), CSng((Math.Atan(-x.I / x.J) + Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J))) / 3.14 * 180))
                         ElseIf x.X < currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan(-x.J / x.I) / 3.14 * 180 + 180, (Math.Atan(-x.I / x.J) - Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J))) / 3.14 * 180)
+                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(-x.J / x.I) / 3.14 * 180 + 180), CSng((Math.Atan(-x.I / x.J) - Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J))) / 3.14 * 180))
                         ElseIf x.X > currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan(-x.J / x.I) / 3.14 * 180 + 180, CSng((Math.Atan(-x.I / x.J) + Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I))) / 3.14 * 180) + 90)
+                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(-x.J / x.I) / 3.14 * 180 + 180), CSng(CSng((Math.Atan(-x.I / x.J) + Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I))) / 3.14 * 180) + 90))
                         ElseIf x.X < currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan(-x.J / x.I) / 3.14 * 180 + 180, CSng((Math.Atan(-x.I / x.J) + Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J))) / 3.14 * 180) + 180)
+                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(-x.J / x.I) / 3.14 * 180 + 180), CSng(CSng((Math.Atan(-x.I / x.J) + Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J))) / 3.14 * 180) + 180))
                         End If
                     End If
                 ElseIf x.I < 0 And x.J >= 0 Then
@@ -119,19 +119,19 @@ Partial Module FunctionCollection
                         ElseIf x.X < currentX + x.I And x.Y >= currentY + x.J Then
                             grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), 0, CSng(Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180) + 180)
                         ElseIf x.X > currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), 0, Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180)
+                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(0), CSng(Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180))
                         ElseIf x.X < currentX + x.I And x.Y < currentY + x.J Then
                             grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), 0, CSng(Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180) + 90)
                         End If
                     Else
                         If x.X >= currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan(-x.J / x.I) / 3.14 * 180, CSng((Math.Atan(-x.I / x.J) + Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J))) / 3.14 * 180) + 180)
+                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(-x.J / x.I) / 3.14 * 180), CSng(CSng((Math.Atan(-x.I / x.J) + Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J))) / 3.14 * 180) + 180))
                         ElseIf x.X < currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan(-x.J / x.I) / 3.14 * 180, CSng((Math.Atan(-x.I / x.J) + Math.Atan((-x.Y + currentY - x.J) / (-x.X + currentX + x.I))) / 3.14 * 180) + 90)
+                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(-x.J / x.I) / 3.14 * 180), CSng(CSng((Math.Atan(-x.I / x.J) + Math.Atan((-x.Y + currentY - x.J) / (-x.X + currentX + x.I))) / 3.14 * 180) + 90))
                         ElseIf x.X > currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan(-x.J / x.I) / 3.14 * 180, (Math.Atan(-x.I / x.J) - Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J))) / 3.14 * 180)
+                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(-x.J / x.I) / 3.14 * 180), CSng((Math.Atan(-x.I / x.J) - Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J))) / 3.14 * 180))
                         ElseIf x.X < currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan(-x.J / x.I) / 3.14 * 180, (Math.Atan(-x.I / x.J) + Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J))) / 3.14 * 180)
+                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(-x.J / x.I) / 3.14 * 180), CSng((Math.Atan(-x.I / x.J) + Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J))) / 3.14 * 180))
                         End If
                     End If
                 ElseIf x.I >= 0 And x.J >= 0 Then
@@ -147,13 +147,13 @@ Partial Module FunctionCollection
                         ElseIf x.X > currentX + x.I And x.Y < currentY + x.J Then
                             grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), 90, CSng(Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180) + 270)
                         ElseIf x.X < currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), 90, Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180)
+                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(90), CSng(Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180))
                         End If
                     ElseIf x.J = 0 Then
                         If x.X >= currentX + x.I And x.Y >= currentY + x.J Then
                             grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), 180, CSng(Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180) + 90)
                         ElseIf x.X < currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), 180, Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180)
+                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(180), CSng(Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180))
                         ElseIf x.X > currentX + x.I And x.Y < currentY + x.J Then
                             grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), 180, CSng(Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180) + 180)
                         ElseIf x.X < currentX + x.I And x.Y < currentY + x.J Then
@@ -161,13 +161,13 @@ Partial Module FunctionCollection
                         End If
                     Else
                         If x.X >= currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan(x.I / x.J) / 3.14 * 180 + 90, CSng((Math.Atan(x.J / x.I) + Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J))) / 3.14 * 180) + 90)
+                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(x.I / x.J) / 3.14 * 180 + 90), CSng(CSng((Math.Atan(x.J / x.I) + Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J))) / 3.14 * 180) + 90))
                         ElseIf x.X < currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan(x.I / x.J) / 3.14 * 180 + 90, (Math.Atan(x.J / x.I) + Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I))) / 3.14 * 180)
+                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(x.I / x.J) / 3.14 * 180 + 90), CSng((Math.Atan(x.J / x.I) + Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I))) / 3.14 * 180))
                         ElseIf x.X > currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan(x.I / x.J) / 3.14 * 180 + 90, CSng((Math.Atan(x.J / x.I) + Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I))) / 3.14 * 180) + 180)
+                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(x.I / x.J) / 3.14 * 180 + 90), CSng(CSng((Math.Atan(x.J / x.I) + Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I))) / 3.14 * 180) + 180))
                         ElseIf x.X < currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan(x.I / x.J) / 3.14 * 180 + 90, (Math.Atan(x.J / x.I) - Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I))) / 3.14 * 180)
+                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(x.I / x.J) / 3.14 * 180 + 90), CSng((Math.Atan(x.J / x.I) - Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I))) / 3.14 * 180))
                         End If
                     End If
                 End If
@@ -190,13 +190,13 @@ Partial Module FunctionCollection
                         ' 360 minus the end's machine angle. The sweep is end machine angle minus
                         ' start machine angle, positive for a counter-clockwise move in machine
                         ' terms.
-                        grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180 + 270, (Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I)) - Math.Atan(x.J / x.I)) / 3.14 * 180)
+                        grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180 + 270), CSng((Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I)) - Math.Atan(x.J / x.I)) / 3.14 * 180))
                     ElseIf x.X < currentX + x.I And x.Y >= currentY + x.J Then
-                        grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180 + 180, (Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J)) + Math.Atan(x.I / x.J)) / 3.14 * 180)
+                        grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180 + 180), CSng((Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J)) + Math.Atan(x.I / x.J)) / 3.14 * 180))
                     ElseIf x.X > currentX + x.I And x.Y < currentY + x.J Then
-                        grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180, CSng((Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J)) + Math.Atan(x.I / x.J)) / 3.14 * 180) + 180)
+                        grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180), CSng(CSng((Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J)) + Math.Atan(x.I / x.J)) / 3.14 * 180) + 180))
                     ElseIf x.X < currentX + x.I And x.Y < currentY + x.J Then
-                        grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180 + 90, CSng((Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I)) + Math.Atan(x.I / x.J)) / 3.14 * 180) + 90)
+                        grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180 + 90), CSng(CSng((Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I)) + Math.Atan(x.I / x.J)) / 3.14 * 180) + 90))
                     End If
                 ElseIf x.I >= 0 And x.J < 0 Then
                     ' With I = 0 the start lies straight above the centre, at machine angle 270
@@ -204,23 +204,23 @@ Partial Module FunctionCollection
                     ' 180, 90 and 0 offsets rather than an Atan of the offsets.
                     If x.I = 0 Then
                         If x.X >= currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180 + 270, CSng(Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I)) / 3.14 * 180) + 270)
+                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180 + 270), CSng(CSng(Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I)) / 3.14 * 180) + 270))
                         ElseIf x.X < currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180 + 180, Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J)) / 3.14 * 180)
+                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180 + 180), CSng(Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J)) / 3.14 * 180))
                         ElseIf x.X > currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180, CSng(Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180) + 180)
+                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180), CSng(CSng(Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180) + 180))
                         ElseIf x.X < currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180 + 90, CSng(Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I)) / 3.14 * 180) + 90)
+                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180 + 90), CSng(CSng(Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I)) / 3.14 * 180) + 90))
                         End If
                     Else
                         If x.X >= currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180 + 270, CSng((Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I)) + Math.Atan(-x.J / x.I)) / 3.14 * 180) + 180)
+                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180 + 270), CSng(CSng((Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I)) + Math.Atan(-x.J / x.I)) / 3.14 * 180) + 180))
                         ElseIf x.X < currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180 + 180, (Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J)) - Math.Atan(-x.I / x.J)) / 3.14 * 180)
+                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180 + 180), CSng((Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J)) - Math.Atan(-x.I / x.J)) / 3.14 * 180))
                         ElseIf x.X > currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180, CSng((Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J)) + Math.Atan(-x.J / x.I)) / 3.14 * 180) + 90)
+                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180), CSng(CSng((Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J)) + Math.Atan(-x.J / x.I)) / 3.14 * 180) + 90))
                         ElseIf x.X < currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180 + 90, (Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I)) + Math.Atan(-x.J / x.I)) / 3.14 * 180)
+                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180 + 90), CSng((Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I)) + Math.Atan(-x.J / x.I)) / 3.14 * 180))
                         End If
                     End If
                 ElseIf x.I < 0 And x.J >= 0 Then
@@ -228,23 +228,23 @@ Partial Module FunctionCollection
                     ' The sweep is just the end's angle plus whole quarters, with no start term.
                     If x.J = 0 Then
                         If x.X >= currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180 + 270, Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I)) / 3.14 * 180)
+                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180 + 270), CSng(Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I)) / 3.14 * 180))
                         ElseIf x.X < currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180 + 180, CSng(Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J)) / 3.14 * 180) + 90)
+                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180 + 180), CSng(CSng(Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J)) / 3.14 * 180) + 90))
                         ElseIf x.X > currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180, CSng(Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180) + 270)
+                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180), CSng(CSng(Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180) + 270))
                         ElseIf x.X < currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180 + 90, CSng(Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I)) / 3.14 * 180) + 180)
+                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180 + 90), CSng(CSng(Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I)) / 3.14 * 180) + 180))
                         End If
                     Else
                         If x.X >= currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180 + 270, (Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I)) + Math.Atan(-x.J / x.I)) / 3.14 * 180)
+                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180 + 270), CSng((Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I)) + Math.Atan(-x.J / x.I)) / 3.14 * 180))
                         ElseIf x.X < currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180 + 180, CSng((Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J)) + Math.Atan(-x.J / x.I)) / 3.14 * 180) + 90)
+                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180 + 180), CSng(CSng((Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J)) + Math.Atan(-x.J / x.I)) / 3.14 * 180) + 90))
                         ElseIf x.X > currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180, (Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J)) - Math.Atan(-x.I / x.J)) / 3.14 * 180)
+                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180), CSng((Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J)) - Math.Atan(-x.I / x.J)) / 3.14 * 180))
                         ElseIf x.X < currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180 + 90, CSng((Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I)) + Math.Atan(-x.J / x.I)) / 3.14 * 180) + 180)
+                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180 + 90), CSng(CSng((Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I)) + Math.Atan(-x.J / x.I)) / 3.14 * 180) + 180))
                         End If
                     End If
                 ElseIf x.I >= 0 And x.J >= 0 Then
@@ -253,33 +253,33 @@ Partial Module FunctionCollection
                     ' never sees a zero offset.
                     If x.I = 0 Then
                         If x.X >= currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180 + 270, CSng(Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I)) / 3.14 * 180) + 90)
+                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180 + 270), CSng(CSng(Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I)) / 3.14 * 180) + 90))
                         ElseIf x.X < currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180 + 180, CSng(Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J)) / 3.14 * 180) + 180)
+                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180 + 180), CSng(CSng(Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J)) / 3.14 * 180) + 180))
                         ElseIf x.X > currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180, Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180)
+                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180), CSng(Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180))
                         ElseIf x.X < currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180 + 90, CSng(Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I)) / 3.14 * 180) + 270)
+                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180 + 90), CSng(CSng(Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I)) / 3.14 * 180) + 270))
                         End If
                     ElseIf x.J = 0 Then
                         If x.X >= currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180 + 270, CSng(Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I)) / 3.14 * 180) + 180)
+                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180 + 270), CSng(CSng(Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I)) / 3.14 * 180) + 180))
                         ElseIf x.X < currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180 + 180, CSng(Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J)) / 3.14 * 180) + 270)
+                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180 + 180), CSng(CSng(Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J)) / 3.14 * 180) + 270))
                         ElseIf x.X > currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180, CSng(Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180) + 90)
+                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180), CSng(CSng(Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180) + 90))
                         ElseIf x.X < currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180 + 90, Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I)) / 3.14 * 180)
+                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180 + 90), CSng(Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I)) / 3.14 * 180))
                         End If
                     Else
                         If x.X >= currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180 + 270, CSng((Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I)) + Math.Atan(x.I / x.J)) / 3.14 * 180) + 90)
+                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180 + 270), CSng(CSng((Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I)) + Math.Atan(x.I / x.J)) / 3.14 * 180) + 90))
                         ElseIf x.X < currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180 + 180, CSng((Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J)) + Math.Atan(x.I / x.J)) / 3.14 * 180) + 180)
+                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180 + 180), CSng(CSng((Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J)) + Math.Atan(x.I / x.J)) / 3.14 * 180) + 180))
                         ElseIf x.X > currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180, (Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J)) + Math.Atan(x.I / x.J)) / 3.14 * 180)
+                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180), CSng((Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J)) + Math.Atan(x.I / x.J)) / 3.14 * 180))
                         ElseIf x.X < currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180 + 90, (Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I)) - Math.Atan(x.J / x.I)) / 3.14 * 180)
+                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180 + 90), CSng((Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I)) - Math.Atan(x.J / x.I)) / 3.14 * 180))
                         End If
                     End If
                 End If

@@ -638,7 +638,10 @@ Partial Public Class MainForm
     End Sub
 
 
-    Private Sub MainForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MainForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        If My.Computer.Registry.GetValue("HKEY_CURRENT_USER\user", "language", "") = "chinese" Then intLanguage = enumLanguage.Chinese
+        If intLanguage = enumLanguage.Chinese Then tsslCOM.Text = strUnconnect
+        RefreshButton()
         Dim pathFile As String
         pathFile = ""
         ' The first command-line argument, when present, is opened as a layout file at startup.
@@ -750,5 +753,13 @@ Partial Public Class MainForm
 
         End If
         intButtonClickStatue = 7
+    End Sub
+
+    Sub CreatActiveForm()
+        Throw New NotImplementedException()
+    End Sub
+
+    Private Sub ToolStripButton17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbNewFile.Click
+        Throw New NotImplementedException()
     End Sub
 End Class

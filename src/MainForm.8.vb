@@ -453,4 +453,16 @@ Partial Public Class MainForm
         ' Sends E30 without waiting for a reply or changing the status.
         SendSeriesData("E30")
     End Function
+    Private Function ConnectCard(ByVal data As String) As Boolean
+        Return SendData(data)
+    End Function
+    Private Sub SendSeriesSettingSpeedX1(ByVal data As Object)
+        SendData(data)
+    End Sub
+    Private Sub SendSeriesSettingSpeedX2(ByVal data As Object)
+        SendData(data)
+    End Sub
+    Private Sub SendSeriesSettingSpeedX3(ByVal data As Object)
+        SendData(data)
+    End Sub
 End Class

@@ -158,7 +158,7 @@ Partial Public Class MainForm
     End Sub
     Private Sub ToolStripDropDownButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
     End Sub
-    Private Sub tsmChinese_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tsmChinese_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmChinese.Click
 
         ' The text is the same in both languages; only the caption follows intLanguage.
         Select Case intLanguage
@@ -181,7 +181,7 @@ Partial Public Class MainForm
         chineseSubRegisterKey.SetValue("language", "chinese")
 
     End Sub
-    Private Sub tsmEnglish_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tsmEnglish_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmEnglish.Click
 
         Select Case intLanguage
             Case 1

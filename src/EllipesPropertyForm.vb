@@ -1,0 +1,4 @@
+Public Class EllipesPropertyForm
+    Inherits System.Windows.Forms.Form
+
+End Class

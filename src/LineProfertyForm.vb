@@ -1,0 +1,4 @@
+Public Class LineProfertyForm
+    Inherits System.Windows.Forms.Form
+
+End Class

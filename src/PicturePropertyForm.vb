@@ -1,0 +1,4 @@
+Public Class PicturePropertyForm
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,4 @@
+Public Class TextPropertyForm
+    Inherits System.Windows.Forms.Form
+
+End Class
