@@ -727,7 +727,7 @@ Partial Public Class MainForm
             Call RedimData(intPictureCount)
 
         End If
-        Form.ActiveForm.Refresh()
+        NewActiveForm.Refresh()
         intButtonClickStatue = 0
 
     End Sub

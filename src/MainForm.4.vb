@@ -100,7 +100,7 @@ Partial Public Class MainForm
         End If
         ' Cut sets bolHavePasteData, while copy sets bolHaveCopyData.
         bolHavePasteData = True
-        ActiveForm.Refresh()
+        NewActiveForm.Refresh()
 
         RefreshButton()
     End Sub
@@ -123,7 +123,7 @@ Partial Public Class MainForm
         Next i
         RefreshPictureLocation(sigPictureDrawStartPositionX(intSelectedPictureCount(0)) - 1, sigPictureDrawStartPositiony(intSelectedPictureCount(0)) - 1, intSelectedPictureCount(0))
 
-        ActiveForm.Refresh()
+        NewActiveForm.Refresh()
 
     End Sub
 
@@ -209,7 +209,7 @@ Partial Public Class MainForm
 
         Next i
 
-        ActiveForm.Refresh()
+        NewActiveForm.Refresh()
 
     End Sub
 
@@ -239,7 +239,7 @@ Partial Public Class MainForm
 
         Next i
 
-        ActiveForm.Refresh()
+        NewActiveForm.Refresh()
 
 
     End Sub

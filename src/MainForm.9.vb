@@ -212,7 +212,7 @@ Partial Public Class MainForm
     End Sub
     Private Sub tsmFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmFile.Click
     End Sub
-    Private Sub tsmLeftAlig_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tsmLeftAlig_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmLeftAlig.Click
 
         ' The first selected picture is the reference and never moves. With fewer than two
         ' selected, the loop does not run.
@@ -221,10 +221,10 @@ Partial Public Class MainForm
             RefreshPictureLocation(sigPictureDrawStartPositionX(intSelectedPictureCount(0)), sigPictureDrawStartPositiony(intSelectedPictureCount(intI)), intSelectedPictureCount(intI))
         Next
 
-        ActiveForm.Refresh()
+        NewActiveForm.Refresh()
 
     End Sub
-    Private Sub tsmRightAlig_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tsmRightAlig_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmRightAlig.Click
         Dim sigFirstPositionX As Single
         For intI = 1 To intSelectedPictureTotal - 1
             ' Reference right edge, for example X 10 + width 50 = 60; a picture 20 wide is moved
@@ -232,20 +232,20 @@ Partial Public Class MainForm
             sigFirstPositionX = sigPictureDrawStartPositionX(intSelectedPictureCount(0)) + sigDrawPictureSizeWidth(intSelectedPictureCount(0))
             RefreshPictureLocation(sigFirstPositionX - sigDrawPictureSizeWidth(intSelectedPictureCount(intI)), sigPictureDrawStartPositiony(intSelectedPictureCount(intI)), intSelectedPictureCount(intI))
         Next
-        ActiveForm.Refresh()
+        NewActiveForm.Refresh()
     End Sub
-    Private Sub tsmTopAlig_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tsmTopAlig_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmTopAlig.Click
 
         For intI = 1 To intSelectedPictureTotal - 1
 
             RefreshPictureLocation(sigPictureDrawStartPositionX(intSelectedPictureCount(intI)), sigPictureDrawStartPositiony(intSelectedPictureCount(0)), intSelectedPictureCount(intI))
         Next
 
-        ActiveForm.Refresh()
+        NewActiveForm.Refresh()
 
 
     End Sub
-    Private Sub tsmBottomAlig_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tsmBottomAlig_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmBottomAlig.Click
 
         Dim sigFirstPositionY As Single
 
@@ -253,11 +253,11 @@ Partial Public Class MainForm
             sigFirstPositionY = sigPictureDrawStartPositiony(intSelectedPictureCount(0)) + sigDrawPictureSizeHeight(intSelectedPictureCount(0))
             RefreshPictureLocation(sigPictureDrawStartPositionX(intSelectedPictureCount(intI)), sigFirstPositionY - sigDrawPictureSizeHeight(intSelectedPictureCount(intI)), intSelectedPictureCount(intI))
         Next
-        ActiveForm.Refresh()
+        NewActiveForm.Refresh()
 
 
     End Sub
-    Private Sub tsmVerticalMiddle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tsmVerticalMiddle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmVerticalMiddle.Click
         Dim sigFirstPositionWidthCenter As Single
         For intI = 1 To intSelectedPictureTotal - 1
             ' Reference centre, for example X 10 + width 50 / 2 = 35; a picture 20 wide is moved
@@ -265,18 +265,18 @@ Partial Public Class MainForm
             sigFirstPositionWidthCenter = sigPictureDrawStartPositionX(intSelectedPictureCount(0)) + sigDrawPictureSizeWidth(intSelectedPictureCount(0)) / 2
             RefreshPictureLocation(sigFirstPositionWidthCenter - sigDrawPictureSizeWidth(intSelectedPictureCount(intI)) / 2, sigPictureDrawStartPositiony(intSelectedPictureCount(intI)), intSelectedPictureCount(intI))
         Next
-        ActiveForm.Refresh()
+        NewActiveForm.Refresh()
 
     End Sub
-    Private Sub tsmHorizontalMiddle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tsmHorizontalMiddle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmHorizontalMiddle.Click
         Dim sigFirstPositionHeightCenter As Single
         For intI = 1 To intSelectedPictureTotal - 1
             sigFirstPositionHeightCenter = sigPictureDrawStartPositiony(intSelectedPictureCount(0)) + sigDrawPictureSizeHeight(intSelectedPictureCount(0)) / 2
             RefreshPictureLocation(sigPictureDrawStartPositionX(intSelectedPictureCount(intI)), sigFirstPositionHeightCenter - sigDrawPictureSizeHeight(intSelectedPictureCount(intI)) / 2, intSelectedPictureCount(intI))
         Next
-        ActiveForm.Refresh()
+        NewActiveForm.Refresh()
     End Sub
-    Private Sub tsbHorizontalSpace_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tsbHorizontalSpace_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbHorizontalSpace.Click
         ' The selection is copied so that sorting does not reorder intSelectedPictureCount, whose
         ' first entry is the reference for the align commands.
         Dim intSortCount(intSelectedPictureTotal - 1) As Integer
@@ -313,10 +313,10 @@ Partial Public Class MainForm
             RefreshPictureLocation(sigPictureDrawStartPositionX(intSortCount(intI - 1)) + sigDrawPictureSizeWidth(intSortCount(intI - 1)) + sigSpaceOfOnceDrawPictureAndDrawNextPicture, sigPictureDrawStartPositiony(intSortCount(intI)), intSortCount(intI))
         Next
 
-        ActiveForm.Refresh()
+        NewActiveForm.Refresh()
 
     End Sub
-    Private Sub tsmVerticalSpace_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tsmVerticalSpace_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmVerticalSpace.Click
 
         ' Same method as horizontal spacing, using Y and heights.
         Dim intSortCount(intSelectedPictureTotal - 1) As Integer
@@ -346,12 +346,12 @@ Partial Public Class MainForm
             RefreshPictureLocation(sigPictureDrawStartPositionX(intSortCount(intI)), sigPictureDrawStartPositiony(intSortCount(intI - 1)) + sigDrawPictureSizeHeight(intSortCount(intI - 1)) + sigSpaceOfOnceDrawPictureAndDrawNextPicture, intSortCount(intI))
 
         Next
-        ActiveForm.Refresh()
+        NewActiveForm.Refresh()
 
     End Sub
-    Private Sub tsbArray_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tsbArray_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbArray.Click
         If ArrayPropertyForm.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            ActiveForm.Refresh()
+            NewActiveForm.Refresh()
         End If
     End Sub
     Private Sub tsmReviseFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
