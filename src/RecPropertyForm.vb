@@ -16,4 +16,12 @@ Public Class RecPropertyForm
         ' These results let either button close ShowDialog without a click handler.
         btnCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
     End Sub
+
+    Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
+        '应用窗体数值；旋转由 RefreshActive 执行一次后清零
+        RefreshPictureSize(Val(tboxRecWidth.Text), Val(tboxRecHeight.Text), intSelectedPictureCount(0))
+        RefreshPictureLocation(Val(tboxRecLocationLeft.Text), Val(tboxRecLocationTop.Text), intSelectedPictureCount(0))
+        sigLineWidth(intSelectedPictureCount(0)) = Val(tboxRecLineWidth.Text)
+        intTurn(intSelectedPictureCount(0)) = cboxRecTurn.SelectedIndex
+    End Sub
 End Class
