@@ -62,12 +62,12 @@ Partial Public Class MainForm
                 PassData(i, i + 1)
 
             Next i
-            ' The selection index must stay at 0 or above, so removing item 0 moves it up instead
-            ' of to -1.
+            ' The selection index must stay at 0 or above, so removing item 0 keeps it at 0, on the
+            ' item that moved down into the gap.
             If intSelectedPictureCount(0) - 1 >= 0 Then
                 intSelectedPictureCount(0) = intSelectedPictureCount(0) - 1
             Else
-                intSelectedPictureCount(0) = intSelectedPictureCount(0) + 1
+                intSelectedPictureCount(0) = 0
             End If
 
             intPictureCount = intPictureCount - 1
@@ -210,6 +210,7 @@ Partial Public Class MainForm
         Next i
 
         NewActiveForm.Refresh()
+        RefreshButton()
 
     End Sub
 
@@ -240,6 +241,7 @@ Partial Public Class MainForm
         Next i
 
         NewActiveForm.Refresh()
+        RefreshButton()
 
 
     End Sub

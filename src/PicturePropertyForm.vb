@@ -34,9 +34,7 @@ Public Class PicturePropertyForm
         Dim sigScale As Single = sigDrawPictureSizeHeight(i) / sigDrawPictureSizeWidth(i)
         ' A new image keeps its own proportions, at the width given.
         If tboxPictureFile.Text <> "" Then
-            Dim imageFile As Image = Image.FromFile(tboxPictureFile.Text)
-            bitmapActivePicture(i) = New Bitmap(imageFile)
-            imageFile.Dispose()
+            bitmapActivePicture(i) = New Bitmap(tboxPictureFile.Text)
             sigScale = bitmapActivePicture(i).Height / bitmapActivePicture(i).Width
         End If
         If chkPictureKeepScale.Checked Or tboxPictureFile.Text <> "" Then tboxPictureHeight.Text = Val(tboxPictureWidth.Text) * sigScale
