@@ -14,7 +14,7 @@ Partial Public Class ActiveForm
     ''' in select mode (intButtonClickStatue = 0); in drawing modes a double-click does nothing. The
     ''' canvas is redrawn only when the dialog returns OK.
     ''' </summary>
-    Private Sub pboxActive_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub pboxActive_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles pboxActive.DoubleClick
         Dim imoseButtonClickStatue As Integer = intButtonClickStatue
         Dim imouseDownMousePositionStatu
         Select Case imoseButtonClickStatue
@@ -125,7 +125,7 @@ Partial Public Class ActiveForm
     ''' Records the press point, then updates the selection or creates a new shape. Which of these
     ''' happens depends on the Ctrl key and on intButtonClickStatue.
     ''' </summary>
-    Private Sub pboxActive_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub pboxActive_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pboxActive.MouseDown
         pointMouseDownPositionToActive = e.Location
         bolMouseDownStatue = True
         Dim i As Integer

@@ -1,7 +1,7 @@
 Partial Public Class ActiveForm
     Inherits System.Windows.Forms.Form
 
-    Private Sub pboxActive_MouseMove(sender As Object, e As System.Windows.Forms.MouseEventArgs)
+    Private Sub pboxActive_MouseMove(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles pboxActive.MouseMove
         ' Stored first, because every drag formula below reads pointMouseNowPositionToActive
         ' rather than e.Location.
         pointMouseNowPositionToActive = e.Location

@@ -5,12 +5,21 @@ Partial Public Class ActiveForm
     Inherits Form
 
     Public WithEvents pboxActive As PictureBox
+    Private pboxRulerX, pboxRulerY As New PictureBox
+    Private fontRuler As New Font("Arial", 6)
+
+    '画布（没有设计器）：白色画布和两条标尺
+    Public Sub New()
+        pboxActive = New PictureBox With {.BackColor = Color.White}
+        Controls.AddRange({pboxActive, pboxRulerX, pboxRulerY})
+        AutoScroll = True
+    End Sub
 
     ''' <summary>
     ''' This handles mouse release on the canvas. A release at the press point is treated as a
     ''' click, and anywhere else as the end of a drag. Zoom and frame location run after either one.
     ''' </summary>
-    Private Sub pboxActive_MouseUp(sender As Object, e As MouseEventArgs)
+    Private Sub pboxActive_MouseUp(sender As Object, e As MouseEventArgs) Handles pboxActive.MouseUp
 
         Data.pointMouseUpPositionToActive = e.Location
         If Data.bolMouseDownStatue = True Then
@@ -267,7 +276,7 @@ Partial Public Class ActiveForm
             Dim sizeActiveLocation() As Single = New Single(Data.intPictureCount - 1) {}
             Dim sizeActiveLocationY() As Single = New Single(Data.intPictureCount - 1) {}
             Select Case Data.intButtonClickStatue
-                Case 4  '放大视图
+                Case 3  '放大视图
                     ' Zooming in only happens while the result stays below 150. A click that would
                     ' reach 150 or more changes nothing, not even the fonts.
                     If Data.intShowAccurance + 10 < 150 Then
@@ -305,7 +314,7 @@ Partial Public Class ActiveForm
                         RefreshActive()
                     End If
 
-                Case 5  '缩小视图
+                Case 4  '缩小视图
                     If Data.intPictureCount > 0 Then
                         For intI As Integer = 0 To Data.intPictureCount - 1
                             sizeActiveSize(intI) = ShowDistanceToDrawDistance(Data.pointPictureStartPosition(intI).X)
@@ -361,18 +370,85 @@ Partial Public Class ActiveForm
 
     End Sub
 
-    '判断鼠标相对于容器的状态
+    '判断鼠标相对于容器的状态：选中物体的控制点、选中物体内、其他物体内或空白处；同时记下鼠标处最上面的物体
     Public Function Judgemousepositionstatue(ByVal p As Point) As Integer
-        Throw New NotImplementedException()
+        Dim box = Function(i As Integer)
+                      Dim r As New Rectangle(Math.Min(pointPictureStartPosition(i).X, pointPictureStartPosition(i).X + sizePictureSize(i).Width), Math.Min(pointPictureStartPosition(i).Y, pointPictureStartPosition(i).Y + sizePictureSize(i).Height), Math.Abs(sizePictureSize(i).Width), Math.Abs(sizePictureSize(i).Height))
+                      If intContainType(i) = ContainType.Line Then r.Inflate(4, 4)
+                      Return r
+                  End Function
+        Dim intTop As Integer = -1
+        For i As Integer = 0 To intPictureCount - 1
+            If box(i).Contains(p) Then intTop = i
+        Next
+        If intTop >= 0 Then intMouseOnObjectNumber = intTop
+        If intSelectedPictureTotal = 1 Then
+            Dim s As Integer = intSelectedPictureCount(0)
+            Dim x0 As Integer = pointPictureStartPosition(s).X, y0 As Integer = pointPictureStartPosition(s).Y
+            Dim w As Integer = sizePictureSize(s).Width, h As Integer = sizePictureSize(s).Height
+            '控制点顺序与枚举值2-9相同：左上、左中、左下、上中、下中、右上、右中、右下；直线只有首尾两点
+            Dim pointHandle() As Point = {New Point(x0, y0), New Point(x0, y0 + h / 2), New Point(x0, y0 + h), New Point(x0 + w / 2, y0), New Point(x0 + w / 2, y0 + h), New Point(x0 + w, y0), New Point(x0 + w, y0 + h / 2), New Point(x0 + w, y0 + h)}
+            For k As Integer = 0 To 7
+                If (intContainType(s) <> ContainType.Line OrElse k = 0 OrElse k = 7) AndAlso Math.Abs(p.X - pointHandle(k).X) <= 4 AndAlso Math.Abs(p.Y - pointHandle(k).Y) <= 4 Then Return k + 2
+            Next
+            If box(s).Contains(p) Then Return If(intTop = s, MousePositionStatue.InSelectedObjetAndInTopObject, MousePositionStatue.InSelectedObjetAndOutTopObject)
+        ElseIf intSelectedPictureTotal > 1 Then
+            For k As Integer = 0 To intSelectedPictureTotal - 1
+                If box(intSelectedPictureCount(k)).Contains(p) Then Return MousePositionStatue.InMultiSelectedObject
+            Next
+            If intTop >= 0 Then Return MousePositionStatue.OutOfMultiSelectedObjectAndInOtherObject
+        End If
+        If intTop >= 0 Then Return MousePositionStatue.OutOfSelectedObjectAndInOtherObject
+        Return MousePositionStatue.OutOfAllTheObject
     End Function
 
-    '画标尺
+    '画标尺：1、5、10毫米刻度，10毫米处标数字，红线标出鼠标位置
     Public Sub DrawRuler()
-        Throw New NotImplementedException()
+        Dim gX As Graphics = Graphics.FromImage(bmapRulerX), gY As Graphics = Graphics.FromImage(bmapRulerY)
+        Dim sigStep As Single = intAccurance * intRulerAccurance / 100 '每毫米的像素
+        gX.Clear(Color.White)
+        gY.Clear(Color.White)
+        For k As Integer = 0 To Math.Max(intActiveFormW, intActiveFormH)
+            Dim intTick As Integer = If(k Mod 10 = 0, intRulerWidth * 2 \ 3, If(k Mod 5 = 0, intRulerWidth \ 2, intRulerWidth \ 4))
+            If k Mod 10 = 0 OrElse (k Mod 5 = 0 AndAlso sigStep >= 1) OrElse sigStep >= 3 Then
+                gX.DrawLine(Pens.Black, k * sigStep, intRulerWidth - intTick, k * sigStep, intRulerWidth)
+                gY.DrawLine(Pens.Black, intRulerWidth - intTick, k * sigStep, intRulerWidth, k * sigStep)
+            End If
+            If k Mod 10 = 0 AndAlso sigStep >= 2 Then
+                gX.DrawString(k, fontRuler, Brushes.Black, k * sigStep + 1, 0)
+                gY.DrawString(k, fontRuler, Brushes.Black, 0, k * sigStep + 1)
+            End If
+        Next
+        gX.DrawLine(Pens.Red, pointMouseNowPositionToActive.X, 0, pointMouseNowPositionToActive.X, intRulerWidth)
+        gY.DrawLine(Pens.Red, 0, pointMouseNowPositionToActive.Y, intRulerWidth, pointMouseNowPositionToActive.Y)
+        gX.Dispose()
+        gY.Dispose()
+        pboxRulerX.Invalidate()
+        pboxRulerY.Invalidate()
     End Sub
 
-    '按当前精度和缩放重新设定画布大小和位置
+    '按当前精度和缩放重新设定画布、标尺和各物体的显示大小和位置
     Public Sub RefreshActiveSizeLocation()
-        Throw New NotImplementedException()
+        intRulerAccurance = intShowAccurance
+        pboxActive.Bounds = New Rectangle(pointShowActiveStartPosition, New Size(Math.Max(1, CInt(DrawDistanceToShowDistance(intActiveFormW))), Math.Max(1, CInt(DrawDistanceToShowDistance(intActiveFormH)))))
+        If bitmapWholeActivePicture IsNot Nothing Then bitmapWholeActivePicture.Dispose()
+        bitmapWholeActivePicture = New Bitmap(pboxActive.Width, pboxActive.Height)
+        pboxRulerX.Bounds = New Rectangle(pointShowActiveStartPosition.X, 0, pboxActive.Width, intRulerWidth)
+        pboxRulerY.Bounds = New Rectangle(0, pointShowActiveStartPosition.Y, intRulerWidth, pboxActive.Height)
+        bmapRulerX = New Bitmap(pboxRulerX.Width, pboxRulerX.Height)
+        bmapRulerY = New Bitmap(pboxRulerY.Width, pboxRulerY.Height)
+        pboxRulerX.Image = bmapRulerX
+        pboxRulerY.Image = bmapRulerY
+        For i As Integer = 0 To intPictureCount - 1
+            RefreshPictureLocation(sigPictureDrawStartPositionX(i), sigPictureDrawStartPositiony(i), i)
+            RefreshPictureSize(sigDrawPictureSizeWidth(i), sigDrawPictureSizeHeight(i), i)
+        Next
+        DrawRuler()
+    End Sub
+
+    '画布重绘时重新画出所有物体
+    Private Sub pboxActive_Paint(sender As Object, e As PaintEventArgs) Handles pboxActive.Paint
+        RefreshActive()
+        e.Graphics.DrawImage(bitmapWholeActivePicture, 0, 0)
     End Sub
 End Class

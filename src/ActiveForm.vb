@@ -690,8 +690,8 @@ Partial Public Class ActiveForm
             ' The previous Image of pboxActive is disposed before the new canvas is shown.
             pboxActive.Image.Dispose()
         End If
-        ' Drawing through CreateGraphics is not kept by the control. When pboxActive repaints
-        ' itself the canvas is gone until this runs again.
+        ' Drawing through CreateGraphics is not kept by the control; when pboxActive repaints
+        ' itself, its Paint handler runs this again and draws the bitmap.
         Dim paintCreate As Graphics = pboxActive.CreateGraphics
         paintCreate.DrawImage(bitmapWholeActivePicture, 0, 0)
         paintCreate.Dispose()

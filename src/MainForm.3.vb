@@ -755,11 +755,41 @@ Partial Public Class MainForm
         intButtonClickStatue = 7
     End Sub
 
+    '建立画布窗口（关闭已有的画布）；新画布取标尺的默认值，从文件读入的值保留
     Sub CreatActiveForm()
-        Throw New NotImplementedException()
+        If NewActiveForm IsNot Nothing Then NewActiveForm.Dispose()
+        If intRulerWidth <= 0 Then intRulerWidth = 20
+        If intActiveToRuler <= 0 Then intActiveToRuler = 5
+        If pointShowActiveStartPosition.IsEmpty Then pointShowActiveStartPosition = New Point(intRulerWidth + intActiveToRuler, intRulerWidth + intActiveToRuler)
+        intSelectedPictureTotal = 0
+        ReDim intSelectedPictureCount(0)
+        NewActiveForm = New ActiveForm With {.MdiParent = Me, .Text = strFileName, .WindowState = FormWindowState.Maximized}
+        NewActiveForm.RefreshActiveSizeLocation()
+        NewActiveForm.Show()
     End Sub
 
+    '新建画布
     Private Sub ToolStripButton17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbNewFile.Click
-        Throw New NotImplementedException()
+        If ActiveFormOption.ShowDialog = Windows.Forms.DialogResult.OK Then
+            intPictureCount = 0
+            RedimData(0)
+            intButtonClickStatue = 0
+            CreatActiveForm()
+            strActiveStatue.bolHaveActive = True
+            RefreshButton()
+            tsslActiveSize.Visible = True
+            tsslDPI.Visible = True
+            tsslMouseNowPosition.Visible = True
+            Select Case intAccurance
+                Case 20
+                    tsslDPI.Text = If(intLanguage = 0, "High", "高精度")
+                Case 16
+                    tsslDPI.Text = If(intLanguage = 0, "Medium", "中精度")
+                Case 10
+                    tsslDPI.Text = If(intLanguage = 0, "Low", "低精度")
+            End Select
+            tsslActiveSize.Text = intActiveFormH.ToString & "*" & intActiveFormW.ToString & "mm"
+            If bolConnectSeriesSucess Then SendDPI(intAccurance)
+        End If
     End Sub
 End Class

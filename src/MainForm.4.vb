@@ -23,7 +23,7 @@ Partial Public Class MainForm
         intPictureCount = 0
         intActiveContainObject = 0
         intSelectedPictureTotal = 0
-        ActiveForm.Close()
+        NewActiveForm?.Close()
 
     End Sub
 

@@ -205,7 +205,7 @@ Partial Public Class MainForm
     End Sub
     Private Sub tsslVision_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
     End Sub
-    Private Sub tsmSaveFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tsmSaveFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmSaveFile.Click
         intSelectedPictureTotal = 0
         ActiveForm.Refresh()
         SaveFile()
@@ -354,7 +354,7 @@ Partial Public Class MainForm
             ActiveForm.Refresh()
         End If
     End Sub
-    Private Sub tsmReviseFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tsmReviseFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmReviseFile.Click
         Try
             If ActiveFormOption.ShowDialog = Windows.Forms.DialogResult.OK Then
                 CreatActiveForm()
