@@ -23,7 +23,7 @@ Partial Public Class MainForm
         intPictureCount = 0
         intActiveContainObject = 0
         intSelectedPictureTotal = 0
-        ActiveForm.Close()
+        NewActiveForm?.Close()
 
     End Sub
 
@@ -62,12 +62,12 @@ Partial Public Class MainForm
                 PassData(i, i + 1)
 
             Next i
-            ' The selection index must stay at 0 or above, so removing item 0 moves it up instead
-            ' of to -1.
+            ' The selection index must stay at 0 or above, so removing item 0 keeps it at 0, on the
+            ' item that moved down into the gap.
             If intSelectedPictureCount(0) - 1 >= 0 Then
                 intSelectedPictureCount(0) = intSelectedPictureCount(0) - 1
             Else
-                intSelectedPictureCount(0) = intSelectedPictureCount(0) + 1
+                intSelectedPictureCount(0) = 0
             End If
 
             intPictureCount = intPictureCount - 1
@@ -100,7 +100,7 @@ Partial Public Class MainForm
         End If
         ' Cut sets bolHavePasteData, while copy sets bolHaveCopyData.
         bolHavePasteData = True
-        ActiveForm.Refresh()
+        NewActiveForm.Refresh()
 
         RefreshButton()
     End Sub
@@ -123,7 +123,7 @@ Partial Public Class MainForm
         Next i
         RefreshPictureLocation(sigPictureDrawStartPositionX(intSelectedPictureCount(0)) - 1, sigPictureDrawStartPositiony(intSelectedPictureCount(0)) - 1, intSelectedPictureCount(0))
 
-        ActiveForm.Refresh()
+        NewActiveForm.Refresh()
 
     End Sub
 
@@ -209,7 +209,8 @@ Partial Public Class MainForm
 
         Next i
 
-        ActiveForm.Refresh()
+        NewActiveForm.Refresh()
+        RefreshButton()
 
     End Sub
 
@@ -239,7 +240,8 @@ Partial Public Class MainForm
 
         Next i
 
-        ActiveForm.Refresh()
+        NewActiveForm.Refresh()
+        RefreshButton()
 
 
     End Sub
