@@ -294,7 +294,7 @@ Partial Public Class MainForm
         End If
     End Function
 
-    Private Sub tsmMachionControl_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tsmMachionControl_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmMachionControl.Click
         MachionControlForm.Show()
     End Sub
 End Class

@@ -277,6 +277,8 @@ Partial Public Class MainForm
     End Function
     Private Sub ConnectSeries()
         If My.Computer.Ports.SerialPortNames.Count > 0 Then
+            ' Not connected until some port answers the handshake, also when none of them opens.
+            intSeriesStatue = 1
             Dim i As Integer
             For i = 0 To My.Computer.Ports.SerialPortNames.Count - 1
                 ' If a port is already open on entry, every pass is skipped, so no handshake is
@@ -290,7 +292,7 @@ Partial Public Class MainForm
                     .Parity = Parity.None                   '设定校验位
                     .DataBits = 8                           '设定数据位
                     .StopBits = StopBits.One                '设定停止位
-                    .ReceivedBytesThreshold = 4
+                    ' No ReceivedBytesThreshold: nothing handles DataReceived, and Mono's SerialPort throws on it.
                 End With
                 Try
                     SerialPort1.Open()
