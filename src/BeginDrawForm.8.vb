@@ -397,6 +397,9 @@ Partial Public Class BeginDrawForm
                         End If
                         ' Redraws the preview once per row pair, with the sent pixels now red.
                         grp.DrawImage(bitmapWholeBlackPicture, 0, 0, pboxPreview.Width, pboxPreview.Height)
+                        ' 进度：已发的区域加本区域已发的行
+                        tsbpEngravingSchedule.Value = (intI + (intJ + 1 - CInt(Data.intStartPointY(intI) * Data.intAccurance)) / (CInt(Data.intEndPointY(intI) * Data.intAccurance) - CInt(Data.intStartPointY(intI) * Data.intAccurance) + 1)) / Data.intLength * 100
+                        tsslEngravingSchedule.Text = tsbpEngravingSchedule.Value & "%"
                     Next
 
                     ' Forcing intDotCount to the full value makes the test below always true.
@@ -712,6 +715,9 @@ Partial Public Class BeginDrawForm
                         End If
 
                         grp.DrawImage(bitmapWholeGrayPicture, 0, 0, pboxPreview.Width, pboxPreview.Height)
+                        ' 进度：已发的区域加本区域已发的行
+                        tsbpEngravingSchedule.Value = (intI + (intJ + 1 - CInt(Data.intStartPointY(intI) * Data.intAccurance)) / (CInt(Data.intEndPointY(intI) * Data.intAccurance) - CInt(Data.intStartPointY(intI) * Data.intAccurance) + 1)) / Data.intLength * 100
+                        tsslEngravingSchedule.Text = tsbpEngravingSchedule.Value & "%"
 
                     Next
 

@@ -17,7 +17,7 @@ Partial Public Class BeginDrawForm
     ''' Clicks toggle modes: from OpenPicture it enters SendData; from SendData, after confirmation,
     ''' it starts sending and returns to OpenPicture. Paused or drawing states ignore the click.
     ''' </summary>
-    Private Sub tsbSendOffLineData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tsbSendOffLineData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbSendOffLineData.Click
         Select Case intDrawPictureStatue
             Case DrawPictureStatue.StopDraw
                 ' Any language other than English gets the Chinese prompt.
@@ -94,14 +94,104 @@ Partial Public Class BeginDrawForm
         End Select
     End Sub
 
-    Private Sub cboxRollingRotation_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cboxRollingRotation_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboxRollingRotation.CheckedChanged
     End Sub
 
-    Private Sub pboxRotationHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub pboxRotationHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pboxRotationHelp.Click
         SendMassageBox(strRotationHelp)
     End Sub
 
-    Private Sub pboxApartHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub pboxApartHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pboxApartHelp.Click
         SendMassageBox(strApartHelp)
+    End Sub
+
+    ' 打开时空闲；阈值条取 intThreshold（新图为 0，低于条的最小值）；黑白/灰度重建预览，G 代码显示其图
+    Private Sub BeginDrawForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+        intDrawPictureStatue = DrawPictureStatue.StopDraw
+        tbarBlack.Value = Max(intThreshold, tbarBlack.Minimum)
+        intThreshold = tbarBlack.Value
+        labBlack.Text = intThreshold
+        If intDrawMode = enumDrawMode.Grbl Then
+            RefreshPreview()
+            pboxPreview.Location = New Point(10, ToolStrip1.Height * 2 + 10)
+            pboxPreview.Size = bitmapWholeBlackActivePicture.Size
+            tbarBlack.Visible = False : labBlack.Visible = False : Label1.Visible = False
+        Else
+            tsbRefresh_Click(Nothing, Nothing)
+        End If
+        RefreshButton()
+    End Sub
+
+    ' 雕刻或脱机发送时走表
+    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
+        If intDrawPictureStatue = DrawPictureStatue.StartDraw Or intDrawPictureStatue = DrawPictureStatue.SendOffLineData Then
+            intTimer += 1
+            tsslTimer.Text = TimeSpan.FromSeconds(intTimer).ToString()
+        End If
+    End Sub
+
+    ' 作业线程用 CreateGraphics 画的已发点，重绘时补画
+    Private Sub pboxPreview_Paint(ByVal sender As System.Object, ByVal e As PaintEventArgs) Handles pboxPreview.Paint
+        If SendPictureData Is Nothing OrElse Not SendPictureData.IsAlive OrElse intDrawMode = enumDrawMode.Grbl Then Exit Sub
+        Try
+            e.Graphics.DrawImage(If(intDrawMode = enumDrawMode.Black, bitmapWholeBlackPicture, bitmapWholeGrayPicture), 0, 0, pboxPreview.Width, pboxPreview.Height)
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ' 空闲时开始雕刻；雕刻或暂停时停止：作业线程在下一点或下一行自行结束，然后发停止命令
+    Private Sub tsbStartDraw_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbStartDraw.Click
+        Select Case intDrawPictureStatue
+            Case DrawPictureStatue.StopDraw
+                If Not bolConnectSeriesSucess Then SendMassageBox(strUnconnect) : Exit Sub
+                MachionControlForm.Close()
+                intDrawPictureStatue = DrawPictureStatue.StartDraw
+                intTimer = 0
+                tsbpEngravingSchedule.Value = 0
+                tsslEngravingSchedule.Text = "0%"
+                RefreshButton()
+                SendPictureData = New Threading.Thread(AddressOf SendOffLinePictureData)
+                SendPictureData.Start(intDrawMode)
+            Case DrawPictureStatue.StartDraw, DrawPictureStatue.Paulse
+                intDrawPictureStatue = DrawPictureStatue.StopDraw
+                ResumeDraw()
+                SendPictureData.Join()
+                StopDraw()
+        End Select
+    End Sub
+
+    ' 暂停与继续：G 代码作业在行间自己挂起，位图作业在这里挂起
+    Private Sub tsbPaulse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbPaulse.Click
+        Select Case intDrawPictureStatue
+            Case DrawPictureStatue.StartDraw
+                intDrawPictureStatue = DrawPictureStatue.Paulse
+                PaulseDraw()
+                If intDrawMode <> enumDrawMode.Grbl Then SendPictureData.Suspend()
+            Case DrawPictureStatue.Paulse
+                intDrawPictureStatue = DrawPictureStatue.StartDraw
+                RefreshButton()
+                ResumeDraw()
+        End Select
+    End Sub
+
+    Private Sub ResumeDraw()
+        If (SendPictureData.ThreadState And (Threading.ThreadState.Suspended Or Threading.ThreadState.SuspendRequested)) <> 0 Then SendPictureData.Resume()
+    End Sub
+
+    ' 作业中在下一行间发送，空闲时（已连接）立即发送
+    Private Sub tsbSendSpeed_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbSendSpeed.Click
+        If SendPictureData IsNot Nothing AndAlso SendPictureData.IsAlive Then
+            bolSendSpeed = True
+        ElseIf bolConnectSeriesSucess Then
+            SendSpeed()
+        End If
+    End Sub
+
+    Private Sub tsbSendPower_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbSendPower.Click
+        If SendPictureData IsNot Nothing AndAlso SendPictureData.IsAlive Then
+            bolSendPower = True
+        ElseIf bolConnectSeriesSucess Then
+            SendPower()
+        End If
     End Sub
 End Class

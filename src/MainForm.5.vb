@@ -7,7 +7,7 @@ Partial Public Class MainForm
     ''' bitmap over each item's box. The engraving window opens only if every group's far edges fit
     ''' within the machine travel; otherwise a message is shown and the handler returns.
     ''' </summary>
-    Private Sub tsmBeginDraw_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub tsmBeginDraw_Click(sender As System.Object, e As System.EventArgs) Handles tsmBeginDraw.Click
         ' The upper bound is intPictureCount - 1. With no pictures this is -1, which VB accepts as
         ' an empty array.
         Dim sigFilmWholePictureFrom(Data.intPictureCount - 1) As Single

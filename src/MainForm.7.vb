@@ -14,7 +14,7 @@ Partial Public Class MainForm
     ''' Loads a .nc or .gcode file, inserts laser on/off codes around cutting runs, parses each line
     ''' into strGRBLCommand, then draws the preview and opens the engraving window.
     ''' </summary>
-    Private Sub tsmOpenNCFile_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub tsmOpenNCFile_Click(sender As System.Object, e As System.EventArgs) Handles tsmOpenNCFile.Click
 
         Dim strInput As String = ""
         Dim strSplit() As String
