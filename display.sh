@@ -4,8 +4,10 @@ if [ -z "${DISPLAY:-}" ]; then
     n=90; while [ -e /tmp/.X$n-lock ]; do n=$((n + 1)); done
     export DISPLAY=:$n
     Xvfb "$DISPLAY" -screen 0 1280x900x24 >/dev/null 2>&1 &
+    xvfb_pid=$!
     sleep 1
     openbox >/dev/null 2>&1 &
+    trap 'kill $! $xvfb_pid 2>/dev/null' EXIT
     sleep 1
 fi
 export MONO_IOMAP=all
