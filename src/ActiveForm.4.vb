@@ -396,8 +396,8 @@ Partial Public Class ActiveForm
             For k As Integer = 0 To intSelectedPictureTotal - 1
                 If box(intSelectedPictureCount(k)).Contains(p) Then Return MousePositionStatue.InMultiSelectedObject
             Next
-            If intTop >= 0 Then Return MousePositionStatue.OutOfMultiSelectedObjectAndInOtherObject
         End If
+        '多选时点中其他物体也按11返回，单击即改选该物体
         If intTop >= 0 Then Return MousePositionStatue.OutOfSelectedObjectAndInOtherObject
         Return MousePositionStatue.OutOfAllTheObject
     End Function
