@@ -137,7 +137,7 @@ Partial Public Class MainForm
                 ' tsmSaveFile_Click uses the same order.
                 intSelectedPictureTotal = 0
 
-                ActiveForm.Refresh()
+                NewActiveForm.Refresh()
 
                 ' Image.Save with only a path picks the encoder from the image's own format, not
                 ' from the chosen extension.
@@ -207,7 +207,7 @@ Partial Public Class MainForm
     End Sub
     Private Sub tsmSaveFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmSaveFile.Click
         intSelectedPictureTotal = 0
-        ActiveForm.Refresh()
+        NewActiveForm.Refresh()
         SaveFile()
     End Sub
     Private Sub tsmFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmFile.Click
@@ -419,7 +419,7 @@ Partial Public Class MainForm
             NewActiveForm.RefreshActiveSizeLocation()
             NewActiveForm.DrawRuler()
             NewActiveForm.RefreshActive()
-            ActiveForm.Refresh()
+            NewActiveForm.Refresh()
         Catch ex As Exception
             MsgBox(ex.ToString)
         End Try
