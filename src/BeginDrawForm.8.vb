@@ -258,6 +258,7 @@ Partial Public Class BeginDrawForm
                             Next
 
                             intDotCount = intDotCount + 1
+                            intByteCount = 0
                         End If
                         ' Padding can complete the last byte of the buffer, so the full test
                         ' is repeated here, outside the pixel loop.
@@ -352,6 +353,7 @@ Partial Public Class BeginDrawForm
                                 intDataPackage(intDotCount) = CInt(intDataPackage(intDotCount) * 2)
                             Next
                             intDotCount = intDotCount + 1
+                            intByteCount = 0
                         End If
 
                         If intDotCount = Data.intPicPackageCount + 1 Then
@@ -593,6 +595,7 @@ Partial Public Class BeginDrawForm
                             Next
 
                             intDotCount = intDotCount + 1
+                            intByteCount = 0
                         End If
 
                         If intDotCount = Data.intPicPackageCount + 1 Then
@@ -680,6 +683,7 @@ Partial Public Class BeginDrawForm
                                 intDataPackage(intDotCount) = CInt(intDataPackage(intDotCount) * 2)
                             Next
                             intDotCount = intDotCount + 1
+                            intByteCount = 0
                         End If
 
                         If intDotCount = Data.intPicPackageCount + 1 Then

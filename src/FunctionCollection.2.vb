@@ -359,8 +359,10 @@ Partial Module FunctionCollection
         ' The loop steps 4 bytes per pixel and rewrites only blue, green and red, so the picture
         ' must be 32 bits per pixel; the alpha byte is left as it is. Bitmaps made by PassData and
         ' PassDataDifArray1 have the default 32bppArgb format.
-        Bmd = TestPicture.LockBits(BmpRect, Imaging.ImageLockMode.ReadWrite, TestPicture.PixelFormat)
-        Dim ptr As IntPtr = Bmd.Scan0()
+        ' The whole bitmap is locked and the pointer moved to (x, y): Mono's LockBits of a part puts
+        ' Scan0 at (0, 0).
+        Bmd = TestPicture.LockBits(New Rectangle(Point.Empty, TestPicture.Size), Imaging.ImageLockMode.ReadWrite, TestPicture.PixelFormat)
+        Dim ptr As IntPtr = Bmd.Scan0() + y * Bmd.Stride + x * 4
         '表示整个图像数据的大小
         Bytes = Bmd.Stride() * PlanHeight
         ' 4096 is a multiple of 4 and Stride is always a multiple of 4, so no pixel is split

@@ -23,12 +23,14 @@ Partial Module FunctionCollection
 
         ' The pixel offsets below are i * 4 with blue at +0, green at +1 and red at +2, so the
         ' bitmap must use 4 bytes per pixel. The alpha byte at +3 is never touched.
-        PicData = pic.LockBits(Rect, Imaging.ImageLockMode.ReadWrite, pic.PixelFormat)
+        ' The whole bitmap is locked and PicPtr moved to (x, y): Mono's LockBits of a part puts
+        ' Scan0 at (0, 0).
+        PicData = pic.LockBits(New Rectangle(Point.Empty, pic.Size), Imaging.ImageLockMode.ReadWrite, pic.PixelFormat)
 
-        ' Scan0 is the top-left pixel of the locked rectangle, so i and j are offsets inside the
-        ' region rather than bitmap coordinates. For example, with Stride 400, pixel (3, 2) starts
-        ' at byte 2 * 400 + 3 * 4 = 812.
-        Dim PicPtr As IntPtr = PicData.Scan0
+        ' PicPtr is the top-left pixel of the region, so i and j are offsets inside the region
+        ' rather than bitmap coordinates. For example, with Stride 400, pixel (3, 2) starts at byte
+        ' 2 * 400 + 3 * 4 = 812 past it.
+        Dim PicPtr As IntPtr = PicData.Scan0 + y * PicData.Stride + x * 4
 
         Dim Bytes As Integer = PicData.Stride * myh
 
