@@ -5,9 +5,13 @@ Public Class CanvasTests
     ''' <summary>Answers the next file dialog with a path, as a user typing it and pressing Save or Open would.</summary>
     Friend Shared Sub AnswerFile(ByVal path As String)
         Dim timer As New Timer With {.Interval = 50}
+        Dim ticks = 0
         AddHandler timer.Tick, Sub()
                                    Dim dialog = Application.OpenForms.OfType(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso f.Modal AndAlso f.GetType().Assembly Is GetType(Form).Assembly)
                                    If dialog Is Nothing Then Return
+                                   ' Mono lists the folder on a thread of its own: answering before it is done can hang the close
+                                   ticks += 1
+                                   If ticks < 10 Then Return
                                    timer.Stop()
                                    timer.Dispose()
                                    Dim all = Descendants(dialog)
@@ -16,6 +20,11 @@ Public Class CanvasTests
                                End Sub
         timer.Start()
     End Sub
+
+    ''' <summary>A path in a folder of the tests' own, which the file dialogs list quickly.</summary>
+    Private Shared Function Folder(ByVal name As String) As String
+        Return IO.Path.Combine(Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "canvas-tests")).FullName, name)
+    End Function
 
     Private Shared Function Descendants(ByVal c As Control) As IEnumerable(Of Control)
         Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(Descendants(x)))
@@ -59,7 +68,7 @@ Public Class CanvasTests
 
     <Fact>
     Public Sub SavedDesignOpensFromTheMenuAndAsTheFirstArgument()
-        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), "canvas-test.edtx")
+        Dim path = Folder("canvas-test.edtx")
         File.Delete(path)
         Dim check = Sub()
                         Assert.False(Data.NewActiveForm.IsDisposed)
@@ -114,7 +123,7 @@ Public Class CanvasTests
 
     <Fact>
     Public Sub ExportWritesTheCanvasAsAnImage()
-        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), "canvas-test.png")
+        Dim path = Folder("canvas-test.png")
         File.Delete(path)
         Ui.Run(Sub()
                    NewCanvas(50, 40, 2)
