@@ -180,6 +180,12 @@ Partial Public Class BeginDrawForm
         pboxPreview.Image = If(intDrawMode = enumDrawMode.Gray, bitmapWholeGrayActivePicture, bitmapWholeBlackActivePicture)
         pboxPreview.Invalidate()
     End Sub
+    ' 位图作业的进度：已发的区域，加本区域已发到第 intRow 行
+    Private Sub ShowSchedule(ByVal intI As Integer, ByVal intRow As Integer)
+        Dim intTop As Integer = CInt(Data.intStartPointY(intI) * Data.intAccurance)
+        tsbpEngravingSchedule.Value = (intI + (intRow + 1 - intTop) / (CInt(Data.intEndPointY(intI) * Data.intAccurance) - intTop + 1)) / Data.intLength * 100
+        tsslEngravingSchedule.Text = tsbpEngravingSchedule.Value & "%"
+    End Sub
     ' 按 intDrawPictureStatue 设工具栏：1 空闲，0 雕刻，2 暂停，4 脱机发送；作业线程调用时转到界面线程，
     ' 那里的 MainForm 才是看得见的主窗口
     Public Sub RefreshButton()

@@ -287,6 +287,7 @@ Partial Public Class BeginDrawForm
 
                         ' The pass stops after the forward row when no reverse row is left.
                         ' For rows 0 to 4, the passes cover 0-1, then 2-3, then row 4 alone.
+                        ShowSchedule(intI, intJ)
                         If CInt(intJ + 1) > Data.intEndPointY(intI) * Data.intAccurance Then
                             Exit For
                         End If
@@ -399,9 +400,7 @@ Partial Public Class BeginDrawForm
                         End If
                         ' Redraws the preview once per row pair, with the sent pixels now red.
                         grp.DrawImage(bitmapWholeBlackPicture, 0, 0, pboxPreview.Width, pboxPreview.Height)
-                        ' 进度：已发的区域加本区域已发的行
-                        tsbpEngravingSchedule.Value = (intI + (intJ + 1 - CInt(Data.intStartPointY(intI) * Data.intAccurance)) / (CInt(Data.intEndPointY(intI) * Data.intAccurance) - CInt(Data.intStartPointY(intI) * Data.intAccurance) + 1)) / Data.intLength * 100
-                        tsslEngravingSchedule.Text = tsbpEngravingSchedule.Value & "%"
+                        ShowSchedule(intI, intJ)
                     Next
 
                     ' Forcing intDotCount to the full value makes the test below always true.
@@ -620,6 +619,7 @@ Partial Public Class BeginDrawForm
 
                         End If
 
+                        ShowSchedule(intI, intJ)
                         If CInt(intJ + 1) > Data.intEndPointY(intI) * Data.intAccurance Then
                             Exit For
                         End If
@@ -719,9 +719,7 @@ Partial Public Class BeginDrawForm
                         End If
 
                         grp.DrawImage(bitmapWholeGrayPicture, 0, 0, pboxPreview.Width, pboxPreview.Height)
-                        ' 进度：已发的区域加本区域已发的行
-                        tsbpEngravingSchedule.Value = (intI + (intJ + 1 - CInt(Data.intStartPointY(intI) * Data.intAccurance)) / (CInt(Data.intEndPointY(intI) * Data.intAccurance) - CInt(Data.intStartPointY(intI) * Data.intAccurance) + 1)) / Data.intLength * 100
-                        tsslEngravingSchedule.Text = tsbpEngravingSchedule.Value & "%"
+                        ShowSchedule(intI, intJ)
 
                     Next
 
