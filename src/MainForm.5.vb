@@ -1596,6 +1596,8 @@ out1:
         Next
 
         ' The start button is enabled before Show, so the window opens ready to start.
+        ' 窗口若还开着就关掉，新窗口的 Load 按这次的作业建预览
+        BeginDrawForm.Close()
         BeginDrawForm.tsbStartDraw.Enabled = True
         BeginDrawForm.Show()
     End Sub

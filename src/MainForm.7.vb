@@ -296,6 +296,7 @@ Partial Public Class MainForm
 
                     Next
 
+                    BeginDrawForm.Close()
                     DrawGRBLImage()
 
                     BeginDrawForm.Show()
