@@ -43,6 +43,11 @@ Public Module Ui
     ''' <summary>Runs the action on the UI thread and rethrows what it throws.</summary>
     Public Sub Run(ByVal action As Action)
         Dim failure As Exception = Nothing
+        ' Mono makes a window's handle anew when some properties change; wait for it.
+        For i = 1 To 500
+            If Main.IsHandleCreated Then Exit For
+            Thread.Sleep(10)
+        Next
         Main.Invoke(Sub()
                         Try
                             action()
