@@ -67,7 +67,7 @@ Public Class EngraveTests
     ''' <summary>Opens an NC file of n cutting lines through the menu; returns the lines the job sends.</summary>
     Private Shared Function OpenGcode(ByVal n As Integer) As String()
         Connect(2)
-        Dim nc = Path.GetTempFileName() & ".nc"
+        Dim nc = Path.Combine(Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "engrave-tests")).FullName, "job.nc")
         File.WriteAllText(nc, String.Join(vbCrLf, {"G21", "G0 X0 Y0"}.Concat(Enumerable.Range(1, n).Select(Function(i) "G1 X" & i Mod 300 & " Y" & i Mod 2 + 1))))
         Ui.Run(Sub()
                    Ui.Main.RefreshButton()

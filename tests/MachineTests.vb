@@ -93,15 +93,21 @@ Public Module Engraver
         Data.intSendDataTime = 0
     End Sub
 
+    ''' <summary>
+    ''' Lifts the masks of earlier calls (a freed pty may now be this run's), then masks every
+    ''' other USB port name, stale links to a pty of this run's included.
+    ''' </summary>
     Public Sub MaskOthers()
-        For Each p In Directory.GetFiles("/dev", "ttyUSB*").Where(Function(f) f <> Port)
-            Mount("mount --bind /dev/null " & p)
-        Next
+        Mount("while grep -q ' /dev/pts/' /proc/self/mounts; do umount $(grep -o ' /dev/pts/[0-9]*' /proc/self/mounts | head -1) || break; done; " &
+              "for p in /dev/ttyUSB*; do [ $(readlink -f $p) = $(readlink -f " & Port & ") ] || mount --bind /dev/null $p 2>/dev/null; done")
     End Sub
 
-    ''' <summary>Runs a mount command in this run's own mount namespace (tests/run); outside one, nothing.</summary>
+    ''' <summary>
+    ''' Runs mount commands in this run's own mount namespace, known by its masked console
+    ''' (tests/run); outside one, nothing.
+    ''' </summary>
     Public Sub Mount(ByVal command As String)
-        Process.Start("sh", "-c ""[ $(readlink /proc/self/ns/mnt) != $(readlink /proc/1/ns/mnt) ] && " & command & """").WaitForExit()
+        Process.Start("sh", "-c ""grep -q ' /dev/ttyS0 ' /proc/self/mounts || exit 0; " & command & """").WaitForExit()
     End Sub
 
     Public Sub Disconnect()
@@ -132,6 +138,18 @@ Public Class MachineTests
         Disconnect()
         Ui.Run(Sub() Assert.Equal("Machine is offline", Ui.Main.tsslCOM.Text))
         Assert.False(Data.bolConnectSeriesSucess)
+    End Sub
+
+    <Fact>
+    Public Sub ConnectWithNoEngraverReportsFailureAndStaysOffline()
+        Disconnect()
+        [Stop]()
+        MaskOthers()
+        Dim message = AnswerMessage()
+        Ui.Run(Sub() Ui.Main.tsmConnectSeries.PerformClick())
+        Assert.Equal(Data.strShakeHandWrongEnglish, message.Result)
+        Assert.False(Data.bolConnectSeriesSucess)
+        Ui.Run(Sub() Assert.Equal("Machine is offline", Ui.Main.tsslCOM.Text))
     End Sub
 
     <Fact>

@@ -24,6 +24,7 @@ Public Module Ui
                                   SetCommandLine()
                                   mainWindow = VELBEVEX.My.MyProject.Forms.MainForm
                                   AddHandler mainWindow.Shown, Sub() ready.Set()
+                                  AddHandler Application.ThreadException, AddressOf UiThreadException
                                   Application.Run(mainWindow)
                               End Sub)
         uiThread.SetApartmentState(ApartmentState.STA)
@@ -38,6 +39,17 @@ Public Module Ui
     ''' </summary>
     Public Sub SetCommandLine(ByVal ParamArray args As String())
         GetType(ApplicationServices.ConsoleApplicationBase).GetProperty("InternalCommandLine", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(VELBEVEX.My.MyProject.Application, New ObjectModel.ReadOnlyCollection(Of String)(args))
+    End Sub
+
+    ''' <summary>
+    ''' Mono closes every window on an exception in a message that nothing handles. One that the
+    ''' program's code threw fails the next Run; one of Mono's own painting, which libgdiplus now
+    ''' and then throws while the engraving thread draws on the preview, is only written out.
+    ''' </summary>
+    Private uiFailure As Exception
+
+    Private Sub UiThreadException(ByVal sender As Object, ByVal e As ThreadExceptionEventArgs)
+        If e.Exception.StackTrace.Contains("VELBEVEX") Then uiFailure = e.Exception Else Console.Error.WriteLine(e.Exception)
     End Sub
 
     ''' <summary>Runs the action on the UI thread and rethrows what it throws.</summary>
@@ -55,6 +67,7 @@ Public Module Ui
                             failure = ex
                         End Try
                     End Sub)
+        If failure Is Nothing Then failure = Interlocked.Exchange(uiFailure, Nothing)
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
     End Sub
 
