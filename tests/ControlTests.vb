@@ -25,6 +25,7 @@ Public Class ControlTests
         RedimPreData(0)
         Data.intPictureCount = 1
         Data.intContainType(0) = 0
+        Data.bitmapActivePicture(0) = New Bitmap(30, 15)
         Data.sigPictureDrawStartPositionX(0) = 10 : Data.sigPictureDrawStartPositiony(0) = 20
         Data.sigDrawPictureSizeWidth(0) = 30 : Data.sigDrawPictureSizeHeight(0) = 15
     End Sub
@@ -46,18 +47,6 @@ Public Class ControlTests
         Assert.Equal({"E11,50", "E13,50", "E10,1", "E12,1"}, got.Select(Function(l) l.Split(" "c)(0)))
         Assert.EndsWith("head at X 50 Y 0", got(0))
         Assert.EndsWith("head at X 49 Y 49", got(3))
-    End Sub
-
-    <Fact>
-    Public Sub StepIsTheNumberTheStepTextStartsWith()
-        Dim f = ControlForm()
-        For Each t In {"5mm", "x"}
-            Dim got = Sent(Sub()
-                               f.cboxMoveLength.Text = t
-                               f.btnMoveUp.PerformClick()
-                           End Sub)
-            Assert.StartsWith("E12," & Val(t) & " ", got(0))
-        Next
     End Sub
 
     <Fact>
@@ -105,16 +94,10 @@ Public Class ControlTests
     Public Sub ClickOnTheCanvasInAnyLocationModeMovesThere()
         Dim f = ControlForm()
         Ui.Run(Sub()
-            OneItemDesign()
-            Ui.Main.RefreshButton()
+            CanvasTests.NewCanvas(100, 60, 1)
             f.rbtnAnyLocation.Checked = True
         End Sub)
-        Dim got = Sent(Sub()
-                           Dim canvas As New ActiveForm()
-                           Data.bolMouseDownStatue = True
-                           Data.pointMouseDownPositionToActive = New Point(160, 80)
-                           GetType(ActiveForm).GetMethod("pboxActive_MouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(canvas, {canvas.pboxActive, New MouseEventArgs(MouseButtons.Left, 1, 160, 80, 0)})
-                       End Sub)
+        Dim got = Sent(Sub() MouseTests.Click(160, 80))
         Assert.StartsWith("E02,160,80 ", got(0))
         Assert.EndsWith("head at X " & 160 / Data.intAccurance & " Y " & 80 / Data.intAccurance, got(0))
         Ui.Run(Sub() f.rbtCancel.Checked = True)

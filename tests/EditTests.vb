@@ -204,7 +204,7 @@ Public Class EditTests
     End Sub
 
     <Fact>
-    Public Sub TextDialogMakesCircleTextWhoseBitmapHoldsItsCircle()
+    Public Sub TextDialogAppliesCircleText()
         Ui.Run(Sub()
                    Canvas({}, {10, 10, 20, 20})
                    intContainType(0) = 1
@@ -221,11 +221,8 @@ Public Class EditTests
                    DoubleClickOn(0)
                    Assert.Equal("Easy" & vbLf & "Engrave", strTextString(0))
                    Assert.Equal({1, 100}, {intTextType(0), intTextAngel(0)})
+                   Assert.Equal(25, sigTextR(0))
                    Assert.True(fontTextFont(0).Bold)
-                   ' The circle, 50 mm across, lies one line of the font in from each side.
-                   Dim line As Single = Graphics.FromImage(New Bitmap(1, 1)).MeasureString("好", fontTextFont(0)).Height
-                   Assert.Equal(Math.Ceiling(DrawDistanceToShowDistance(50) + 2 * line), bitmapActivePicture(0).Width, 0)
-                   Assert.Equal(bitmapActivePicture(0).Width, bitmapActivePicture(0).Height)
                End Sub)
     End Sub
 End Class

@@ -6,7 +6,7 @@ Public Class MouseTests
         GetType(Control).GetMethod("On" & name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Data.NewActiveForm.pboxActive, {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
     End Sub
 
-    Private Shared Sub Click(ByVal x As Integer, ByVal y As Integer)
+    Friend Shared Sub Click(ByVal x As Integer, ByVal y As Integer)
         Mouse("MouseMove", x, y)
         Mouse("MouseDown", x, y)
         Mouse("MouseUp", x, y)
