@@ -288,7 +288,7 @@ Partial Public Class BeginDrawForm
                         ' The pass stops after the forward row when no reverse row is left.
                         ' For rows 0 to 4, the passes cover 0-1, then 2-3, then row 4 alone.
                         ShowSchedule(intI, intJ)
-                        If CInt(intJ + 1) > Data.intEndPointY(intI) * Data.intAccurance Then
+                        If CInt(intJ + 1) > CInt(Data.intEndPointY(intI) * Data.intAccurance) Then
                             Exit For
                         End If
 
@@ -620,7 +620,7 @@ Partial Public Class BeginDrawForm
                         End If
 
                         ShowSchedule(intI, intJ)
-                        If CInt(intJ + 1) > Data.intEndPointY(intI) * Data.intAccurance Then
+                        If CInt(intJ + 1) > CInt(Data.intEndPointY(intI) * Data.intAccurance) Then
                             Exit For
                         End If
 

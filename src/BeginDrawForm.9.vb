@@ -105,7 +105,7 @@ Partial Public Class BeginDrawForm
         SendMassageBox(strApartHelp)
     End Sub
 
-    ' 打开时空闲；阈值条取 intThreshold（新图为 0，低于条的最小值）；黑白/灰度重建预览，G 代码显示其图
+    ' 打开时空闲；阈值条取 intThreshold（不低于条的最小值）；黑白/灰度重建预览，G 代码显示其图
     Private Sub BeginDrawForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         intDrawPictureStatue = DrawPictureStatue.StopDraw
         tbarBlack.Value = Max(intThreshold, tbarBlack.Minimum)

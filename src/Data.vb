@@ -144,7 +144,7 @@ Module Data
     Public Const DPIHIGH As Integer = 20 'DPI宏定义
     Public Const DPIMIDDLE As Integer = 16
     Public Const DPILOW As Integer = 10
-    Public intThreshold As Integer '设置CMD中黑白域值
+    Public intThreshold As Integer = 1 '设置CMD中黑白域值
     Public strGRBLData As String
     Public strGRBLName As String
     Public Xscale As Single

@@ -682,7 +682,7 @@ Partial Public Class MainForm
         ' runs and only the refresh and the status reset happen.
         If intSelectedPictureTotal = 1 And intPictureCount > 1 And intSelectedPictureCount(0) <> intPictureCount - 1 Then
             ' With 4 items and item 1 selected, PassData(1, 2) and PassData(2, 3) run. Then the
-            ' bitmap in slot 3 is disposed and the count drops to 3.
+            ' bitmap in slot 3 is disposed and cleared, and the count drops to 3.
             For j = intSelectedPictureCount(0) To intPictureCount - 2
                 Call PassData(j, j + 1)
             Next
@@ -700,6 +700,7 @@ Partial Public Class MainForm
             If bitmapActivePicture(intPictureCount - 1) Is Nothing Then
             Else
                 bitmapActivePicture(intPictureCount - 1).Dispose()
+                bitmapActivePicture(intPictureCount - 1) = Nothing
             End If
 
             intPictureCount = intPictureCount - 1
@@ -711,6 +712,7 @@ Partial Public Class MainForm
             If bitmapActivePicture(intPictureCount - 1) Is Nothing Then
             Else
                 bitmapActivePicture(intPictureCount - 1).Dispose()
+                bitmapActivePicture(intPictureCount - 1) = Nothing
             End If
 
             intPictureCount = intPictureCount - 1

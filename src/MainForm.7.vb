@@ -409,10 +409,10 @@ Partial Public Class MainForm
                                 If bytIncoming(0) = 13 And bytIncoming(1) = 10 And bytIncoming(bytIncoming.Length - 3) = 13 And _
                                     bytIncoming(bytIncoming.Length - 2) = 10 And bytIncoming(bytIncoming.Length - 5) = bytCRCGet_Temp(0) And bytIncoming(bytIncoming.Length - 4) = bytCRCGet_Temp(1) Then
 
-                                    ' The payload is comma separated in a fixed order; each step
+                                    ' The payload after the opening CR LF is comma separated in a fixed order; each step
                                     ' takes the text before the next comma, then drops it together
                                     ' with the comma.
-                                    ReadData.strMachineModel = Mid(strTemp, 1, InStr(strTemp, ",") - 1)
+                                    ReadData.strMachineModel = Mid(strTemp, 3, InStr(strTemp, ",") - 3)
 
                                     strTemp = Mid(strTemp, InStr(strTemp, ",") + 1, strTemp.Length - InStr(strTemp, ",") + 1)
 

@@ -370,9 +370,9 @@ Partial Public Class MainForm
                 Dim crcs As UShort = Get_CRC16(DataStrig, DataStrig.Length)
                 Dim crcb() As Byte = BitConverter.GetBytes(crcs)
                 If bytIncoming(0) = 13 And bytIncoming(1) = 10 And bytIncoming(bytIncoming.Length - 3) = 13 And bytIncoming(bytIncoming.Length - 2) = 10 And bytIncoming(bytIncoming.Length - 5) = crcb(0) And bytIncoming(bytIncoming.Length - 4) = crcb(1) Then
-                    ' Fields are taken in fixed order, each up to the next comma. The reply must
+                    ' Fields are taken in fixed order after the opening CR LF, each up to the next comma. The reply must
                     ' list them in exactly this order, or every later field shifts.
-                    Data.ReadData.strMachineModel = Mid(tempstring, 1, InStr(tempstring, ",") - 1)
+                    Data.ReadData.strMachineModel = Mid(tempstring, 3, InStr(tempstring, ",") - 3)
                     ' Mid clamps an over-long length, so asking for one character more than remain
                     ' still takes the rest of the string.
                     tempstring = Mid(tempstring, InStr(tempstring, ",") + 1, tempstring.Length - InStr(tempstring, ",") + 1)

@@ -133,11 +133,12 @@ Partial Public Class MainForm
                 If SaveFileDialog1.FileName = "" Then Exit Sub '用户没有选中文件
 
 
-                ' The selection is cleared and the work area repainted before the bitmap is saved;
-                ' tsmSaveFile_Click uses the same order.
+                ' The selection is cleared and the work area and its bitmap redrawn before the bitmap
+                ' is saved; tsmSaveFile_Click uses the same order.
                 intSelectedPictureTotal = 0
 
                 NewActiveForm.Refresh()
+                NewActiveForm.RefreshActive()
 
                 ' Image.Save with only a path picks the encoder from the image's own format, not
                 ' from the chosen extension.
@@ -208,6 +209,7 @@ Partial Public Class MainForm
     Private Sub tsmSaveFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmSaveFile.Click
         intSelectedPictureTotal = 0
         NewActiveForm.Refresh()
+        NewActiveForm.RefreshActive()
         SaveFile()
     End Sub
     Private Sub tsmFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmFile.Click

@@ -122,17 +122,24 @@ Public Class CanvasTests
     End Sub
 
     <Fact>
-    Public Sub ExportWritesTheCanvasAsAnImage()
+    Public Sub ExportWritesTheCanvasAsAnImageWithoutSelectionHandles()
         Dim path = Folder("canvas-test.png")
         File.Delete(path)
         Ui.Run(Sub()
                    NewCanvas(50, 40, 2)
+                   PutRectangle()
+                   Data.intSelectedPictureTotal = 1 : Data.intSelectedPictureCount = {0}
+                   Data.NewActiveForm.pboxActive.Refresh()
                    AnswerFile(path)
                    Ui.Main.tsbSaveFile.PerformClick()
                End Sub)
-        Using img = Image.FromFile(path)
+        Using img As New Bitmap(path)
             Assert.Equal(New Size(500, 400), img.Size)
             Assert.Equal(Imaging.ImageFormat.Png, img.RawFormat)
+            Assert.Equal(Color.Black.ToArgb(), img.GetPixel(100, 210).ToArgb())
+            ' the handles are light blue squares on the corners and edge middles
+            Dim blue = From x In Enumerable.Range(0, 500) From y In Enumerable.Range(0, 400) Where img.GetPixel(x, y).ToArgb() = Color.LightBlue.ToArgb()
+            Assert.Empty(blue)
         End Using
     End Sub
 

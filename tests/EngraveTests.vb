@@ -81,7 +81,8 @@ Public Class EngraveTests
     <Fact>
     Public Sub BlackAndGrayJobsSendThePreviewBitForBit()
         For Each mode In {0, 1}
-            Dim mark = OpenDesign(mode, 7, 4)
+            ' 5.07 mm high: the last row (10.07 mm) rounds up, and a pass ends on a reverse row
+            Dim mark = OpenDesign(mode, 6, 5.07)
             Click(Function(f) f.tsbStartDraw)
             WaitIdle()
             Dim cmds = Got(mark)

@@ -58,6 +58,26 @@ Public Class MouseTests
     End Sub
 
     <Fact>
+    Public Sub ARectangleDrawnAfterADeleteCopiesPastesAndComesForward()
+        Ui.Run(Sub()
+                   CanvasTests.NewCanvas(100, 60, 1)
+                   Ui.Main.tsmAddText.PerformClick()
+                   Click(100, 100)
+                   Ui.Main.tsmAddText.PerformClick()
+                   Click(1000, 100)
+                   Ui.Main.tsmDelete.PerformClick()
+                   Ui.Main.tsmAddRec.PerformClick()
+                   Drag(400, 600, 600, 800)
+                   Ui.Main.tsmCopy.PerformClick()
+                   Ui.Main.tsmPaste.PerformClick()
+                   Ui.Main.tsmMoveBehind.PerformClick()
+                   Ui.Main.tsmMoveFront.PerformClick()
+                   Assert.Equal(3, Data.intPictureCount)
+                   Assert.Equal({1, 3, 3}, Data.intContainType.Take(3))
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ClickSelectsCtrlClickAddsAndDragMovesTheSelection()
         Ui.Run(Sub()
                    CanvasTests.NewCanvas(100, 60, 1)

@@ -264,6 +264,7 @@ Module Engraver
                 Return "job start"
             Case "E20"
                 EndRegion()
+                regData.Clear()
                 regions += 1
                 regX = CInt(v(1)) : regY = CInt(v(2)) : regW = CInt(v(3)) : regH = CInt(v(4))
                 expected += RegionBytes()
