@@ -81,6 +81,8 @@ Partial Public Class ActiveForm
                                 bitmapLineTotalCharacter(intFillLineCount)(intFillTotalCount) = New Bitmap(10, 10)
                                 strLineCharacter(intFillLineCount) = strLineCharacter(intFillLineCount) + strTextString(intFor)(intWhile)
                                 gdrawPicture = Graphics.FromImage(bitmapLineTotalCharacter(intFillLineCount)(intFillTotalCount))
+                                gdrawPicture.Dispose()
+                                bitmapLineTotalCharacter(intFillLineCount)(intFillTotalCount).Dispose()
                                 ' Each character gets its own bitmap, sized by MeasureString for
                                 ' that single character and rounded to whole pixels, so characters
                                 ' can be spaced and stretched one by one.
@@ -95,6 +97,7 @@ Partial Public Class ActiveForm
                                     gdrawPicture.Clear(Color.Black)
                                     gdrawPicture.DrawString(strTextString(intFor)(intWhile), fontTextFont(intFor), Brushes.White, New Point(0, 0))
                                 End If
+                                gdrawPicture.Dispose()
                                 intFillTotalCount += 1
                             Else
                                 intFillLineCount += 1
@@ -113,7 +116,7 @@ Partial Public Class ActiveForm
                                         For intWhile2 As Integer = 0 To strLineCharacter(intFillLineCount - 1).Length - 1
                                             intFirLineWidth = intFirLineWidth + gpaintActive.MeasureString(strLineCharacter(intFillLineCount - 1)(intWhile2), fontTextFont(intFor)).Width
                                         Next
-                                        For intWhile2 As Integer = 0 To strLineCharacter(intRealLine).Length - 1
+                                        For intWhile2 As Integer = 0 To Len(strLineCharacter(intRealLine)) - 1
                                             intSecLineWidth = intSecLineWidth + gpaintActive.MeasureString(strLineCharacter(intRealLine)(intWhile2), fontTextFont(intFor)).Width
                                         Next
                                         If intFirLineWidth > intSecLineWidth Then
@@ -169,7 +172,7 @@ Partial Public Class ActiveForm
                                 For intWhile2 As Integer = 0 To strLineCharacter(intFillLineCount).Length - 1
                                     intFirLineWidth = intFirLineWidth + gpaintActive.MeasureString(strLineCharacter(intFillLineCount)(intWhile2), fontTextFont(intFor)).Width
                                 Next
-                                For intWhile2 As Integer = 0 To strLineCharacter(intRealLine).Length - 1
+                                For intWhile2 As Integer = 0 To Len(strLineCharacter(intRealLine)) - 1
                                     intSecLineWidth = intSecLineWidth + gpaintActive.MeasureString(strLineCharacter(intRealLine)(intWhile2), fontTextFont(intFor)).Width
                                 Next
                                 If intFirLineWidth > intSecLineWidth Then
@@ -189,10 +192,10 @@ Partial Public Class ActiveForm
 
                         For intFor1 = 0 To bitmapLineTotalCharacter(intRealLine).Length - 1
                             If intFor1 <> 0 Then
-                                ' A gap of intWordDis percent of each following character's width
+                                ' A gap of intWordDis percent of each preceding character's width
                                 ' is added, with no gap after the last character. Example: three
                                 ' 20-px characters and intWordDis 50 give 20 + 30 + 30 = 80.
-                                intTotalWidth = bitmapLineTotalCharacter(intRealLine)(intFor1).Width + intTotalWidth + bitmapLineTotalCharacter(intRealLine)(intFor1).Width * intWordDis(intFor) / 100
+                                intTotalWidth = bitmapLineTotalCharacter(intRealLine)(intFor1).Width + intTotalWidth + bitmapLineTotalCharacter(intRealLine)(intFor1 - 1).Width * intWordDis(intFor) / 100
                             Else
                                 intTotalWidth = bitmapLineTotalCharacter(intRealLine)(intFor1).Width + intTotalWidth
                             End If
@@ -219,12 +222,17 @@ Partial Public Class ActiveForm
                         ' + 2 × 0.25 × 24) × 1 = 84 with sigTextHeightPro 1.
                         intTotalHeight = (intTotalHeight + intFillLineCount * intTextDis(intFor) / 100 * intSingleCharacterWidth) * sigTextHeightPro(intFor)
 
+                        Dim penUnderlineBlack As New Pen(Brushes.Black, intSingleCharacterWidth / 23)
+                        Dim penStrikeBlack As New Pen(Brushes.Black, intSingleCharacterWidth / 25)
+                        Dim penUnderlineWhite As New Pen(Brushes.White, intSingleCharacterWidth / 23)
+                        Dim penStrikeWhite As New Pen(Brushes.White, intSingleCharacterWidth / 25)
                         gdrawPicture = Graphics.FromImage(bitmapActivePicture(intFor))
                         ' Case 0 starts every line at the left edge, case 1 ends it at the right
                         ' edge and case 2 centres it. Any other value leaves bitmapActivePicture
                         ' and the stored size as they were.
                         Select Case intTextHorizentalType(intFor)
                             Case 0
+                                gdrawPicture.Dispose()
                                 bitmapActivePicture(intFor) = New Bitmap(intTotalWidth, intTotalHeight)
                                 gdrawPicture = Graphics.FromImage(bitmapActivePicture(intFor))
                                 If bolTextOpposite(intFor) = True Then
@@ -258,26 +266,26 @@ Partial Public Class ActiveForm
                                                         ' underline in case 2, sits at half height with a
                                                         ' pen of 1/25. With a 46-px height the underline is
                                                         ' at +37 with a 2-px pen and the strike at +23 with
-                                                        ' a 1.84-px pen. These offsets do not include
-                                                        ' sigTextHeightPro. White is used on inverted text
+                                                        ' a 1.84-px pen. The offsets are scaled by
+                                                        ' sigTextHeightPro, as the glyphs are. White is used on inverted text
                                                         ' so the line shows on the black cells.
-                                                        gdrawPicture.DrawLine(New Pen(Brushes.Black, intSingleCharacterWidth / 23), intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * 4 / 5))
+                                                        gdrawPicture.DrawLine(penUnderlineBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5))
                                                     Else
-                                                        gdrawPicture.DrawLine(New Pen(Brushes.White, intSingleCharacterWidth / 23), intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * 4 / 5))
+                                                        gdrawPicture.DrawLine(penUnderlineWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5))
                                                     End If
                                                 Case 2
                                                     If bolTextOpposite(intFor) = False Then
-                                                        gdrawPicture.DrawLine(New Pen(Brushes.Black, intSingleCharacterWidth / 25), intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth / 2))
-                                                        gdrawPicture.DrawLine(New Pen(Brushes.Black, intSingleCharacterWidth / 23), intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * 4 / 5))
+                                                        gdrawPicture.DrawLine(penStrikeBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2))
+                                                        gdrawPicture.DrawLine(penUnderlineBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5))
                                                     Else
-                                                        gdrawPicture.DrawLine(New Pen(Brushes.White, intSingleCharacterWidth / 25), intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth / 2))
-                                                        gdrawPicture.DrawLine(New Pen(Brushes.White, intSingleCharacterWidth / 23), intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * 4 / 5))
+                                                        gdrawPicture.DrawLine(penStrikeWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2))
+                                                        gdrawPicture.DrawLine(penUnderlineWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5))
                                                     End If
                                                 Case 3
                                                     If bolTextOpposite(intFor) = False Then
-                                                        gdrawPicture.DrawLine(New Pen(Brushes.Black, intSingleCharacterWidth / 25), intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth / 2))
+                                                        gdrawPicture.DrawLine(penStrikeBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2))
                                                     Else
-                                                        gdrawPicture.DrawLine(New Pen(Brushes.White, intSingleCharacterWidth / 25), intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth / 2))
+                                                        gdrawPicture.DrawLine(penStrikeWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2))
                                                     End If
                                             End Select
                                         Next
@@ -296,6 +304,7 @@ Partial Public Class ActiveForm
                                     End If
                                 Next
                             Case 1
+                                gdrawPicture.Dispose()
                                 bitmapActivePicture(intFor) = New Bitmap(intTotalWidth, intTotalHeight)
                                 gdrawPicture = Graphics.FromImage(bitmapActivePicture(intFor))
                                 If bolTextOpposite(intFor) = True Then
@@ -315,7 +324,7 @@ Partial Public Class ActiveForm
                                                 ' rounding, so that line starts near x = 0.
                                                 intChangeLine = intChangeLine + bitmapLineTotalCharacter(intFor1)(intFor2).Width * sigTextWidthPro(intFor)
                                             Else
-                                                intChangeLine = intChangeLine + bitmapLineTotalCharacter(intFor1)(intFor2).Width * sigTextWidthPro(intFor) + (bitmapLineTotalCharacter(intFor1)(intFor2).Width * intWordDis(intFor) / 100) * sigTextWidthPro(intFor)
+                                                intChangeLine = intChangeLine + bitmapLineTotalCharacter(intFor1)(intFor2).Width * sigTextWidthPro(intFor) + (bitmapLineTotalCharacter(intFor1)(intFor2 - 1).Width * intWordDis(intFor) / 100) * sigTextWidthPro(intFor)
                                             End If
                                         Next
                                         ' Narrower lines are shifted right by the unused width, so
@@ -328,23 +337,23 @@ Partial Public Class ActiveForm
                                             Select Case intFontStyle(intFor)
                                                 Case 1
                                                     If bolTextOpposite(intFor) = False Then
-                                                        gdrawPicture.DrawLine(New Pen(Brushes.Black, intSingleCharacterWidth / 23), intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * 4 / 5))
+                                                        gdrawPicture.DrawLine(penUnderlineBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5))
                                                     Else
-                                                        gdrawPicture.DrawLine(New Pen(Brushes.White, intSingleCharacterWidth / 23), intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * 4 / 5))
+                                                        gdrawPicture.DrawLine(penUnderlineWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5))
                                                     End If
                                                 Case 2
                                                     If bolTextOpposite(intFor) = False Then
-                                                        gdrawPicture.DrawLine(New Pen(Brushes.Black, intSingleCharacterWidth / 25), intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth / 2))
-                                                        gdrawPicture.DrawLine(New Pen(Brushes.Black, intSingleCharacterWidth / 23), intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * 4 / 5))
+                                                        gdrawPicture.DrawLine(penStrikeBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2))
+                                                        gdrawPicture.DrawLine(penUnderlineBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5))
                                                     Else
-                                                        gdrawPicture.DrawLine(New Pen(Brushes.White, intSingleCharacterWidth / 25), intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth / 2))
-                                                        gdrawPicture.DrawLine(New Pen(Brushes.White, intSingleCharacterWidth / 23), intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * 4 / 5))
+                                                        gdrawPicture.DrawLine(penStrikeWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2))
+                                                        gdrawPicture.DrawLine(penUnderlineWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5))
                                                     End If
                                                 Case 3
                                                     If bolTextOpposite(intFor) = False Then
-                                                        gdrawPicture.DrawLine(New Pen(Brushes.Black, intSingleCharacterWidth / 25), intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth / 2))
+                                                        gdrawPicture.DrawLine(penStrikeBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2))
                                                     Else
-                                                        gdrawPicture.DrawLine(New Pen(Brushes.White, intSingleCharacterWidth / 25), intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth / 2))
+                                                        gdrawPicture.DrawLine(penStrikeWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2))
                                                     End If
                                             End Select
                                         Next
@@ -359,6 +368,7 @@ Partial Public Class ActiveForm
                                     End If
                                 Next
                             Case 2
+                                gdrawPicture.Dispose()
                                 bitmapActivePicture(intFor) = New Bitmap(intTotalWidth, intTotalHeight)
                                 gdrawPicture = Graphics.FromImage(bitmapActivePicture(intFor))
                                 If bolTextOpposite(intFor) = True Then
@@ -374,7 +384,7 @@ Partial Public Class ActiveForm
                                             If intFor2 = 0 Then
                                                 intLineWidth = intLineWidth + bitmapLineTotalCharacter(intFor1)(intFor2).Width * sigTextWidthPro(intFor)
                                             Else
-                                                intLineWidth = intLineWidth + bitmapLineTotalCharacter(intFor1)(intFor2).Width * sigTextWidthPro(intFor) + (bitmapLineTotalCharacter(intFor1)(intFor2).Width * intWordDis(intFor) / 100) * sigTextWidthPro(intFor)
+                                                intLineWidth = intLineWidth + bitmapLineTotalCharacter(intFor1)(intFor2).Width * sigTextWidthPro(intFor) + (bitmapLineTotalCharacter(intFor1)(intFor2 - 1).Width * intWordDis(intFor) / 100) * sigTextWidthPro(intFor)
                                             End If
                                         Next
                                         ' Half the spare width goes on each side. For a 120-px box
@@ -387,23 +397,23 @@ Partial Public Class ActiveForm
                                             Select Case intFontStyle(intFor)
                                                 Case 1
                                                     If bolTextOpposite(intFor) = False Then
-                                                        gdrawPicture.DrawLine(New Pen(Brushes.Black, intSingleCharacterWidth / 23), intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * 4 / 5))
+                                                        gdrawPicture.DrawLine(penUnderlineBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5))
                                                     Else
-                                                        gdrawPicture.DrawLine(New Pen(Brushes.White, intSingleCharacterWidth / 23), intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * 4 / 5))
+                                                        gdrawPicture.DrawLine(penUnderlineWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5))
                                                     End If
                                                 Case 2
                                                     If bolTextOpposite(intFor) = False Then
-                                                        gdrawPicture.DrawLine(New Pen(Brushes.Black, intSingleCharacterWidth / 25), intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth / 2))
-                                                        gdrawPicture.DrawLine(New Pen(Brushes.Black, intSingleCharacterWidth / 23), intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * 4 / 5))
+                                                        gdrawPicture.DrawLine(penStrikeBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2))
+                                                        gdrawPicture.DrawLine(penUnderlineBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5))
                                                     Else
-                                                        gdrawPicture.DrawLine(New Pen(Brushes.White, intSingleCharacterWidth / 25), intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth / 2))
-                                                        gdrawPicture.DrawLine(New Pen(Brushes.White, intSingleCharacterWidth / 23), intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * 4 / 5))
+                                                        gdrawPicture.DrawLine(penStrikeWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2))
+                                                        gdrawPicture.DrawLine(penUnderlineWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5))
                                                     End If
                                                 Case 3
                                                     If bolTextOpposite(intFor) = False Then
-                                                        gdrawPicture.DrawLine(New Pen(Brushes.Black, intSingleCharacterWidth / 25), intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth / 2))
+                                                        gdrawPicture.DrawLine(penStrikeBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2))
                                                     Else
-                                                        gdrawPicture.DrawLine(New Pen(Brushes.White, intSingleCharacterWidth / 25), intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth / 2))
+                                                        gdrawPicture.DrawLine(penStrikeWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2))
                                                     End If
                                             End Select
                                         Next
@@ -418,6 +428,17 @@ Partial Public Class ActiveForm
                                 Next
                         End Select
                         gdrawPicture.Dispose()
+                        penUnderlineBlack.Dispose()
+                        penStrikeBlack.Dispose()
+                        penUnderlineWhite.Dispose()
+                        penStrikeWhite.Dispose()
+                        For Each bitmapLine As Bitmap() In bitmapLineTotalCharacter
+                            If bitmapLine IsNot Nothing Then
+                                For Each bitmapCharacter As Bitmap In bitmapLine
+                                    bitmapCharacter.Dispose()
+                                Next
+                            End If
+                        Next
                     ElseIf intTextType(intFor) = 1 Then
                         ' Circular text is built by TextOnPath along a circle of radius sigTextR.
                         ' It is always black. bolTextOpposite, intFontStyle, intWordDis and the
@@ -518,7 +539,9 @@ Partial Public Class ActiveForm
 
                     ' The line runs from the start point to start plus size, so a negative width
                     ' or height simply points it left or up.
-                    gpaintActive.DrawLine(New Pen(Brushes.Black, DrawDistanceToShowDistance(sigLineWidth(intFor))), pointPictureStartPosition(intFor).X, pointPictureStartPosition(intFor).Y, pointPictureStartPosition(intFor).X + sizePictureSize(intFor).Width, pointPictureStartPosition(intFor).Y + sizePictureSize(intFor).Height)
+                    Using penLine As New Pen(Brushes.Black, DrawDistanceToShowDistance(sigLineWidth(intFor)))
+                        gpaintActive.DrawLine(penLine, pointPictureStartPosition(intFor).X, pointPictureStartPosition(intFor).Y, pointPictureStartPosition(intFor).X + sizePictureSize(intFor).Width, pointPictureStartPosition(intFor).Y + sizePictureSize(intFor).Height)
+                    End Using
 
                 Case 3
                     Select Case intTurn(intFor)
@@ -544,15 +567,17 @@ Partial Public Class ActiveForm
                     ' Example: a 100 × 40 box with a 6-px pen draws 94 × 34 at (x + 3, y + 3).
                     ' Negative sizes are first turned into a top-left corner and positive extents.
                     ' A zero width or height matches no branch and draws nothing.
+                    Dim penShape As New Pen(Brushes.Black, DrawDistanceToShowDistance(sigLineWidth(intFor)))
                     If sizePictureSize(intFor).Width > 0 And sizePictureSize(intFor).Height > 0 Then
-                        gpaintActive.DrawRectangle(New Pen(Brushes.Black, DrawDistanceToShowDistance(sigLineWidth(intFor))), pointPictureStartPosition(intFor).X + DrawDistanceToShowDistance(sigLineWidth(intFor) / 2), pointPictureStartPosition(intFor).Y + DrawDistanceToShowDistance(sigLineWidth(intFor) / 2), sizePictureSize(intFor).Width - DrawDistanceToShowDistance(sigLineWidth(intFor)), sizePictureSize(intFor).Height - DrawDistanceToShowDistance(sigLineWidth(intFor)))
+                        gpaintActive.DrawRectangle(penShape, pointPictureStartPosition(intFor).X + DrawDistanceToShowDistance(sigLineWidth(intFor) / 2), pointPictureStartPosition(intFor).Y + DrawDistanceToShowDistance(sigLineWidth(intFor) / 2), sizePictureSize(intFor).Width - DrawDistanceToShowDistance(sigLineWidth(intFor)), sizePictureSize(intFor).Height - DrawDistanceToShowDistance(sigLineWidth(intFor)))
                     ElseIf (sizePictureSize(intFor).Width < 0 And sizePictureSize(intFor).Height > 0) Then
-                        gpaintActive.DrawRectangle(New Pen(Brushes.Black, DrawDistanceToShowDistance(sigLineWidth(intFor))), pointPictureStartPosition(intFor).X + sizePictureSize(intFor).Width + DrawDistanceToShowDistance(sigLineWidth(intFor) / 2), pointPictureStartPosition(intFor).Y + DrawDistanceToShowDistance(sigLineWidth(intFor) / 2), 0 - sizePictureSize(intFor).Width - DrawDistanceToShowDistance(sigLineWidth(intFor)), sizePictureSize(intFor).Height - DrawDistanceToShowDistance(sigLineWidth(intFor)))
+                        gpaintActive.DrawRectangle(penShape, pointPictureStartPosition(intFor).X + sizePictureSize(intFor).Width + DrawDistanceToShowDistance(sigLineWidth(intFor) / 2), pointPictureStartPosition(intFor).Y + DrawDistanceToShowDistance(sigLineWidth(intFor) / 2), 0 - sizePictureSize(intFor).Width - DrawDistanceToShowDistance(sigLineWidth(intFor)), sizePictureSize(intFor).Height - DrawDistanceToShowDistance(sigLineWidth(intFor)))
                     ElseIf (sizePictureSize(intFor).Width > 0 And sizePictureSize(intFor).Height < 0) Then
-                        gpaintActive.DrawRectangle(New Pen(Brushes.Black, DrawDistanceToShowDistance(sigLineWidth(intFor))), pointPictureStartPosition(intFor).X + DrawDistanceToShowDistance(sigLineWidth(intFor) / 2), pointPictureStartPosition(intFor).Y + sizePictureSize(intFor).Height + DrawDistanceToShowDistance(sigLineWidth(intFor) / 2), sizePictureSize(intFor).Width - DrawDistanceToShowDistance(sigLineWidth(intFor)), 0 - sizePictureSize(intFor).Height - DrawDistanceToShowDistance(sigLineWidth(intFor)))
+                        gpaintActive.DrawRectangle(penShape, pointPictureStartPosition(intFor).X + DrawDistanceToShowDistance(sigLineWidth(intFor) / 2), pointPictureStartPosition(intFor).Y + sizePictureSize(intFor).Height + DrawDistanceToShowDistance(sigLineWidth(intFor) / 2), sizePictureSize(intFor).Width - DrawDistanceToShowDistance(sigLineWidth(intFor)), 0 - sizePictureSize(intFor).Height - DrawDistanceToShowDistance(sigLineWidth(intFor)))
                     ElseIf (sizePictureSize(intFor).Width < 0 And sizePictureSize(intFor).Height < 0) Then
-                        gpaintActive.DrawRectangle(New Pen(Brushes.Black, DrawDistanceToShowDistance(sigLineWidth(intFor))), pointPictureStartPosition(intFor).X + sizePictureSize(intFor).Width + DrawDistanceToShowDistance(sigLineWidth(intFor) / 2), pointPictureStartPosition(intFor).Y + sizePictureSize(intFor).Height + DrawDistanceToShowDistance(sigLineWidth(intFor) / 2), 0 - sizePictureSize(intFor).Width - DrawDistanceToShowDistance(sigLineWidth(intFor)), 0 - sizePictureSize(intFor).Height - DrawDistanceToShowDistance(sigLineWidth(intFor)))
+                        gpaintActive.DrawRectangle(penShape, pointPictureStartPosition(intFor).X + sizePictureSize(intFor).Width + DrawDistanceToShowDistance(sigLineWidth(intFor) / 2), pointPictureStartPosition(intFor).Y + sizePictureSize(intFor).Height + DrawDistanceToShowDistance(sigLineWidth(intFor) / 2), 0 - sizePictureSize(intFor).Width - DrawDistanceToShowDistance(sigLineWidth(intFor)), 0 - sizePictureSize(intFor).Height - DrawDistanceToShowDistance(sigLineWidth(intFor)))
                     End If
+                    penShape.Dispose()
 
                 Case 4
                     Select Case intTurn(intFor)
@@ -571,15 +596,17 @@ Partial Public Class ActiveForm
                     ' For a positive size the ellipse is inset by half the pen width, as with the
                     ' rectangle, so the stroke stays inside the box. A zero width or height
                     ' matches no branch and draws nothing.
+                    Dim penShape As New Pen(Brushes.Black, DrawDistanceToShowDistance(sigLineWidth(intFor)))
                     If sizePictureSize(intFor).Width > 0 And sizePictureSize(intFor).Height > 0 Then
-                        gpaintActive.DrawEllipse(New Pen(Brushes.Black, DrawDistanceToShowDistance(sigLineWidth(intFor))), pointPictureStartPosition(intFor).X + DrawDistanceToShowDistance(sigLineWidth(intFor) / 2), pointPictureStartPosition(intFor).Y + DrawDistanceToShowDistance(sigLineWidth(intFor) / 2), sizePictureSize(intFor).Width - DrawDistanceToShowDistance(sigLineWidth(intFor)), sizePictureSize(intFor).Height - DrawDistanceToShowDistance(sigLineWidth(intFor)))
+                        gpaintActive.DrawEllipse(penShape, pointPictureStartPosition(intFor).X + DrawDistanceToShowDistance(sigLineWidth(intFor) / 2), pointPictureStartPosition(intFor).Y + DrawDistanceToShowDistance(sigLineWidth(intFor) / 2), sizePictureSize(intFor).Width - DrawDistanceToShowDistance(sigLineWidth(intFor)), sizePictureSize(intFor).Height - DrawDistanceToShowDistance(sigLineWidth(intFor)))
                     ElseIf (sizePictureSize(intFor).Width < 0 And sizePictureSize(intFor).Height > 0) Then
-                        gpaintActive.DrawEllipse(New Pen(Brushes.Black, DrawDistanceToShowDistance(sigLineWidth(intFor))), pointPictureStartPosition(intFor).X - DrawDistanceToShowDistance(sigLineWidth(intFor) / 2), pointPictureStartPosition(intFor).Y + DrawDistanceToShowDistance(sigLineWidth(intFor) / 2), sizePictureSize(intFor).Width + DrawDistanceToShowDistance(sigLineWidth(intFor)), sizePictureSize(intFor).Height - DrawDistanceToShowDistance(sigLineWidth(intFor)))
+                        gpaintActive.DrawEllipse(penShape, pointPictureStartPosition(intFor).X - DrawDistanceToShowDistance(sigLineWidth(intFor) / 2), pointPictureStartPosition(intFor).Y + DrawDistanceToShowDistance(sigLineWidth(intFor) / 2), sizePictureSize(intFor).Width + DrawDistanceToShowDistance(sigLineWidth(intFor)), sizePictureSize(intFor).Height - DrawDistanceToShowDistance(sigLineWidth(intFor)))
                     ElseIf (sizePictureSize(intFor).Width > 0 And sizePictureSize(intFor).Height < 0) Then
-                        gpaintActive.DrawEllipse(New Pen(Brushes.Black, DrawDistanceToShowDistance(sigLineWidth(intFor))), pointPictureStartPosition(intFor).X + DrawDistanceToShowDistance(sigLineWidth(intFor) / 2), pointPictureStartPosition(intFor).Y - DrawDistanceToShowDistance(sigLineWidth(intFor) / 2), sizePictureSize(intFor).Width + DrawDistanceToShowDistance(sigLineWidth(intFor)), sizePictureSize(intFor).Height - DrawDistanceToShowDistance(sigLineWidth(intFor)))
+                        gpaintActive.DrawEllipse(penShape, pointPictureStartPosition(intFor).X + DrawDistanceToShowDistance(sigLineWidth(intFor) / 2), pointPictureStartPosition(intFor).Y - DrawDistanceToShowDistance(sigLineWidth(intFor) / 2), sizePictureSize(intFor).Width - DrawDistanceToShowDistance(sigLineWidth(intFor)), sizePictureSize(intFor).Height + DrawDistanceToShowDistance(sigLineWidth(intFor)))
                     ElseIf (sizePictureSize(intFor).Width < 0 And sizePictureSize(intFor).Height < 0) Then
-                        gpaintActive.DrawEllipse(New Pen(Brushes.Black, DrawDistanceToShowDistance(sigLineWidth(intFor))), pointPictureStartPosition(intFor).X - DrawDistanceToShowDistance(sigLineWidth(intFor) / 2), pointPictureStartPosition(intFor).Y - DrawDistanceToShowDistance(sigLineWidth(intFor) / 2), sizePictureSize(intFor).Width + DrawDistanceToShowDistance(sigLineWidth(intFor)), sizePictureSize(intFor).Height + DrawDistanceToShowDistance(sigLineWidth(intFor)))
+                        gpaintActive.DrawEllipse(penShape, pointPictureStartPosition(intFor).X - DrawDistanceToShowDistance(sigLineWidth(intFor) / 2), pointPictureStartPosition(intFor).Y - DrawDistanceToShowDistance(sigLineWidth(intFor) / 2), sizePictureSize(intFor).Width + DrawDistanceToShowDistance(sigLineWidth(intFor)), sizePictureSize(intFor).Height + DrawDistanceToShowDistance(sigLineWidth(intFor)))
                     End If
+                    penShape.Dispose()
             End Select
         Next
 
