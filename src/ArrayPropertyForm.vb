@@ -21,7 +21,7 @@ Public Class ArrayPropertyForm
             ' Kept before the count grows because copy indices start from it.
             intPictureCountTemporaray = intPictureCount
             ' The original fills one cell, so a 2 by 3 grid adds 5 pictures.
-            intPictureCount = intPictureCount + intPictureCountInArray - 1
+            intPictureCount = intPictureCount + Math.Max(intPictureCountInArray - 1, 0)
             ' Arrays must be enlarged before the copies are written into them.
             Call RedimPreData(intPictureCount)
 
