@@ -90,6 +90,8 @@ Partial Public Class BeginDrawForm
                                 NewPicture = Graphics.FromImage(bitmapTextItem(iLineOfFou)(iColumeOfFou))
                                 Dim size As SizeF
                                 size = DrawPicture.MeasureString(strTextString(l)(iTextString), fontTextFont(l))
+                                NewPicture.Dispose()
+                                bitmapTextItem(iLineOfFou)(iColumeOfFou).Dispose()
                                 ' The cell is the size MeasureString reports for this one
                                 ' character, converted to whole pixels.
                                 bitmapTextItem(iLineOfFou)(iColumeOfFou) = New Bitmap(CInt(size.Width), CInt(size.Height))
@@ -105,6 +107,7 @@ Partial Public Class BeginDrawForm
                                     NewPicture.DrawString(strTextString(l)(iTextString), fontTextFont(l), Brushes.White, New Point(0, 0))
                                     '把每个字再画到每个对应的bitmaptextitem元素里 并把背景颜色都填成黑色
                                 End If
+                                NewPicture.Dispose()
                                 iColumeOfFou = iColumeOfFou + 1
                             Else
                                 iLineOfFou = iLineOfFou + 1                     '当遇到\n时 行数加1 
@@ -113,7 +116,7 @@ Partial Public Class BeginDrawForm
                                     ' Encoding.Default, not by pixel width. On a double-byte ANSI
                                     ' code page a CJK character counts as two and an ASCII letter
                                     ' as one, so "好a" and "abc" tie at 3.
-                                    If System.Text.Encoding.Default.GetByteCount(strLine(iLineOfFou - 1)) > System.Text.Encoding.Default.GetByteCount(strLine(iMaxOrderLine)) Then
+                                    If System.Text.Encoding.Default.GetByteCount(strLine(iLineOfFou - 1)) > System.Text.Encoding.Default.GetByteCount(strLine(Math.Max(iMaxOrderLine - 1, 0)) & "") Then
                                         '当前一行的长度大于记录中最长行的长度
                                         iMaxStringLine = iColumeOfFou                           '将记录组最长行的行数改变为前一行的行数
                                         iMaxOrderLine = iLineOfFou                              '将记录最长一行的行号改变为前一行的行号
@@ -136,7 +139,7 @@ Partial Public Class BeginDrawForm
                             iMaxOrderLine = iMaxOrderLine - 1
                         ElseIf iMaxOrderLine = 0 Then '第二种情况是最后一行是空行 而最长行恰恰就是在最后能保存
                             If iColumeOfFou > 0 Then
-                                If System.Text.Encoding.Default.GetByteCount(strLine(iLineOfFou)) > System.Text.Encoding.Default.GetByteCount(strLine(iMaxOrderLine)) Then
+                                If System.Text.Encoding.Default.GetByteCount(strLine(iLineOfFou)) > System.Text.Encoding.Default.GetByteCount(strLine(iMaxOrderLine) & "") Then
                                     iMaxStringLine = iColumeOfFou
                                     iMaxOrderLine = iLineOfFou
                                 End If
@@ -155,15 +158,22 @@ Partial Public Class BeginDrawForm
                         ' NewPicture and the row read just below are only set once such a
                         ' character has been drawn.
                         NewPicture.Dispose()             '在NewPicture获取了宽与高之后就可以清空了
-                        ' Width of the chosen line: the width of each character cell, plus
-                        ' intWordDis percent of that cell for every character after the first. For
+                        ' Width of the widest line: the width of each character cell, plus
+                        ' intWordDis percent of the cell before it for every character after the first. For
                         ' three 20-pixel cells with intWordDis 10 this is 20 + 22 + 22 = 64, and
                         ' with sigTextWidthPro 1.5 the next step makes it 96.
-                        For iStringSize = 0 To bitmapTextItem(iMaxOrderLine).Length - 1
-                            If iStringSize <> 0 Then '计算最长行的行宽 并加上这一行的字距
-                                iSongRight = iSongRight + bitmapTextItem(iMaxOrderLine)(iStringSize).Width + bitmapTextItem(iMaxOrderLine)(iStringSize).Width * intWordDis(l) / 100 '第一个字没有字距
-                            Else
-                                iSongRight = iSongRight + bitmapTextItem(iMaxOrderLine)(iStringSize).Width
+                        Dim iLineRight As Integer
+                        For i = 0 To iLineOfFou
+                            If strLine(i) <> "" Then
+                                iLineRight = 0
+                                For iStringSize = 0 To bitmapTextItem(i).Length - 1
+                                    If iStringSize <> 0 Then '计算最长行的行宽 并加上这一行的字距
+                                        iLineRight = iLineRight + bitmapTextItem(i)(iStringSize).Width + bitmapTextItem(i)(iStringSize - 1).Width * intWordDis(l) / 100 '第一个字没有字距
+                                    Else
+                                        iLineRight = iLineRight + bitmapTextItem(i)(iStringSize).Width
+                                    End If
+                                Next
+                                If iLineRight > iSongRight Then iSongRight = iLineRight
                             End If
                         Next
                         iSongRight = iSongRight * sigTextWidthPro(l)                            '*宽度缩放的倍数
@@ -187,6 +197,7 @@ Partial Public Class BeginDrawForm
                         Select Case intTextHorizentalType(l)
                             Case 0      '选中了左对齐 像素点从左上脚开始算 创建画布
                                 '得这样写，写的太麻烦了
+                                bitmapTextPicture.Dispose()
                                 bitmapActivePicture(l) = New Bitmap(iSongRight, iTextHeight) '创建一个与文字大小一样的画布
                                 bitmapTextPicture = Graphics.FromImage(bitmapActivePicture(l))
                                 ' With inversion the whole canvas is filled black, so the gaps
@@ -219,33 +230,33 @@ Partial Public Class BeginDrawForm
                                                 Case 0  '没有划线
                                                 Case 1  '下划线
                                                     If bolTextOpposite(l) = False Then
-                                                        ' Decoration offsets and pen widths come from
-                                                        ' iSongHeight alone and are not scaled by
-                                                        ' sigTextHeightPro. With iSongHeight 30 the
+                                                        ' Decoration offsets come from iSongHeight scaled by
+                                                        ' sigTextHeightPro, and pen widths from iSongHeight
+                                                        ' alone. With iSongHeight 30 at scale one the
                                                         ' underline sits 24 pixels below the line top with a
                                                         ' 1.3-pixel pen.
-                                                        bitmapTextPicture.DrawLine(New Pen(Brushes.Black, iSongHeight / 23), iRight, iHeight + CInt(iSongHeight * 4 / 5), iWidth, iHeight + CInt(iSongHeight * 4 / 5))
+                                                        DrawDecorationLine(bitmapTextPicture, Brushes.Black, iSongHeight / 23, iRight, iHeight + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5), iWidth, iHeight + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5))
                                                     Else
-                                                        bitmapTextPicture.DrawLine(New Pen(Brushes.White, iSongHeight / 23), iRight, iHeight + CInt(iSongHeight * 4 / 5), iWidth, iHeight + CInt(iSongHeight * 4 / 5))
+                                                        DrawDecorationLine(bitmapTextPicture, Brushes.White, iSongHeight / 23, iRight, iHeight + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5), iWidth, iHeight + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5))
                                                     End If
                                                 Case 2  '中划线
                                                     If bolTextOpposite(l) = False Then
                                                         ' Style 2 draws two lines: one at half the height
                                                         ' and the underline at four fifths.
-                                                        bitmapTextPicture.DrawLine(New Pen(Brushes.Black, iSongHeight / 25), iRight, iHeight + CInt(iSongHeight / 2), iWidth, iHeight + CInt(iSongHeight / 2))
-                                                        bitmapTextPicture.DrawLine(New Pen(Brushes.Black, iSongHeight / 23), iRight, iHeight + CInt(iSongHeight * 4 / 5), iWidth, iHeight + CInt(iSongHeight * 4 / 5))
+                                                        DrawDecorationLine(bitmapTextPicture, Brushes.Black, iSongHeight / 25, iRight, iHeight + CInt(iSongHeight * sigTextHeightPro(l) / 2), iWidth, iHeight + CInt(iSongHeight * sigTextHeightPro(l) / 2))
+                                                        DrawDecorationLine(bitmapTextPicture, Brushes.Black, iSongHeight / 23, iRight, iHeight + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5), iWidth, iHeight + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5))
                                                     Else
-                                                        bitmapTextPicture.DrawLine(New Pen(Brushes.White, iSongHeight / 25), iRight, iHeight + CInt(iSongHeight / 2), iWidth, iHeight + CInt(iSongHeight / 2))
-                                                        bitmapTextPicture.DrawLine(New Pen(Brushes.White, iSongHeight / 23), iRight, iHeight + CInt(iSongHeight * 4 / 5), iWidth, iHeight + CInt(iSongHeight * 4 / 5))
+                                                        DrawDecorationLine(bitmapTextPicture, Brushes.White, iSongHeight / 25, iRight, iHeight + CInt(iSongHeight * sigTextHeightPro(l) / 2), iWidth, iHeight + CInt(iSongHeight * sigTextHeightPro(l) / 2))
+                                                        DrawDecorationLine(bitmapTextPicture, Brushes.White, iSongHeight / 23, iRight, iHeight + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5), iWidth, iHeight + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5))
                                                     End If
                                                 Case 3     '删除线
                                                     If bolTextOpposite(l) = False Then
-                                                        ' The strike line sits at half of iSongHeight, e.g.
-                                                        ' 15 pixels down for 30, with a thinner pen of
-                                                        ' iSongHeight / 25.
-                                                        bitmapTextPicture.DrawLine(New Pen(Brushes.Black, iSongHeight / 25), iRight, iHeight + CInt(iSongHeight / 2), iWidth, iHeight + CInt(iSongHeight / 2))
+                                                        ' The strike line sits at half of the scaled
+                                                        ' iSongHeight, e.g. 15 pixels down for 30 at scale
+                                                        ' one, with a thinner pen of iSongHeight / 25.
+                                                        DrawDecorationLine(bitmapTextPicture, Brushes.Black, iSongHeight / 25, iRight, iHeight + CInt(iSongHeight * sigTextHeightPro(l) / 2), iWidth, iHeight + CInt(iSongHeight * sigTextHeightPro(l) / 2))
                                                     Else
-                                                        bitmapTextPicture.DrawLine(New Pen(Brushes.White, iSongHeight / 25), iRight, iHeight + CInt(iSongHeight / 2), iWidth, iHeight + CInt(iSongHeight / 2))
+                                                        DrawDecorationLine(bitmapTextPicture, Brushes.White, iSongHeight / 25, iRight, iHeight + CInt(iSongHeight * sigTextHeightPro(l) / 2), iWidth, iHeight + CInt(iSongHeight * sigTextHeightPro(l) / 2))
                                                     End If
                                             End Select
                                         Next
@@ -260,6 +271,7 @@ Partial Public Class BeginDrawForm
                                     End If
                                 Next
                             Case 2
+                                bitmapTextPicture.Dispose()
                                 bitmapActivePicture(l) = New Bitmap(iSongRight, iTextHeight) '创建一个与文字大小一样的画布
                                 bitmapTextPicture = Graphics.FromImage(bitmapActivePicture(l))
                                 If bolTextOpposite(l) = True Then
@@ -281,7 +293,7 @@ Partial Public Class BeginDrawForm
                                                 ' the width sum used for the canvas.
                                                 iRight = iRight + bitmapTextItem(i)(iStringSize).Width * sigTextWidthPro(l)
                                             Else
-                                                iRight = iRight + bitmapTextItem(i)(iStringSize).Width * sigTextWidthPro(l) + bitmapTextItem(i)(iStringSize).Width * intWordDis(l) / 100 * sigTextWidthPro(l)
+                                                iRight = iRight + bitmapTextItem(i)(iStringSize).Width * sigTextWidthPro(l) + bitmapTextItem(i)(iStringSize - 1).Width * intWordDis(l) / 100 * sigTextWidthPro(l)
                                             End If
                                         Next
                                         ' Centred start: half of the free width. For a 96-pixel
@@ -298,23 +310,23 @@ Partial Public Class BeginDrawForm
                                                 Case 0 '不带划线 有一个空判断
                                                 Case 1  '下划线
                                                     If bolTextOpposite(l) = False Then
-                                                        bitmapTextPicture.DrawLine(New Pen(Brushes.Black, iSongHeight / 23), j, iWidth + CInt(iSongHeight * 4 / 5), iLeft, iWidth + CInt(iSongHeight * 4 / 5))
+                                                        DrawDecorationLine(bitmapTextPicture, Brushes.Black, iSongHeight / 23, j, iWidth + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5), iLeft, iWidth + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5))
                                                     Else
-                                                        bitmapTextPicture.DrawLine(New Pen(Brushes.White, iSongHeight / 23), j, iWidth + CInt(iSongHeight * 4 / 5), iLeft, iWidth + CInt(iSongHeight * 4 / 5))
+                                                        DrawDecorationLine(bitmapTextPicture, Brushes.White, iSongHeight / 23, j, iWidth + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5), iLeft, iWidth + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5))
                                                     End If
                                                 Case 2  '中划线
                                                     If bolTextOpposite(l) = False Then
-                                                        bitmapTextPicture.DrawLine(New Pen(Brushes.Black, iSongHeight / 25), j, iWidth + CInt(iSongHeight / 2), iLeft, iWidth + CInt(iSongHeight / 2))
-                                                        bitmapTextPicture.DrawLine(New Pen(Brushes.Black, iSongHeight / 23), j, iWidth + CInt(iSongHeight * 4 / 5), iLeft, iWidth + CInt(iSongHeight * 4 / 5))
+                                                        DrawDecorationLine(bitmapTextPicture, Brushes.Black, iSongHeight / 25, j, iWidth + CInt(iSongHeight * sigTextHeightPro(l) / 2), iLeft, iWidth + CInt(iSongHeight * sigTextHeightPro(l) / 2))
+                                                        DrawDecorationLine(bitmapTextPicture, Brushes.Black, iSongHeight / 23, j, iWidth + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5), iLeft, iWidth + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5))
                                                     Else
-                                                        bitmapTextPicture.DrawLine(New Pen(Brushes.White, iSongHeight / 25), j, iWidth + CInt(iSongHeight / 2), iLeft, iWidth + CInt(iSongHeight / 2))
-                                                        bitmapTextPicture.DrawLine(New Pen(Brushes.White, iSongHeight / 23), j, iWidth + CInt(iSongHeight * 4 / 5), iLeft, iWidth + CInt(iSongHeight * 4 / 5))
+                                                        DrawDecorationLine(bitmapTextPicture, Brushes.White, iSongHeight / 25, j, iWidth + CInt(iSongHeight * sigTextHeightPro(l) / 2), iLeft, iWidth + CInt(iSongHeight * sigTextHeightPro(l) / 2))
+                                                        DrawDecorationLine(bitmapTextPicture, Brushes.White, iSongHeight / 23, j, iWidth + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5), iLeft, iWidth + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5))
                                                     End If
                                                 Case 3     '删除线
                                                     If bolTextOpposite(l) = False Then
-                                                        bitmapTextPicture.DrawLine(New Pen(Brushes.Black, iSongHeight / 25), j, iWidth + CInt(iSongHeight / 2), iLeft, iWidth + CInt(iSongHeight / 2))
+                                                        DrawDecorationLine(bitmapTextPicture, Brushes.Black, iSongHeight / 25, j, iWidth + CInt(iSongHeight * sigTextHeightPro(l) / 2), iLeft, iWidth + CInt(iSongHeight * sigTextHeightPro(l) / 2))
                                                     Else
-                                                        bitmapTextPicture.DrawLine(New Pen(Brushes.White, iSongHeight / 25), j, iWidth + CInt(iSongHeight / 2), iLeft, iWidth + CInt(iSongHeight / 2))
+                                                        DrawDecorationLine(bitmapTextPicture, Brushes.White, iSongHeight / 25, j, iWidth + CInt(iSongHeight * sigTextHeightPro(l) / 2), iLeft, iWidth + CInt(iSongHeight * sigTextHeightPro(l) / 2))
                                                     End If
                                             End Select
                                         Next
@@ -326,6 +338,7 @@ Partial Public Class BeginDrawForm
                                     End If
                                 Next
                             Case 1
+                                bitmapTextPicture.Dispose()
                                 bitmapActivePicture(l) = New Bitmap(iSongRight, iTextHeight) '创建一个与文字大小一样的画布
                                 bitmapTextPicture = Graphics.FromImage(bitmapActivePicture(l))
                                 If bolTextOpposite(l) = True Then
@@ -342,7 +355,7 @@ Partial Public Class BeginDrawForm
                                             If iStringSize = 0 Then
                                                 iRight = iRight + bitmapTextItem(i)(iStringSize).Width * sigTextWidthPro(l)
                                             Else
-                                                iRight = iRight + bitmapTextItem(i)(iStringSize).Width * sigTextWidthPro(l) + bitmapTextItem(i)(iStringSize).Width * intWordDis(l) / 100 * sigTextWidthPro(l)
+                                                iRight = iRight + bitmapTextItem(i)(iStringSize).Width * sigTextWidthPro(l) + bitmapTextItem(i)(iStringSize - 1).Width * intWordDis(l) / 100 * sigTextWidthPro(l)
                                             End If
                                         Next
                                         ' Right-aligned start: all of the free width. For a
@@ -357,23 +370,23 @@ Partial Public Class BeginDrawForm
                                                 Case 0 '不带划线 有一个空判断
                                                 Case 1  '下划线
                                                     If bolTextOpposite(l) = False Then
-                                                        bitmapTextPicture.DrawLine(New Pen(Brushes.Black, iSongHeight / 23), j, iWidth + CInt(iSongHeight * 4 / 5), iLeft, iWidth + CInt(iSongHeight * 4 / 5))
+                                                        DrawDecorationLine(bitmapTextPicture, Brushes.Black, iSongHeight / 23, j, iWidth + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5), iLeft, iWidth + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5))
                                                     Else
-                                                        bitmapTextPicture.DrawLine(New Pen(Brushes.White, iSongHeight / 23), j, iWidth + CInt(iSongHeight * 4 / 5), iLeft, iWidth + CInt(iSongHeight * 4 / 5))
+                                                        DrawDecorationLine(bitmapTextPicture, Brushes.White, iSongHeight / 23, j, iWidth + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5), iLeft, iWidth + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5))
                                                     End If
                                                 Case 2  '中划线
                                                     If bolTextOpposite(l) = False Then
-                                                        bitmapTextPicture.DrawLine(New Pen(Brushes.Black, iSongHeight / 25), j, iWidth + CInt(iSongHeight / 2), iLeft, iWidth + CInt(iSongHeight / 2))
-                                                        bitmapTextPicture.DrawLine(New Pen(Brushes.Black, iSongHeight / 23), j, iWidth + CInt(iSongHeight * 4 / 5), iLeft, iWidth + CInt(iSongHeight * 4 / 5))
+                                                        DrawDecorationLine(bitmapTextPicture, Brushes.Black, iSongHeight / 25, j, iWidth + CInt(iSongHeight * sigTextHeightPro(l) / 2), iLeft, iWidth + CInt(iSongHeight * sigTextHeightPro(l) / 2))
+                                                        DrawDecorationLine(bitmapTextPicture, Brushes.Black, iSongHeight / 23, j, iWidth + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5), iLeft, iWidth + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5))
                                                     Else
-                                                        bitmapTextPicture.DrawLine(New Pen(Brushes.White, iSongHeight / 25), j, iWidth + CInt(iSongHeight / 2), iLeft, iWidth + CInt(iSongHeight / 2))
-                                                        bitmapTextPicture.DrawLine(New Pen(Brushes.White, iSongHeight / 23), j, iWidth + CInt(iSongHeight * 4 / 5), iLeft, iWidth + CInt(iSongHeight * 4 / 5))
+                                                        DrawDecorationLine(bitmapTextPicture, Brushes.White, iSongHeight / 25, j, iWidth + CInt(iSongHeight * sigTextHeightPro(l) / 2), iLeft, iWidth + CInt(iSongHeight * sigTextHeightPro(l) / 2))
+                                                        DrawDecorationLine(bitmapTextPicture, Brushes.White, iSongHeight / 23, j, iWidth + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5), iLeft, iWidth + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5))
                                                     End If
                                                 Case 3     '删除线
                                                     If bolTextOpposite(l) = False Then
-                                                        bitmapTextPicture.DrawLine(New Pen(Brushes.Black, iSongHeight / 25), j, iWidth + CInt(iSongHeight / 2), iLeft, iWidth + CInt(iSongHeight / 2))
+                                                        DrawDecorationLine(bitmapTextPicture, Brushes.Black, iSongHeight / 25, j, iWidth + CInt(iSongHeight * sigTextHeightPro(l) / 2), iLeft, iWidth + CInt(iSongHeight * sigTextHeightPro(l) / 2))
                                                     Else
-                                                        bitmapTextPicture.DrawLine(New Pen(Brushes.White, iSongHeight / 25), j, iWidth + CInt(iSongHeight / 2), iLeft, iWidth + CInt(iSongHeight / 2))
+                                                        DrawDecorationLine(bitmapTextPicture, Brushes.White, iSongHeight / 25, j, iWidth + CInt(iSongHeight * sigTextHeightPro(l) / 2), iLeft, iWidth + CInt(iSongHeight * sigTextHeightPro(l) / 2))
                                                     End If
                                             End Select
                                         Next
@@ -460,7 +473,9 @@ Partial Public Class BeginDrawForm
                     ' Line width is stored in drawing units and converted to screen pixels for the
                     ' pen. DrawLine accepts a negative size, so the line needs no quadrant
                     ' handling.
-                    DrawPicture.DrawLine(New Pen(Brushes.Black, DrawDistanceToShowDistance(sigLineWidth(l))), pointPictureStartPosition(l).X, pointPictureStartPosition(l).Y, pointPictureStartPosition(l).X + sizePictureSize(l).Width, pointPictureStartPosition(l).Y + sizePictureSize(l).Height)
+                    Dim shapePen As New Pen(Brushes.Black, DrawDistanceToShowDistance(sigLineWidth(l)))
+                    DrawPicture.DrawLine(shapePen, pointPictureStartPosition(l).X, pointPictureStartPosition(l).Y, pointPictureStartPosition(l).X + sizePictureSize(l).Width, pointPictureStartPosition(l).Y + sizePictureSize(l).Height)
+                    shapePen.Dispose()
                 Case 3 '画的是空心方框
                     Select Case intTurn(l) '确定直线的状态
                         Case 0
@@ -482,15 +497,17 @@ Partial Public Class BeginDrawForm
                     ' pen width and shrunk by a whole width to keep the stroke inside. With a
                     ' 100×50 box and a 4-pixel pen: (2,2,96,46). A zero width or height matches no
                     ' branch and nothing is drawn.
+                    Dim shapePen As New Pen(Brushes.Black, DrawDistanceToShowDistance(sigLineWidth(l)))
                     If sizePictureSize(l).Width > 0 And sizePictureSize(l).Height > 0 Then '第一象限
-                        DrawPicture.DrawRectangle(New Pen(Brushes.Black, DrawDistanceToShowDistance(sigLineWidth(l))), pointPictureStartPosition(l).X + DrawDistanceToShowDistance(sigLineWidth(l) / 2), pointPictureStartPosition(l).Y + DrawDistanceToShowDistance(sigLineWidth(l) / 2), sizePictureSize(l).Width - DrawDistanceToShowDistance(sigLineWidth(l)), sizePictureSize(l).Height - DrawDistanceToShowDistance(sigLineWidth(l)))
+                        DrawPicture.DrawRectangle(shapePen, pointPictureStartPosition(l).X + DrawDistanceToShowDistance(sigLineWidth(l) / 2), pointPictureStartPosition(l).Y + DrawDistanceToShowDistance(sigLineWidth(l) / 2), sizePictureSize(l).Width - DrawDistanceToShowDistance(sigLineWidth(l)), sizePictureSize(l).Height - DrawDistanceToShowDistance(sigLineWidth(l)))
                     ElseIf sizePictureSize(l).Width < 0 And sizePictureSize(l).Height > 0 Then  '第二象限
-                        DrawPicture.DrawRectangle(New Pen(Brushes.Black, DrawDistanceToShowDistance(sigLineWidth(l))), pointPictureStartPosition(l).X + sizePictureSize(l).Width + DrawDistanceToShowDistance(sigLineWidth(l) / 2), pointPictureStartPosition(l).Y + DrawDistanceToShowDistance(sigLineWidth(l) / 2), 0 - sizePictureSize(l).Width - DrawDistanceToShowDistance(sigLineWidth(l)), sizePictureSize(l).Height - DrawDistanceToShowDistance(sigLineWidth(l)))
+                        DrawPicture.DrawRectangle(shapePen, pointPictureStartPosition(l).X + sizePictureSize(l).Width + DrawDistanceToShowDistance(sigLineWidth(l) / 2), pointPictureStartPosition(l).Y + DrawDistanceToShowDistance(sigLineWidth(l) / 2), 0 - sizePictureSize(l).Width - DrawDistanceToShowDistance(sigLineWidth(l)), sizePictureSize(l).Height - DrawDistanceToShowDistance(sigLineWidth(l)))
                     ElseIf sizePictureSize(l).Width > 0 And sizePictureSize(l).Height < 0 Then  '第四象限
-                        DrawPicture.DrawRectangle(New Pen(Brushes.Black, DrawDistanceToShowDistance(sigLineWidth(l))), pointPictureStartPosition(l).X + DrawDistanceToShowDistance(sigLineWidth(l) / 2), pointPictureStartPosition(l).Y + sizePictureSize(l).Height + DrawDistanceToShowDistance(sigLineWidth(l) / 2), sizePictureSize(l).Width - DrawDistanceToShowDistance(sigLineWidth(l)), 0 - sizePictureSize(l).Height - DrawDistanceToShowDistance(sigLineWidth(l)))
+                        DrawPicture.DrawRectangle(shapePen, pointPictureStartPosition(l).X + DrawDistanceToShowDistance(sigLineWidth(l) / 2), pointPictureStartPosition(l).Y + sizePictureSize(l).Height + DrawDistanceToShowDistance(sigLineWidth(l) / 2), sizePictureSize(l).Width - DrawDistanceToShowDistance(sigLineWidth(l)), 0 - sizePictureSize(l).Height - DrawDistanceToShowDistance(sigLineWidth(l)))
                     ElseIf sizePictureSize(l).Width < 0 And sizePictureSize(l).Height < 0 Then '第三象限
-                        DrawPicture.DrawRectangle(New Pen(Brushes.Black, DrawDistanceToShowDistance(sigLineWidth(l))), pointPictureStartPosition(l).X + sizePictureSize(l).Width + DrawDistanceToShowDistance(sigLineWidth(l) / 2), pointPictureStartPosition(l).Y + sizePictureSize(l).Height + DrawDistanceToShowDistance(sigLineWidth(l) / 2), 0 - sizePictureSize(l).Width - DrawDistanceToShowDistance(sigLineWidth(l)), 0 - sizePictureSize(l).Height - DrawDistanceToShowDistance(sigLineWidth(l)))
+                        DrawPicture.DrawRectangle(shapePen, pointPictureStartPosition(l).X + sizePictureSize(l).Width + DrawDistanceToShowDistance(sigLineWidth(l) / 2), pointPictureStartPosition(l).Y + sizePictureSize(l).Height + DrawDistanceToShowDistance(sigLineWidth(l) / 2), 0 - sizePictureSize(l).Width - DrawDistanceToShowDistance(sigLineWidth(l)), 0 - sizePictureSize(l).Height - DrawDistanceToShowDistance(sigLineWidth(l)))
                     End If
+                    shapePen.Dispose()
                 Case 4 '画的是椭圆
                     Select Case intTurn(l) '确定直线的状态
                         Case 0
@@ -508,15 +525,17 @@ Partial Public Class BeginDrawForm
                     End Select
                     ' As with rectangles, a zero width or height matches no branch and no ellipse
                     ' is drawn.
+                    Dim shapePen As New Pen(Brushes.Black, DrawDistanceToShowDistance(sigLineWidth(l)))
                     If sizePictureSize(l).Width > 0 And sizePictureSize(l).Height > 0 Then   '第一象限
-                        DrawPicture.DrawEllipse(New Pen(Brushes.Black, DrawDistanceToShowDistance(sigLineWidth(l))), pointPictureStartPosition(l).X + DrawDistanceToShowDistance(sigLineWidth(l) / 2), pointPictureStartPosition(l).Y + DrawDistanceToShowDistance(sigLineWidth(l) / 2), sizePictureSize(l).Width - DrawDistanceToShowDistance(sigLineWidth(l)), sizePictureSize(l).Height - DrawDistanceToShowDistance(sigLineWidth(l)))
+                        DrawPicture.DrawEllipse(shapePen, pointPictureStartPosition(l).X + DrawDistanceToShowDistance(sigLineWidth(l) / 2), pointPictureStartPosition(l).Y + DrawDistanceToShowDistance(sigLineWidth(l) / 2), sizePictureSize(l).Width - DrawDistanceToShowDistance(sigLineWidth(l)), sizePictureSize(l).Height - DrawDistanceToShowDistance(sigLineWidth(l)))
                     ElseIf sizePictureSize(l).Width < 0 And sizePictureSize(l).Height > 0 Then '第二象限
-                        DrawPicture.DrawEllipse(New Pen(Brushes.Black, DrawDistanceToShowDistance(sigLineWidth(l))), pointPictureStartPosition(l).X - DrawDistanceToShowDistance(sigLineWidth(l) / 2), pointPictureStartPosition(l).Y + DrawDistanceToShowDistance(sigLineWidth(l) / 2), sizePictureSize(l).Width + DrawDistanceToShowDistance(sigLineWidth(l)), sizePictureSize(l).Height - DrawDistanceToShowDistance(sigLineWidth(l)))
+                        DrawPicture.DrawEllipse(shapePen, pointPictureStartPosition(l).X - DrawDistanceToShowDistance(sigLineWidth(l) / 2), pointPictureStartPosition(l).Y + DrawDistanceToShowDistance(sigLineWidth(l) / 2), sizePictureSize(l).Width + DrawDistanceToShowDistance(sigLineWidth(l)), sizePictureSize(l).Height - DrawDistanceToShowDistance(sigLineWidth(l)))
                     ElseIf sizePictureSize(l).Width > 0 And sizePictureSize(l).Height < 0 Then  '第四象限
-                        DrawPicture.DrawEllipse(New Pen(Brushes.Black, DrawDistanceToShowDistance(sigLineWidth(l))), pointPictureStartPosition(l).X + DrawDistanceToShowDistance(sigLineWidth(l) / 2), pointPictureStartPosition(l).Y - DrawDistanceToShowDistance(sigLineWidth(l) / 2), sizePictureSize(l).Width + DrawDistanceToShowDistance(sigLineWidth(l)), sizePictureSize(l).Height - DrawDistanceToShowDistance(sigLineWidth(l)))
+                        DrawPicture.DrawEllipse(shapePen, pointPictureStartPosition(l).X + DrawDistanceToShowDistance(sigLineWidth(l) / 2), pointPictureStartPosition(l).Y - DrawDistanceToShowDistance(sigLineWidth(l) / 2), sizePictureSize(l).Width - DrawDistanceToShowDistance(sigLineWidth(l)), sizePictureSize(l).Height + DrawDistanceToShowDistance(sigLineWidth(l)))
                     ElseIf sizePictureSize(l).Width < 0 And sizePictureSize(l).Height < 0 Then '第三象限
-                        DrawPicture.DrawEllipse(New Pen(Brushes.Black, DrawDistanceToShowDistance(sigLineWidth(l))), pointPictureStartPosition(l).X - DrawDistanceToShowDistance(sigLineWidth(l) / 2), pointPictureStartPosition(l).Y - DrawDistanceToShowDistance(sigLineWidth(l) / 2), sizePictureSize(l).Width + DrawDistanceToShowDistance(sigLineWidth(l)), sizePictureSize(l).Height + DrawDistanceToShowDistance(sigLineWidth(l)))
+                        DrawPicture.DrawEllipse(shapePen, pointPictureStartPosition(l).X - DrawDistanceToShowDistance(sigLineWidth(l) / 2), pointPictureStartPosition(l).Y - DrawDistanceToShowDistance(sigLineWidth(l) / 2), sizePictureSize(l).Width + DrawDistanceToShowDistance(sigLineWidth(l)), sizePictureSize(l).Height + DrawDistanceToShowDistance(sigLineWidth(l)))
                     End If
+                    shapePen.Dispose()
             End Select
         Next
         ' intSelectedPictureCount holds the element index of each selected item. The frame and
@@ -623,5 +642,14 @@ Partial Public Class BeginDrawForm
         ' Releases the canvas Graphics. The finished image stays in bitmapWholeActivePicture.
         DrawPicture.Dispose()
     End Function
+
+    ''' <summary>
+    ''' Draws one text decoration line with a pen that is released as soon as it is drawn.
+    ''' </summary>
+    Private Sub DrawDecorationLine(ByVal g As Graphics, ByVal lineBrush As Brush, ByVal lineWidth As Single, ByVal x1 As Integer, ByVal y1 As Integer, ByVal x2 As Integer, ByVal y2 As Integer)
+        Using linePen As New Pen(lineBrush, lineWidth)
+            g.DrawLine(linePen, x1, y1, x2, y2)
+        End Using
+    End Sub
 
 End Class
