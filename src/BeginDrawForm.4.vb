@@ -157,6 +157,7 @@ Partial Public Class BeginDrawForm
             Dim hTimerCallBack As New TimerCallback(AddressOf FunctionCollection.TimerMethod)
             '定义定时器
             Dim hTimer As New System.Threading.Timer(hTimerCallBack, Nothing, TimeSpan.FromSeconds(480), TimeSpan.FromSeconds(480))
+            Try
             While Not (Data.intSeriesStatue = 0)
                 Try
                     ' Replies under 8 bytes stay in the buffer until more arrive.
@@ -175,6 +176,8 @@ Partial Public Class BeginDrawForm
                         End If
                     End If
                 Catch ex As Exception
+                    Data.intSeriesStatue = 4
+                    Exit While
                 End Try
                 ' Status 6 (a fault reply) and status 2 both resend the same frame and count
                 ' toward the limit.
@@ -204,8 +207,12 @@ Partial Public Class BeginDrawForm
                 Return False
             ElseIf Data.intSeriesStatue = 0 Then
                 hTimer.Dispose()
+                Data.intSendDataTime = 0
                 Return True
             End If
+            Finally
+                hTimer.Dispose()
+            End Try
         End If
     End Function
     ''' <summary>
