@@ -354,15 +354,15 @@ Partial Public Class BeginDrawForm
                                 x2 = sigPictureDrawStartPositionX(k) - sigLineWidth(k)
                                 y1 = sigPictureDrawStartPositiony(k) + sigLineWidth(k) * 2
                             ElseIf sigDrawPictureSizeWidth(k) < 0 And sigDrawPictureSizeHeight(k) >= 0 Then
-                                x2 = sigPictureDrawStartPositionX(k) + sigLineWidth(k)
+                                x1 = sigPictureDrawStartPositionX(k) + sigLineWidth(k)
                                 y1 = sigPictureDrawStartPositiony(k) + sigDrawPictureSizeHeight(k) + sigLineWidth(k)
-                                x1 = sigPictureDrawStartPositionX(k) + sigDrawPictureSizeWidth(k) - sigLineWidth(k)
+                                x2 = sigPictureDrawStartPositionX(k) + sigDrawPictureSizeWidth(k) - sigLineWidth(k)
                                 y2 = sigPictureDrawStartPositiony(k) - sigLineWidth(k)
                             ElseIf sigDrawPictureSizeWidth(k) < 0 And sigDrawPictureSizeHeight(k) < 0 Then
-                                x2 = sigPictureDrawStartPositionX(k) + sigLineWidth(k)
-                                y2 = sigPictureDrawStartPositiony(k) + sigLineWidth(k)
-                                x1 = sigPictureDrawStartPositionX(k) + sigDrawPictureSizeWidth(k) - sigLineWidth(k)
-                                y1 = sigPictureDrawStartPositiony(k) + sigDrawPictureSizeHeight(k) - sigLineWidth(k)
+                                x1 = sigPictureDrawStartPositionX(k) + sigLineWidth(k)
+                                y1 = sigPictureDrawStartPositiony(k) + sigLineWidth(k)
+                                x2 = sigPictureDrawStartPositionX(k) + sigDrawPictureSizeWidth(k) - sigLineWidth(k)
+                                y2 = sigPictureDrawStartPositiony(k) + sigDrawPictureSizeHeight(k) - sigLineWidth(k)
                             End If
                             If x1 > intActiveFormW Then x1 = intActiveFormW
                             If y1 > intActiveFormH Then y1 = intActiveFormH
