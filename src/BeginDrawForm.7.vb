@@ -24,7 +24,7 @@ Partial Public Class BeginDrawForm
 
 
         ' Draw1 holds the box of picture j and Draw2 the box of picture k, as X1, Y1 to X2, Y2.
-        ' Most cases order the ends so X1 <= X2; Case 2 with a negative size does not. The draw
+        ' Every case orders the ends so X1 <= X2. The draw
         ' and bound passes reuse the Draw2 variables as scratch for one box at a time.
         Dim sngDraw1RegionX1 As Single
         Dim sngDraw1RegionY1 As Single
@@ -289,10 +289,10 @@ Partial Public Class BeginDrawForm
                         End If
                     ' Case 2 differs from Cases 3 and 4. With a nonnegative width and a negative
                     ' height, the vertical margin is doubled: y = 100, height -40, line width 3
-                    ' gives Y1 = 54 and Y2 = 106. With a negative width the ends come out
-                    ' reversed: x = 100, width -40, line width 3 gives X1 = 103 and X2 = 57. With
-                    ' both sizes negative the Y ends are reversed the same way. Case 2 has no sign
-                    ' block afterwards, so reversed ends stay reversed.
+                    ' gives Y1 = 54 and Y2 = 106. With a negative width the ends are ordered:
+                    ' x = 100, width -40, line width 3 gives X1 = 57 and X2 = 103. With both
+                    ' sizes negative the Y ends are ordered the same way. Case 2 has no sign
+                    ' block afterwards.
                     Case 2
                         If sigDrawPictureSizeWidth(j) >= 0 And sigDrawPictureSizeHeight(j) >= 0 Then
                             sngDraw1RegionX2 = CSng(sigPictureDrawStartPositionX(j) + sigDrawPictureSizeWidth(j) + sigLineWidth(j))
@@ -305,20 +305,20 @@ Partial Public Class BeginDrawForm
                             sngDraw1RegionX1 = CSng(sigPictureDrawStartPositionX(j) - sigLineWidth(j))
                             sngDraw1RegionY2 = CSng(sigPictureDrawStartPositiony(j) + sigLineWidth(j) * 2)
                         ElseIf sigDrawPictureSizeWidth(j) < 0 And sigDrawPictureSizeHeight(j) >= 0 Then
-                            sngDraw1RegionX1 = CSng(sigPictureDrawStartPositionX(j) + sigLineWidth(j))
+                            sngDraw1RegionX2 = CSng(sigPictureDrawStartPositionX(j) + sigLineWidth(j))
                             sngDraw1RegionY2 = CSng(sigPictureDrawStartPositiony(j) + sigDrawPictureSizeHeight(j) + sigLineWidth(j))
-                            sngDraw1RegionX2 = CSng(sigPictureDrawStartPositionX(j) + sigDrawPictureSizeWidth(j) - sigLineWidth(j))
+                            sngDraw1RegionX1 = CSng(sigPictureDrawStartPositionX(j) + sigDrawPictureSizeWidth(j) - sigLineWidth(j))
                             sngDraw1RegionY1 = CSng(sigPictureDrawStartPositiony(j) - sigLineWidth(j))
                         ElseIf sigDrawPictureSizeWidth(j) < 0 And sigDrawPictureSizeHeight(j) < 0 Then
-                            sngDraw1RegionX1 = CSng(sigPictureDrawStartPositionX(j) + sigLineWidth(j))
-                            sngDraw1RegionY1 = CSng(sigPictureDrawStartPositiony(j) + sigLineWidth(j))
-                            sngDraw1RegionX2 = CSng(sigPictureDrawStartPositionX(j) + sigDrawPictureSizeWidth(j) - sigLineWidth(j))
-                            sngDraw1RegionY2 = CSng(sigPictureDrawStartPositiony(j) + sigDrawPictureSizeHeight(j) - sigLineWidth(j))
+                            sngDraw1RegionX2 = CSng(sigPictureDrawStartPositionX(j) + sigLineWidth(j))
+                            sngDraw1RegionY2 = CSng(sigPictureDrawStartPositiony(j) + sigLineWidth(j))
+                            sngDraw1RegionX1 = CSng(sigPictureDrawStartPositionX(j) + sigDrawPictureSizeWidth(j) - sigLineWidth(j))
+                            sngDraw1RegionY1 = CSng(sigPictureDrawStartPositiony(j) + sigDrawPictureSizeHeight(j) - sigLineWidth(j))
                         End If
 
-                        ' Case 2's caps and floors act on the ends as they are. When the ends are
-                        ' reversed, X2 holds the smaller value and can stay negative: x = 10,
-                        ' width -40, line width 3 gives X1 = 13 and X2 = -33.
+                        ' Case 2's caps and floors act on the ends as they are. With a negative
+                        ' width X1 holds the smaller value and is floored: x = 10, width -40,
+                        ' line width 3 gives X1 = 0 and X2 = 13.
                         If sngDraw1RegionX2 > intActiveFormW Then
                             sngDraw1RegionX2 = intActiveFormW
                         End If
@@ -535,15 +535,15 @@ Partial Public Class BeginDrawForm
                             sngDraw2RegionX1 = CSng(sigPictureDrawStartPositionX(k) - sigLineWidth(k))
                             sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(k) + sigLineWidth(k) * 2)
                         ElseIf sigDrawPictureSizeWidth(k) < 0 And sigDrawPictureSizeHeight(k) >= 0 Then
-                            sngDraw2RegionX1 = CSng(sigPictureDrawStartPositionX(k) + sigLineWidth(k))
+                            sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(k) + sigLineWidth(k))
                             sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(k) + sigDrawPictureSizeHeight(k) + sigLineWidth(k))
-                            sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(k) + sigDrawPictureSizeWidth(k) - sigLineWidth(k))
+                            sngDraw2RegionX1 = CSng(sigPictureDrawStartPositionX(k) + sigDrawPictureSizeWidth(k) - sigLineWidth(k))
                             sngDraw2RegionY1 = CSng(sigPictureDrawStartPositiony(k) - sigLineWidth(k))
                         ElseIf sigDrawPictureSizeWidth(k) < 0 And sigDrawPictureSizeHeight(k) < 0 Then
-                            sngDraw2RegionX1 = CSng(sigPictureDrawStartPositionX(k) + sigLineWidth(k))
-                            sngDraw2RegionY1 = CSng(sigPictureDrawStartPositiony(k) + sigLineWidth(k))
-                            sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(k) + sigDrawPictureSizeWidth(k) - sigLineWidth(k))
-                            sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(k) + sigDrawPictureSizeHeight(k) - sigLineWidth(k))
+                            sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(k) + sigLineWidth(k))
+                            sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(k) + sigLineWidth(k))
+                            sngDraw2RegionX1 = CSng(sigPictureDrawStartPositionX(k) + sigDrawPictureSizeWidth(k) - sigLineWidth(k))
+                            sngDraw2RegionY1 = CSng(sigPictureDrawStartPositiony(k) + sigDrawPictureSizeHeight(k) - sigLineWidth(k))
                         End If
 
                         If sngDraw2RegionX2 > intActiveFormW Then
@@ -620,8 +620,8 @@ Partial Public Class BeginDrawForm
                 End Select
                 ' Two boxes count as overlapping unless one lies wholly past the other on some
                 ' axis. The tests are strict, so boxes that only touch still join the same row:
-                ' Draw1 X2 = 50 and Draw2 X1 = 50 count as overlapping. An inverted box from Case
-                ' 2, or from a zero size, is compared as it stands without reordering.
+                ' Draw1 X2 = 50 and Draw2 X1 = 50 count as overlapping. An inverted box from a
+                ' zero size is compared as it stands without reordering.
                 If sngDraw1RegionX1 > sngDraw2RegionX2 Or sngDraw2RegionX1 > sngDraw1RegionX2 Or sngDraw1RegionY1 > sngDraw2RegionY2 Or sngDraw2RegionY1 > sngDraw1RegionY2 Then
                 Else
                     ' Each overlapping k goes into the next free column of row j.
@@ -652,10 +652,12 @@ Partial Public Class BeginDrawForm
             For j = 0 To intLength - 1
                 '如果没有第1-r个相当于没有数组元素
                 If intCount(j) = 0 Then
-                    a = False
+                    ' A row holding only its own picture has nothing to merge.
                 Else
                     '否则遍历一层  对于每个元素
                     For k = j + 1 To intLength - 1
+                        ' Rows at or past intLength are leftovers from shifting and are not compared.
+                        If k > intLength - 1 Then Exit For
                         ' This looks for any index present in both rows j and k.
                         For l = 0 To intCount(j)
                             ' m runs over row k from column 0, so row k's own picture can be the
@@ -741,7 +743,7 @@ break:
 
                 ' Every picture is drawn on its own, regardless of group. This loop runs to
                 ' intPictureCount, not intLength, and its box rules repeat those of the overlap
-                ' pass, including Case 2's reversed ends.
+                ' pass.
                 For j = 0 To intPictureCount - 1
                     Select Case intContainType(j)
                         Case 1
@@ -881,15 +883,15 @@ break:
                                 sngDraw2RegionX1 = CSng(sigPictureDrawStartPositionX(j) - sigLineWidth(j))
                                 sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(j) + sigLineWidth(j) * 2)
                             ElseIf sigDrawPictureSizeWidth(j) < 0 And sigDrawPictureSizeHeight(j) >= 0 Then
-                                sngDraw2RegionX1 = CSng(sigPictureDrawStartPositionX(j) + sigLineWidth(j))
+                                sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(j) + sigLineWidth(j))
                                 sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(j) + sigDrawPictureSizeHeight(j) + sigLineWidth(j))
-                                sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(j) + sigDrawPictureSizeWidth(j) - sigLineWidth(j))
+                                sngDraw2RegionX1 = CSng(sigPictureDrawStartPositionX(j) + sigDrawPictureSizeWidth(j) - sigLineWidth(j))
                                 sngDraw2RegionY1 = CSng(sigPictureDrawStartPositiony(j) - sigLineWidth(j))
                             ElseIf sigDrawPictureSizeWidth(j) < 0 And sigDrawPictureSizeHeight(j) < 0 Then
-                                sngDraw2RegionX1 = CSng(sigPictureDrawStartPositionX(j) + sigLineWidth(j))
-                                sngDraw2RegionY1 = CSng(sigPictureDrawStartPositiony(j) + sigLineWidth(j))
-                                sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(j) + sigDrawPictureSizeWidth(j) - sigLineWidth(j))
-                                sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(j) + sigDrawPictureSizeHeight(j) - sigLineWidth(j))
+                                sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(j) + sigLineWidth(j))
+                                sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(j) + sigLineWidth(j))
+                                sngDraw2RegionX1 = CSng(sigPictureDrawStartPositionX(j) + sigDrawPictureSizeWidth(j) - sigLineWidth(j))
+                                sngDraw2RegionY1 = CSng(sigPictureDrawStartPositiony(j) + sigDrawPictureSizeHeight(j) - sigLineWidth(j))
                             End If
 
                             If sngDraw2RegionX2 > intActiveFormW Then
@@ -964,9 +966,9 @@ break:
                             End If
 
                     End Select
-                    ' A box with negative extent on either axis is skipped. This covers Case 2
-                    ' with a negative size and the zero-size cases left inverted. A box with zero
-                    ' extent is still passed on. Corners and extents are scaled by intAccurance
+                    ' A box with negative extent on either axis is skipped. This covers the
+                    ' zero-size cases left inverted. A box with zero extent is still passed on.
+                    ' Corners and extents are scaled by intAccurance
                     ' and then converted with CInt, which rounds halves to even: with intAccurance
                     ' = 2, X1 = 1.25 gives 2.5 and then 2. The Y extent is passed before the X
                     ' extent.
@@ -999,7 +1001,7 @@ break:
                     ' included.
                     For k = 0 To intCount(j)
                         ' intFirst(j, k) is the picture index. Its box uses the rules of the
-                        ' overlap pass, apart from Case 2 with a negative width.
+                        ' overlap pass.
                         Select Case intContainType(intFirst(j, k))
                             Case 1
                                 sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(intFirst(j, k)) + sigDrawPictureSizeWidth(intFirst(j, k)))
@@ -1127,11 +1129,9 @@ break:
                                 End If
                             ' In the bounds pass, Case 2 orders its ends when the width is
                             ' negative. For x = 100, width -40, line width 3 it gives X1 = 57 and
-                            ' X2 = 103, whereas the overlap and draw passes give X1 = 103 and X2 =
-                            ' 57. The branch with a nonnegative width and a negative height still
-                            ' uses the doubled vertical margin. As a result, a group's bounds can
-                            ' include a Case 2 picture whose box the draw pass skipped as
-                            ' inverted.
+                            ' X2 = 103, as the overlap and draw passes also do. The branch with a
+                            ' nonnegative width and a negative height still uses the doubled
+                            ' vertical margin.
                             Case 2
                                 If sigDrawPictureSizeWidth(intFirst(j, k)) >= 0 And sigDrawPictureSizeHeight(intFirst(j, k)) >= 0 Then
                                     sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(intFirst(j, k)) + sigDrawPictureSizeWidth(intFirst(j, k)) + sigLineWidth(intFirst(j, k)))
@@ -1395,15 +1395,15 @@ break:
                                 sngDraw2RegionX1 = CSng(sigPictureDrawStartPositionX(j) - sigLineWidth(j))
                                 sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(j) + sigLineWidth(j) * 2)
                             ElseIf sigDrawPictureSizeWidth(j) < 0 And sigDrawPictureSizeHeight(j) >= 0 Then
-                                sngDraw2RegionX1 = CSng(sigPictureDrawStartPositionX(j) + sigLineWidth(j))
+                                sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(j) + sigLineWidth(j))
                                 sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(j) + sigDrawPictureSizeHeight(j) + sigLineWidth(j))
-                                sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(j) + sigDrawPictureSizeWidth(j) - sigLineWidth(j))
+                                sngDraw2RegionX1 = CSng(sigPictureDrawStartPositionX(j) + sigDrawPictureSizeWidth(j) - sigLineWidth(j))
                                 sngDraw2RegionY1 = CSng(sigPictureDrawStartPositiony(j) - sigLineWidth(j))
                             ElseIf sigDrawPictureSizeWidth(j) < 0 And sigDrawPictureSizeHeight(j) < 0 Then
-                                sngDraw2RegionX1 = CSng(sigPictureDrawStartPositionX(j) + sigLineWidth(j))
-                                sngDraw2RegionY1 = CSng(sigPictureDrawStartPositiony(j) + sigLineWidth(j))
-                                sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(j) + sigDrawPictureSizeWidth(j) - sigLineWidth(j))
-                                sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(j) + sigDrawPictureSizeHeight(j) - sigLineWidth(j))
+                                sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(j) + sigLineWidth(j))
+                                sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(j) + sigLineWidth(j))
+                                sngDraw2RegionX1 = CSng(sigPictureDrawStartPositionX(j) + sigDrawPictureSizeWidth(j) - sigLineWidth(j))
+                                sngDraw2RegionY1 = CSng(sigPictureDrawStartPositiony(j) + sigDrawPictureSizeHeight(j) - sigLineWidth(j))
                             End If
 
                             If sngDraw2RegionX2 > intActiveFormW Then
@@ -1626,7 +1626,7 @@ break:
                                     sngDraw2RegionY2 = sigPictureDrawStartPositiony(intFirst(j, k))
                                 End If
                             ' Case 2 here matches the mode 0 bounds pass: the ends are ordered for
-                            ' a negative width, unlike in the draw pass above.
+                            ' a negative width.
                             Case 2
                                 If sigDrawPictureSizeWidth(intFirst(j, k)) >= 0 And sigDrawPictureSizeHeight(intFirst(j, k)) >= 0 Then
                                     sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(intFirst(j, k)) + sigDrawPictureSizeWidth(intFirst(j, k)) + sigLineWidth(intFirst(j, k)))
@@ -1639,15 +1639,15 @@ break:
                                     sngDraw2RegionX1 = CSng(sigPictureDrawStartPositionX(intFirst(j, k)) - sigLineWidth(intFirst(j, k)))
                                     sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(intFirst(j, k)) + sigLineWidth(intFirst(j, k)) * 2)
                                 ElseIf sigDrawPictureSizeWidth(intFirst(j, k)) < 0 And sigDrawPictureSizeHeight(intFirst(j, k)) >= 0 Then
-                                    sngDraw2RegionX1 = CSng(sigPictureDrawStartPositionX(intFirst(j, k)) + sigLineWidth(intFirst(j, k)))
+                                    sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(intFirst(j, k)) + sigLineWidth(intFirst(j, k)))
                                     sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(intFirst(j, k)) + sigDrawPictureSizeHeight(intFirst(j, k)) + sigLineWidth(intFirst(j, k)))
-                                    sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(intFirst(j, k)) + sigDrawPictureSizeWidth(intFirst(j, k)) - sigLineWidth(intFirst(j, k)))
+                                    sngDraw2RegionX1 = CSng(sigPictureDrawStartPositionX(intFirst(j, k)) + sigDrawPictureSizeWidth(intFirst(j, k)) - sigLineWidth(intFirst(j, k)))
                                     sngDraw2RegionY1 = CSng(sigPictureDrawStartPositiony(intFirst(j, k)) - sigLineWidth(intFirst(j, k)))
                                 ElseIf sigDrawPictureSizeWidth(intFirst(j, k)) < 0 And sigDrawPictureSizeHeight(intFirst(j, k)) < 0 Then
-                                    sngDraw2RegionX1 = CSng(sigPictureDrawStartPositionX(intFirst(j, k)) + sigLineWidth(intFirst(j, k)))
-                                    sngDraw2RegionY1 = CSng(sigPictureDrawStartPositiony(intFirst(j, k)) + sigLineWidth(intFirst(j, k)))
-                                    sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(intFirst(j, k)) + sigDrawPictureSizeWidth(intFirst(j, k)) - sigLineWidth(intFirst(j, k)))
-                                    sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(intFirst(j, k)) + sigDrawPictureSizeHeight(intFirst(j, k)) - sigLineWidth(intFirst(j, k)))
+                                    sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(intFirst(j, k)) + sigLineWidth(intFirst(j, k)))
+                                    sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(intFirst(j, k)) + sigLineWidth(intFirst(j, k)))
+                                    sngDraw2RegionX1 = CSng(sigPictureDrawStartPositionX(intFirst(j, k)) + sigDrawPictureSizeWidth(intFirst(j, k)) - sigLineWidth(intFirst(j, k)))
+                                    sngDraw2RegionY1 = CSng(sigPictureDrawStartPositiony(intFirst(j, k)) + sigDrawPictureSizeHeight(intFirst(j, k)) - sigLineWidth(intFirst(j, k)))
                                 End If
 
                                 If sngDraw2RegionX2 > intActiveFormW Then
