@@ -93,6 +93,7 @@ Partial Public Class BeginDrawForm
                             tbarBlack.Enabled = True
                             labBlack.Visible = True
                             tsbSendOffLineData.Enabled = True
+                            grp.Dispose()
                             SendPictureData.Abort()
                             Exit Function
                         End If
@@ -107,6 +108,7 @@ Partial Public Class BeginDrawForm
                             tbarBlack.Enabled = True
                             labBlack.Visible = True
                             tsbSendOffLineData.Enabled = True
+                            grp.Dispose()
                             SendPictureData.Abort()
                             Exit Function
                         End If
@@ -125,7 +127,7 @@ Partial Public Class BeginDrawForm
                 End Select
 
 
-                bitmapWholeBlackPicture = New Bitmap(500, 500)
+                bitmapWholeBlackPicture.Dispose()
 
                 ' The picture is cloned because sent pixels are painted red below. The clone
                 ' keeps Data.bitmapWholeBlackActivePicture unmarked for the next run.
@@ -480,6 +482,7 @@ Partial Public Class BeginDrawForm
                             tbarBlack.Enabled = True
                             labBlack.Visible = True
                             tsbSendOffLineData.Enabled = True
+                            grp.Dispose()
                             SendPictureData.Abort()
                             Exit Function
                         End If
@@ -494,6 +497,7 @@ Partial Public Class BeginDrawForm
                             tbarBlack.Enabled = True
                             labBlack.Visible = True
                             tsbSendOffLineData.Enabled = True
+                            grp.Dispose()
                             SendPictureData.Abort()
                             Exit Function
                         End If
@@ -509,7 +513,7 @@ Partial Public Class BeginDrawForm
                 End Select
 
 
-                bitmapWholeGrayPicture = New Bitmap(500, 500)
+                bitmapWholeGrayPicture.Dispose()
 
                 ' Cloned for the same reason as in mode 0: the red marks must not reach the
                 ' stored gray picture.
@@ -1010,7 +1014,7 @@ Partial Public Class BeginDrawForm
                             ' positive sweep runs clockwise. That matches the clockwise G02
                             ' once Y is flipped. Radians become degrees with 3.14 for π, so 1
                             ' radian gives about 57.3°.
-                            Dim penArc As New Pen(Brushes.Orange)
+                            Dim penArc As Pen = Pens.Orange
                             Dim rr As Single = Sqrt(Data.strGRBLCommand(lngCount).I * Data.strGRBLCommand(lngCount).I + Data.strGRBLCommand(lngCount).J * Data.strGRBLCommand(lngCount).J)
 
                             If Data.strGRBLCommand(lngCount).I < 0 And Data.strGRBLCommand(lngCount).J < 0 Then
@@ -1156,7 +1160,7 @@ Partial Public Class BeginDrawForm
                             ' G03 is drawn the other way round. The arc starts at the end
                             ' point's screen angle and sweeps clockwise back to the start,
                             ' which traces the same counter-clockwise path.
-                            Dim penArc As New Pen(Brushes.Orange)
+                            Dim penArc As Pen = Pens.Orange
                             Dim rr As Single = Sqrt(Data.strGRBLCommand(lngCount).I * Data.strGRBLCommand(lngCount).I + Data.strGRBLCommand(lngCount).J * Data.strGRBLCommand(lngCount).J)
 
                             If Data.strGRBLCommand(lngCount).I < 0 And Data.strGRBLCommand(lngCount).J < 0 Then
