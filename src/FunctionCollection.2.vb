@@ -307,9 +307,11 @@ Partial Module FunctionCollection
             sigWidth = sigDrawPictureSizeWidth(intSelectedPictureCount(0))
             For i = 0 To intSelectedPictureTotal - 1
                 If sigTop > sigPictureDrawStartPositionX(intSelectedPictureCount(i)) Then
+                    sigWidth = sigWidth + sigTop - sigPictureDrawStartPositionX(intSelectedPictureCount(i))
                     sigTop = sigPictureDrawStartPositionX(intSelectedPictureCount(i))
                 End If
                 If sigLeft > sigPictureDrawStartPositiony(intSelectedPictureCount(i)) Then
+                    sigHeight = sigHeight + sigLeft - sigPictureDrawStartPositiony(intSelectedPictureCount(i))
                     sigLeft = sigPictureDrawStartPositiony(intSelectedPictureCount(i))
                 End If
                 ' Width and height grow to reach each item's right and bottom edge, measured from
@@ -337,9 +339,9 @@ Partial Module FunctionCollection
         Dim Gray As Long
         Dim DifBytes As Integer
 
-        Dim TestPicture As New Bitmap(500, 500)
-        ' The 500x500 bitmap is thrown away here; SourcePicture itself is locked, changed in place
-        ' and returned, so the caller's bitmap is altered.
+        Dim TestPicture As Bitmap
+        ' SourcePicture itself is locked, changed in place and returned, so the caller's bitmap is
+        ' altered.
         TestPicture = SourcePicture
 
         ' When the area reaches the right or bottom edge it is shrunk by one pixel, so the last
@@ -363,11 +365,11 @@ Partial Module FunctionCollection
         ' Scan0 at (0, 0).
         Bmd = TestPicture.LockBits(New Rectangle(Point.Empty, TestPicture.Size), Imaging.ImageLockMode.ReadWrite, TestPicture.PixelFormat)
         Dim ptr As IntPtr = Bmd.Scan0() + y * Bmd.Stride + x * 4
-        '表示整个图像数据的大小
-        Bytes = Bmd.Stride() * PlanHeight
-        ' 4096 is a multiple of 4 and Stride is always a multiple of 4, so no pixel is split
-        ' between chunks. Example: Stride 1200 and height 99 give 118800 bytes, that is 29 full
-        ' chunks and a last chunk of 16 bytes, so LOOPS is 30.
+        '表示一行图像数据的大小
+        Bytes = PlanWidth * 4
+        ' 4096 is a multiple of 4 and the row size is a multiple of 4, so no pixel is split
+        ' between chunks. Example: a row 1200 pixels wide gives 4800 bytes, that is 1 full
+        ' chunk and a last chunk of 704 bytes, so LOOPS is 2.
         DifBytes = 4096
         Dim LOOPS As Integer = Bytes \ DifBytes
         If Bytes Mod DifBytes <> 0 Then
@@ -378,6 +380,9 @@ Partial Module FunctionCollection
         '以下是读取u短时间灰度值
         Dim i As Integer
         Dim j As Integer
+        Dim intRow As Integer
+        For intRow = 0 To PlanHeight - 1
+        ptr = Bmd.Scan0() + (y + intRow) * Bmd.Stride() + x * 4
         For i = 0 To LOOPS - 1
             ' The remainder is an Integer, so And works bitwise with True (-1) and yields the
             ' remainder itself. The short path therefore runs only for the last chunk, and only
@@ -431,6 +436,7 @@ Partial Module FunctionCollection
                 Next
                 Runtime.InteropServices.Marshal.Copy(RGBValues, 0, ptr + (i * DifBytes), DifBytes)
             End If
+        Next
         Next
         ' Changes reach the bitmap only once it is unlocked.
         TestPicture.UnlockBits(Bmd)
