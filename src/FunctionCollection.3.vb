@@ -5,7 +5,7 @@ Partial Module FunctionCollection
     ''' changed in place and returned; with no As clause, the declared return type is Object.
     ''' </summary>
     Function Gray(ByVal SourcePicture As Bitmap, ByVal x As Integer, ByVal y As Integer, ByVal h As Integer, ByVal w As Integer)
-        Dim pic As New Bitmap(500, 500)
+        Dim pic As Bitmap
         ' From here on pic is the caller's bitmap, so every write below lands in SourcePicture
         ' itself.
         pic = SourcePicture
@@ -34,11 +34,11 @@ Partial Module FunctionCollection
 
         Dim Bytes As Integer = PicData.Stride * myh
 
-        ' Columns are the outer loop and rows the inner one. Stopping at w - 2 and h - 2 keeps the
-        ' neighbour reads in the second pass (i + 1 and j + 1) inside the locked rectangle. With w
-        ' or h below 2, neither loop runs.
-        For i As Integer = 0 To w - 2
-            For j As Integer = 0 To h - 2
+        ' Columns are the outer loop and rows the inner one. This pass covers the whole region. The
+        ' second pass stops at w - 2 and h - 2 to keep its neighbour reads (i + 1 and j + 1) inside
+        ' the locked rectangle. With w or h below 2, the second pass does not run.
+        For i As Integer = 0 To w - 1
+            For j As Integer = 0 To h - 1
                 ' Marshal.Copy only moves bytes between unmanaged memory and a managed array, so
                 ' each single-byte read or write goes through a one-element array.
                 Dim BytesCopy2(0) As Byte
@@ -74,8 +74,8 @@ Partial Module FunctionCollection
         ' Values 129 to 255 count as above the threshold; 0 to 128 do not.
         Dim ThresholdValue As Integer = 128
 
-        For i As Integer = 0 To w - 2
-            For j As Integer = 0 To h - 2
+        For j As Integer = 0 To h - 2
+            For i As Integer = 0 To w - 2
                 Dim BytesCopy2(0) As Byte
                 BytesCopy2(0) = 0
                 Dim buffer2 As Byte()
@@ -404,6 +404,21 @@ Partial Module FunctionCollection
                 Runtime.InteropServices.Marshal.Copy(buffer5, 0, CType(PicPtr + PicData.Stride * j + i * 4 + 1, IntPtr), 1)
                 buffer5(0) = avg3
                 Runtime.InteropServices.Marshal.Copy(buffer5, 0, CType(PicPtr + PicData.Stride * j + i * 4 + 2, IntPtr), 1)
+            Next
+        Next
+
+        ' The last column and row of the region have no right or lower neighbour, so they are set
+        ' to black or white here without passing on any error.
+        For j As Integer = 0 To h - 1
+            For i As Integer = 0 To w - 1
+                If i = w - 1 OrElse j = h - 1 Then
+                    Dim edge(0) As Byte
+                    Runtime.InteropServices.Marshal.Copy(CType(PicPtr + PicData.Stride * j + i * 4, IntPtr), edge, 0, 1)
+                    If edge(0) > ThresholdValue Then edge(0) = 0 Else edge(0) = 255
+                    Runtime.InteropServices.Marshal.Copy(edge, 0, CType(PicPtr + PicData.Stride * j + i * 4, IntPtr), 1)
+                    Runtime.InteropServices.Marshal.Copy(edge, 0, CType(PicPtr + PicData.Stride * j + i * 4 + 1, IntPtr), 1)
+                    Runtime.InteropServices.Marshal.Copy(edge, 0, CType(PicPtr + PicData.Stride * j + i * 4 + 2, IntPtr), 1)
+                End If
             Next
         Next
 
