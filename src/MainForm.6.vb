@@ -86,6 +86,8 @@ Partial Public Class MainForm
                                 textString(lineCount)(singleLineWordCount) = New Bitmap(10, 10)
                                 textLine(lineCount) = textLine(lineCount) & Data.strTextString(i)(xx)
                                 g_W = Graphics.FromImage(textString(lineCount)(singleLineWordCount))
+                                g_W.Dispose()
+                                textString(lineCount)(singleLineWordCount).Dispose()
                                 Dim stringsize As Drawing.SizeF = g.MeasureString(Data.strTextString(i)(xx), newfont)
                                 textString(lineCount)(singleLineWordCount) = New Bitmap(CInt(stringsize.Width), CInt(stringsize.Height))
                                 g_W = Graphics.FromImage(textString(lineCount)(singleLineWordCount))
@@ -97,13 +99,14 @@ Partial Public Class MainForm
                                     g_W.Clear(Color.Black)
                                     g_W.DrawString(Data.strTextString(i)(xx), newfont, Brushes.White, New Point(0, 0))
                                 End If
+                                g_W.Dispose()
                                 singleLineWordCount += 1
                             Else
                                 lineCount += 1
                                 ' A line with no characters never becomes the longest.
                                 If singleLineWordCount > 0 Then
                                     If mostWordLine = 0 Then
-                                        If Encoding.Default.GetByteCount(textLine(lineCount - 1)) > Encoding.Default.GetByteCount(textLine(mostWordLine)) Then
+                                        If Encoding.Default.GetByteCount(textLine(lineCount - 1)) > Encoding.Default.GetByteCount(textLine(mostWordLine) & "") Then
                                             maxWord = singleLineWordCount
                                             mostWordLine = lineCount
                                         End If
@@ -132,7 +135,7 @@ Partial Public Class MainForm
                         Else
                             If mostWordLine = 0 Then
                                 If singleLineWordCount > 0 Then
-                                    If Encoding.Default.GetByteCount(textLine(lineCount)) > Encoding.Default.GetByteCount(textLine(mostWordLine)) Then
+                                    If Encoding.Default.GetByteCount(textLine(lineCount)) > Encoding.Default.GetByteCount(textLine(mostWordLine) & "") Then
                                         maxWord = singleLineWordCount
                                         mostWordLine = lineCount
                                     End If
@@ -148,13 +151,13 @@ Partial Public Class MainForm
                         g_W.Dispose()
 
                         ' Width of the longest line: each character after the first adds its width
-                        ' plus intWordDis percent of it as the gap before it. Example: three 20 px
+                        ' plus intWordDis percent of the character before it as the gap. Example: three 20 px
                         ' glyphs with intWordDis 50 give 20 + 30 + 30 = 80, and sigTextWidthPro
                         ' 1.5 then gives 120. The line was chosen by byte count, so this is that
                         ' line's width, not a pixel measure of every line.
                         For yy As Integer = 0 To textString(mostWordLine).Length - 1
                             If yy <> 0 Then
-                                fontWidth2 = textString(mostWordLine)(yy).Width + fontWidth2 + textString(mostWordLine)(yy).Width * Data.intWordDis(i) / 100
+                                fontWidth2 = textString(mostWordLine)(yy).Width + fontWidth2 + textString(mostWordLine)(yy - 1).Width * Data.intWordDis(i) / 100
                             Else
                                 fontWidth2 = textString(mostWordLine)(yy).Width + fontWidth2
                             End If
@@ -183,6 +186,7 @@ Partial Public Class MainForm
                             ' Alignment codes: 0 left, 2 center, 1 right.
                             Case 0
                                 '左对齐
+                                g_W.Dispose()
                                 Data.bitmapActivePicture(i) = New Bitmap(fontWidth2, stringLines2)
                                 g_W = Graphics.FromImage(Data.bitmapActivePicture(i))
                                 If Data.bolTextOpposite(i) Then
@@ -208,25 +212,25 @@ Partial Public Class MainForm
                                                 Case Is = 3
                                                     '上划线
                                                     If Not Data.bolTextOpposite(i) Then
-                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 25), oldx, ny + CInt(fontHeight / 2), nx, ny + CInt(fontHeight / 2))
+                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 25), oldx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), nx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
                                                     Else
-                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 25), oldx, ny + CInt(fontHeight / 2), nx, ny + CInt(fontHeight / 2))
+                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 25), oldx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), nx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
                                                     End If
                                                 Case Is = 2
                                                     '镂空
                                                     If Not Data.bolTextOpposite(i) Then
-                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 25), oldx, ny + CInt(fontHeight / 2), nx, ny + CInt(fontHeight / 2))
-                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 23), oldx, ny + CInt(fontHeight * 4 / 5), nx, ny + CInt(fontHeight * 4 / 5))
+                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 25), oldx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), nx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
+                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 23), oldx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), nx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
                                                     Else
-                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 25), oldx, ny + CInt(fontHeight / 2), nx, ny + CInt(fontHeight / 2))
-                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 23), oldx, ny + CInt(fontHeight * 4 / 5), nx, ny + CInt(fontHeight * 4 / 5))
+                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 25), oldx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), nx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
+                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 23), oldx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), nx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
                                                     End If
                                                 Case Is = 1
                                                     '底划线
                                                     If Not Data.bolTextOpposite(i) Then
-                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 23), oldx, ny + CInt(fontHeight * 4 / 5), nx, ny + CInt(fontHeight * 4 / 5))
+                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 23), oldx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), nx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
                                                     Else
-                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 23), oldx, ny + CInt(fontHeight * 4 / 5), nx, ny + CInt(fontHeight * 4 / 5))
+                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 23), oldx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), nx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
                                                     End If
                                             End Select
                                         Next
@@ -242,6 +246,7 @@ Partial Public Class MainForm
                                 Next
                             Case 2
                                 '居中
+                                g_W.Dispose()
                                 Data.bitmapActivePicture(i) = New Bitmap(fontWidth2, stringLines2)
                                 g_W = Graphics.FromImage(Data.bitmapActivePicture(i))
                                 If Data.bolTextOpposite(i) Then
@@ -260,7 +265,7 @@ Partial Public Class MainForm
                                             If y = 0 Then
                                                 longx = textString(x)(y).Width * Data.sigTextWidthPro(i) + longx
                                             Else
-                                                longx = textString(x)(y).Width * Data.sigTextWidthPro(i) + textString(x)(y).Width * Data.intWordDis(i) / 100 * Data.sigTextWidthPro(i) + longx
+                                                longx = textString(x)(y).Width * Data.sigTextWidthPro(i) + textString(x)(y - 1).Width * Data.intWordDis(i) / 100 * Data.sigTextWidthPro(i) + longx
                                             End If
                                         Next
                                         ' Example: fontWidth2 120 and longx 60 start the line at
@@ -274,25 +279,25 @@ Partial Public Class MainForm
                                                 Case Is = 3
                                                     '上划线
                                                     If Not Data.bolTextOpposite(i) Then
-                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 25), oldx, zoomy + CInt(fontHeight / 2), zoomx, zoomy + CInt(fontHeight / 2))
+                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 25), oldx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), zoomx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
                                                     Else
-                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 25), oldx, zoomy + CInt(fontHeight / 2), zoomx, zoomy + CInt(fontHeight / 2))
+                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 25), oldx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), zoomx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
                                                     End If
                                                 Case Is = 2
                                                     '镂空
                                                     If Not Data.bolTextOpposite(i) Then
-                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 25), oldx, zoomy + CInt(fontHeight / 2), zoomx, zoomy + CInt(fontHeight / 2))
-                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 23), oldx, zoomy + CInt(fontHeight * 4 / 5), zoomx, zoomy + CInt(fontHeight * 4 / 5))
+                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 25), oldx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), zoomx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
+                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 23), oldx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), zoomx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
                                                     Else
-                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 25), oldx, zoomy + CInt(fontHeight / 2), zoomx, zoomy + CInt(fontHeight / 2))
-                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 23), oldx, zoomy + CInt(fontHeight * 4 / 5), zoomx, zoomy + CInt(fontHeight * 4 / 5))
+                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 25), oldx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), zoomx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
+                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 23), oldx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), zoomx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
                                                     End If
                                                 Case Is = 1
                                                     '底划线
                                                     If Not Data.bolTextOpposite(i) Then
-                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 23), oldx, zoomy + CInt(fontHeight * 4 / 5), zoomx, zoomy + CInt(fontHeight * 4 / 5))
+                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 23), oldx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), zoomx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
                                                     Else
-                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 23), oldx, zoomy + CInt(fontHeight * 4 / 5), zoomx, zoomy + CInt(fontHeight * 4 / 5))
+                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 23), oldx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), zoomx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
                                                     End If
                                             End Select
                                         Next
@@ -305,6 +310,7 @@ Partial Public Class MainForm
                                 Next
                             Case 1
                                 '右对齐
+                                g_W.Dispose()
                                 Data.bitmapActivePicture(i) = New Bitmap(fontWidth2, stringLines2)
                                 g_W = Graphics.FromImage(Data.bitmapActivePicture(i))
                                 If Data.bolTextOpposite(i) Then
@@ -320,7 +326,7 @@ Partial Public Class MainForm
                                             If y = 0 Then
                                                 longx = textString(x)(y).Width * Data.sigTextWidthPro(i) + longx
                                             Else
-                                                longx = textString(x)(y).Width * Data.sigTextWidthPro(i) + textString(x)(y).Width * Data.intWordDis(i) / 100 * Data.sigTextWidthPro(i) + longx
+                                                longx = textString(x)(y).Width * Data.sigTextWidthPro(i) + textString(x)(y - 1).Width * Data.intWordDis(i) / 100 * Data.sigTextWidthPro(i) + longx
                                             End If
                                         Next
                                         ' Puts the right edge of the last glyph on the bitmap's
@@ -335,25 +341,25 @@ Partial Public Class MainForm
                                                 Case Is = 3
                                                     '上划线
                                                     If Not Data.bolTextOpposite(i) Then
-                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 25), oldx, yx + CInt(fontHeight / 2), xy, yx + CInt(fontHeight / 2))
+                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 25), oldx, yx + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), xy, yx + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
                                                     Else
-                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 25), oldx, yx + CInt(fontHeight / 2), xy, yx + CInt(fontHeight / 2))
+                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 25), oldx, yx + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), xy, yx + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
                                                     End If
                                                 Case Is = 2
                                                     '镂空
                                                     If Not Data.bolTextOpposite(i) Then
-                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 25), oldx, yx + CInt(fontHeight / 2), xy, yx + CInt(fontHeight / 2))
-                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 23), oldx, yx + CInt(fontHeight * 4 / 5), xy, yx + CInt(fontHeight * 4 / 5))
+                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 25), oldx, yx + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), xy, yx + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
+                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 23), oldx, yx + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), xy, yx + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
                                                     Else
-                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 25), oldx, yx + CInt(fontHeight / 2), xy, yx + CInt(fontHeight / 2))
-                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 23), oldx, yx + CInt(fontHeight * 4 / 5), xy, yx + CInt(fontHeight * 4 / 5))
+                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 25), oldx, yx + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), xy, yx + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
+                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 23), oldx, yx + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), xy, yx + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
                                                     End If
                                                 Case Is = 1
                                                     '底划线
                                                     If Not Data.bolTextOpposite(i) Then
-                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 23), oldx, yx + CInt(fontHeight * 4 / 5), xy, yx + CInt(fontHeight * 4 / 5))
+                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 23), oldx, yx + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), xy, yx + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
                                                     Else
-                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 23), oldx, yx + CInt(fontHeight * 4 / 5), xy, yx + CInt(fontHeight * 4 / 5))
+                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 23), oldx, yx + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), xy, yx + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
                                                     End If
                                             End Select
                                         Next
@@ -366,6 +372,13 @@ Partial Public Class MainForm
                                 Next
                         End Select
                         g_W.Dispose()
+                        For Each bitmapLine As Bitmap() In textString
+                            If bitmapLine IsNot Nothing Then
+                                For Each bitmapCharacter As Bitmap In bitmapLine
+                                    bitmapCharacter.Dispose()
+                                Next
+                            End If
+                        Next
                     ElseIf Data.intTextType(i) = 1 Then
                         Dim np As New TextOnPath
                         Dim textonpath As New GraphicsPath
@@ -496,7 +509,7 @@ Partial Public Class MainForm
                     ElseIf Data.sizePictureSize(i).Width < 0 And Data.sizePictureSize(i).Height > 0 Then
                         g.DrawEllipse(New Pen(Brushes.Black, FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigLineWidth(i))), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositionX(i) - Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositiony(i) + Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeWidth(i) + Data.sigLineWidth(i)), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeHeight(i) - Data.sigLineWidth(i)))
                     ElseIf Data.sizePictureSize(i).Width > 0 And Data.sizePictureSize(i).Height < 0 Then
-                        g.DrawEllipse(New Pen(Brushes.Black, FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigLineWidth(i))), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositionX(i) + Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositiony(i) - Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeWidth(i) + Data.sigLineWidth(i)), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeHeight(i) - Data.sigLineWidth(i)))
+                        g.DrawEllipse(New Pen(Brushes.Black, FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigLineWidth(i))), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositionX(i) + Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositiony(i) - Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeWidth(i) - Data.sigLineWidth(i)), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeHeight(i) + Data.sigLineWidth(i)))
                     ElseIf Data.sizePictureSize(i).Width < 0 And Data.sizePictureSize(i).Height < 0 Then
                         g.DrawEllipse(New Pen(Brushes.Black, FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigLineWidth(i))), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositionX(i) - Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositiony(i) - Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeWidth(i) + Data.sigLineWidth(i)), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeHeight(i) + Data.sigLineWidth(i)))
                     End If
