@@ -139,6 +139,7 @@ Partial Public Class BeginDrawForm
             End If
         Loop
         hTimer.Dispose()
+        If intSeriesStatue = 0 Then intSendDataTime = 0
         Return intSeriesStatue = 0
     End Function
     ' 单条命令（同 MachionControlForm 各发送函数）：失败则提示，并把状态复位

@@ -160,8 +160,7 @@ Public Class MachionControlForm
                     intSendDataTime = intSendDataTime + 1
                 End If
                 ' After three resends the exchange is abandoned with status 1, which callers treat
-                ' as failure. intSendDataTime is cleared only here, not on success, so resends
-                ' left from earlier commands count toward this limit.
+                ' as failure. intSendDataTime is cleared here and on success.
                 If intSendDataTime >= 3 Then
                     ReportingTimer.Dispose()
                     intSendDataTime = 0
@@ -177,6 +176,7 @@ Public Class MachionControlForm
                 Return False
             ElseIf intSeriesStatue = 0 Then
                 ReportingTimer.Dispose()
+                intSendDataTime = 0
                 Return True
             End If
         Else

@@ -563,6 +563,7 @@ Partial Public Class MainForm
             ElseIf intSeriesStatue = 0 Then
 
                 aTimer.Dispose()
+                intSendDataTime = 0
 
             End If
 

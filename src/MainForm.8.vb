@@ -267,6 +267,7 @@ Partial Public Class MainForm
                 Return False
             ElseIf intSeriesStatue = 0 Then
                 Timer1.Dispose()
+                intSendDataTime = 0
                 Return True
             Else
 

@@ -226,6 +226,7 @@ Public Class SetMachionForm
             ElseIf intSeriesStatue = 0 Then
 
                 TimerItem.Dispose()
+                intSendDataTime = 0
                 Return True
             Else
 
@@ -328,6 +329,7 @@ Public Class SetMachionForm
                 Return False
             ElseIf intSeriesStatue = 0 Then
                 TimerItem.Dispose()
+                intSendDataTime = 0
                 Return True
             Else
                 Return False
