@@ -485,16 +485,16 @@ Partial Module FunctionCollection
                                             sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(tree) + sigLineWidth(tree) * 2
                                         Else
                                             If sigDrawPictureSizeWidth(tree) < 0 And sigDrawPictureSizeHeight(tree) >= 0 Then
-                                                sigMouseDownPictureDrawStartPositionX1 = sigPictureDrawStartPositionX(tree) + sigLineWidth(tree)
+                                                sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(tree) + sigLineWidth(tree)
                                                 sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(tree) + sigDrawPictureSizeHeight(tree) + sigLineWidth(tree)
-                                                sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(tree) + sigDrawPictureSizeWidth(tree) - sigLineWidth(tree)
+                                                sigMouseDownPictureDrawStartPositionX1 = sigPictureDrawStartPositionX(tree) + sigDrawPictureSizeWidth(tree) - sigLineWidth(tree)
                                                 sigMouseDownPictureDrawStartPositiony1 = sigPictureDrawStartPositiony(tree) - sigLineWidth(tree)
                                             Else
                                                 If sigDrawPictureSizeWidth(tree) < 0 And sigDrawPictureSizeHeight(tree) < 0 Then
-                                                    sigMouseDownPictureDrawStartPositionX1 = sigPictureDrawStartPositionX(tree) + sigLineWidth(tree)
-                                                    sigMouseDownPictureDrawStartPositiony1 = sigPictureDrawStartPositiony(tree) + sigLineWidth(tree)
-                                                    sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(tree) + sigDrawPictureSizeWidth(tree) - sigLineWidth(tree)
-                                                    sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(tree) + sigDrawPictureSizeHeight(tree) - sigLineWidth(tree)
+                                                    sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(tree) + sigLineWidth(tree)
+                                                    sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(tree) + sigLineWidth(tree)
+                                                    sigMouseDownPictureDrawStartPositionX1 = sigPictureDrawStartPositionX(tree) + sigDrawPictureSizeWidth(tree) - sigLineWidth(tree)
+                                                    sigMouseDownPictureDrawStartPositiony1 = sigPictureDrawStartPositiony(tree) + sigDrawPictureSizeHeight(tree) - sigLineWidth(tree)
                                                 End If
                                             End If
                                         End If
@@ -717,16 +717,16 @@ Partial Module FunctionCollection
                                             sigMouseDownPictureDrawStartPositionPY = sigPictureDrawStartPositiony(exm) + sigLineWidth(exm) * 2
                                         Else
                                             If sigDrawPictureSizeWidth(exm) < 0 And sigDrawPictureSizeHeight(exm) >= 0 Then
-                                                sigMouseDownPictureDrawStartPositionX = sigPictureDrawStartPositionX(exm) + sigLineWidth(exm)
+                                                sigMouseDownPictureDrawStartPositionPX = sigPictureDrawStartPositionX(exm) + sigLineWidth(exm)
                                                 sigMouseDownPictureDrawStartPositionPY = sigPictureDrawStartPositiony(exm) + sigDrawPictureSizeHeight(exm) + sigLineWidth(exm)
-                                                sigMouseDownPictureDrawStartPositionPX = sigPictureDrawStartPositionX(exm) + sigDrawPictureSizeWidth(exm) - sigLineWidth(exm)
+                                                sigMouseDownPictureDrawStartPositionX = sigPictureDrawStartPositionX(exm) + sigDrawPictureSizeWidth(exm) - sigLineWidth(exm)
                                                 sigMouseDownPictureDrawStartPositiony = sigPictureDrawStartPositiony(exm) - sigLineWidth(exm)
                                             Else
                                                 If sigDrawPictureSizeWidth(exm) < 0 And sigDrawPictureSizeHeight(exm) < 0 Then
-                                                    sigMouseDownPictureDrawStartPositionX = sigPictureDrawStartPositionX(exm) + sigLineWidth(exm)
-                                                    sigMouseDownPictureDrawStartPositiony = sigPictureDrawStartPositiony(exm) + sigLineWidth(exm)
-                                                    sigMouseDownPictureDrawStartPositionPX = sigPictureDrawStartPositionX(exm) + sigDrawPictureSizeWidth(exm) - sigLineWidth(exm)
-                                                    sigMouseDownPictureDrawStartPositionPY = sigPictureDrawStartPositiony(exm) + sigDrawPictureSizeHeight(exm) - sigLineWidth(exm)
+                                                    sigMouseDownPictureDrawStartPositionPX = sigPictureDrawStartPositionX(exm) + sigLineWidth(exm)
+                                                    sigMouseDownPictureDrawStartPositionPY = sigPictureDrawStartPositiony(exm) + sigLineWidth(exm)
+                                                    sigMouseDownPictureDrawStartPositionX = sigPictureDrawStartPositionX(exm) + sigDrawPictureSizeWidth(exm) - sigLineWidth(exm)
+                                                    sigMouseDownPictureDrawStartPositiony = sigPictureDrawStartPositiony(exm) + sigDrawPictureSizeHeight(exm) - sigLineWidth(exm)
                                                 End If
                                             End If
                                         End If
@@ -819,14 +819,15 @@ Partial Module FunctionCollection
                     Next
                     Dim change As Boolean
                     Dim falseGO As Boolean
+                    Dim again As Boolean
                     change = False
                     intLength = intPictureCount
-                    change = True
-                    ' change is set back to False after every merge and again at the exit check,
-                    ' so the While body completes in one pass. Groups merge as row i is compared
+                    again = True
+                    ' change marks a shared member and is cleared after every merge; again repeats
+                    ' the While until a pass makes no merge. Groups merge as row i is compared
                     ' with each later row in turn, and intLength ends as the number of groups.
-                    While change = True
-                        change = False
+                    While again = True
+                        again = False
                         For i As Integer = 0 To intLength - 1
                             ' A row with no extra members is not compared with later rows in this
                             ' pass. It can still be absorbed when an earlier row is compared with
@@ -841,6 +842,7 @@ Partial Module FunctionCollection
                                             ' j. The GoTo leaves both scans at the first match.
                                             If intFirst(i, k) = intFirst(j, l) Then
                                                 change = True
+                                                again = True
                                                 GoTo a
                                             End If
                                         Next
@@ -1060,16 +1062,16 @@ a1:
                                                 sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(pictureActiveCount) + sigLineWidth(pictureActiveCount) * 2
                                             Else
                                                 If sigDrawPictureSizeWidth(pictureActiveCount) < 0 And sigDrawPictureSizeHeight(pictureActiveCount) >= 0 Then
-                                                    sigMouseDownPictureDrawStartPositionX1 = sigPictureDrawStartPositionX(pictureActiveCount) + sigLineWidth(pictureActiveCount)
+                                                    sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(pictureActiveCount) + sigLineWidth(pictureActiveCount)
                                                     sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(pictureActiveCount) + sigDrawPictureSizeHeight(pictureActiveCount) + sigLineWidth(pictureActiveCount)
-                                                    sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(pictureActiveCount) + sigDrawPictureSizeWidth(pictureActiveCount) - sigLineWidth(pictureActiveCount)
+                                                    sigMouseDownPictureDrawStartPositionX1 = sigPictureDrawStartPositionX(pictureActiveCount) + sigDrawPictureSizeWidth(pictureActiveCount) - sigLineWidth(pictureActiveCount)
                                                     sigMouseDownPictureDrawStartPositiony1 = sigPictureDrawStartPositiony(pictureActiveCount) - sigLineWidth(pictureActiveCount)
                                                 Else
                                                     If sigDrawPictureSizeWidth(pictureActiveCount) < 0 And sigDrawPictureSizeHeight(pictureActiveCount) < 0 Then
-                                                        sigMouseDownPictureDrawStartPositionX1 = sigPictureDrawStartPositionX(pictureActiveCount) + sigLineWidth(pictureActiveCount)
-                                                        sigMouseDownPictureDrawStartPositiony1 = sigPictureDrawStartPositiony(pictureActiveCount) + sigLineWidth(pictureActiveCount)
-                                                        sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(pictureActiveCount) + sigDrawPictureSizeWidth(pictureActiveCount) - sigLineWidth(pictureActiveCount)
-                                                        sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(pictureActiveCount) + sigDrawPictureSizeHeight(pictureActiveCount) - sigLineWidth(pictureActiveCount)
+                                                        sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(pictureActiveCount) + sigLineWidth(pictureActiveCount)
+                                                        sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(pictureActiveCount) + sigLineWidth(pictureActiveCount)
+                                                        sigMouseDownPictureDrawStartPositionX1 = sigPictureDrawStartPositionX(pictureActiveCount) + sigDrawPictureSizeWidth(pictureActiveCount) - sigLineWidth(pictureActiveCount)
+                                                        sigMouseDownPictureDrawStartPositiony1 = sigPictureDrawStartPositiony(pictureActiveCount) + sigDrawPictureSizeHeight(pictureActiveCount) - sigLineWidth(pictureActiveCount)
                                                     End If
                                                 End If
                                             End If
@@ -1578,16 +1580,16 @@ a1:
                                                 sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(pictureActiveCount) + sigLineWidth(pictureActiveCount) * 2
                                             Else
                                                 If sigDrawPictureSizeWidth(pictureActiveCount) < 0 And sigDrawPictureSizeHeight(pictureActiveCount) >= 0 Then
-                                                    sigMouseDownPictureDrawStartPositionX1 = sigPictureDrawStartPositionX(pictureActiveCount) + sigLineWidth(pictureActiveCount)
+                                                    sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(pictureActiveCount) + sigLineWidth(pictureActiveCount)
                                                     sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(pictureActiveCount) + sigDrawPictureSizeHeight(pictureActiveCount) + sigLineWidth(pictureActiveCount)
-                                                    sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(pictureActiveCount) + sigDrawPictureSizeWidth(pictureActiveCount) - sigLineWidth(pictureActiveCount)
+                                                    sigMouseDownPictureDrawStartPositionX1 = sigPictureDrawStartPositionX(pictureActiveCount) + sigDrawPictureSizeWidth(pictureActiveCount) - sigLineWidth(pictureActiveCount)
                                                     sigMouseDownPictureDrawStartPositiony1 = sigPictureDrawStartPositiony(pictureActiveCount) - sigLineWidth(pictureActiveCount)
                                                 Else
                                                     If sigDrawPictureSizeWidth(pictureActiveCount) < 0 And sigDrawPictureSizeHeight(pictureActiveCount) < 0 Then
-                                                        sigMouseDownPictureDrawStartPositionX1 = sigPictureDrawStartPositionX(pictureActiveCount) + sigLineWidth(pictureActiveCount)
-                                                        sigMouseDownPictureDrawStartPositiony1 = sigPictureDrawStartPositiony(pictureActiveCount) + sigLineWidth(pictureActiveCount)
-                                                        sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(pictureActiveCount) + sigDrawPictureSizeWidth(pictureActiveCount) - sigLineWidth(pictureActiveCount)
-                                                        sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(pictureActiveCount) + sigDrawPictureSizeHeight(pictureActiveCount) - sigLineWidth(pictureActiveCount)
+                                                        sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(pictureActiveCount) + sigLineWidth(pictureActiveCount)
+                                                        sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(pictureActiveCount) + sigLineWidth(pictureActiveCount)
+                                                        sigMouseDownPictureDrawStartPositionX1 = sigPictureDrawStartPositionX(pictureActiveCount) + sigDrawPictureSizeWidth(pictureActiveCount) - sigLineWidth(pictureActiveCount)
+                                                        sigMouseDownPictureDrawStartPositiony1 = sigPictureDrawStartPositiony(pictureActiveCount) + sigDrawPictureSizeHeight(pictureActiveCount) - sigLineWidth(pictureActiveCount)
                                                     End If
                                                 End If
                                             End If
@@ -1829,16 +1831,16 @@ a1:
                                                     sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(intFirst(i, j)) + sigLineWidth(intFirst(i, j)) * 2
                                                 Else
                                                     If sigDrawPictureSizeWidth(intFirst(i, j)) < 0 And sigDrawPictureSizeHeight(intFirst(i, j)) >= 0 Then
-                                                        sigMouseDownPictureDrawStartPositionX1 = sigPictureDrawStartPositionX(intFirst(i, j)) + sigLineWidth(intFirst(i, j))
+                                                        sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(intFirst(i, j)) + sigLineWidth(intFirst(i, j))
                                                         sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(intFirst(i, j)) + sigDrawPictureSizeHeight(intFirst(i, j)) + sigLineWidth(intFirst(i, j))
-                                                        sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(intFirst(i, j)) + sigDrawPictureSizeWidth(intFirst(i, j)) - sigLineWidth(intFirst(i, j))
+                                                        sigMouseDownPictureDrawStartPositionX1 = sigPictureDrawStartPositionX(intFirst(i, j)) + sigDrawPictureSizeWidth(intFirst(i, j)) - sigLineWidth(intFirst(i, j))
                                                         sigMouseDownPictureDrawStartPositiony1 = sigPictureDrawStartPositiony(intFirst(i, j)) - sigLineWidth(intFirst(i, j))
                                                     Else
                                                         If sigDrawPictureSizeWidth(intFirst(i, j)) < 0 And sigDrawPictureSizeHeight(intFirst(i, j)) < 0 Then
-                                                            sigMouseDownPictureDrawStartPositionX1 = sigPictureDrawStartPositionX(intFirst(i, j)) + sigLineWidth(intFirst(i, j))
-                                                            sigMouseDownPictureDrawStartPositiony1 = sigPictureDrawStartPositiony(intFirst(i, j)) + sigLineWidth(intFirst(i, j))
-                                                            sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(intFirst(i, j)) + sigDrawPictureSizeWidth(intFirst(i, j)) - sigLineWidth(intFirst(i, j))
-                                                            sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(intFirst(i, j)) + sigDrawPictureSizeHeight(intFirst(i, j)) - sigLineWidth(intFirst(i, j))
+                                                            sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(intFirst(i, j)) + sigLineWidth(intFirst(i, j))
+                                                            sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(intFirst(i, j)) + sigLineWidth(intFirst(i, j))
+                                                            sigMouseDownPictureDrawStartPositionX1 = sigPictureDrawStartPositionX(intFirst(i, j)) + sigDrawPictureSizeWidth(intFirst(i, j)) - sigLineWidth(intFirst(i, j))
+                                                            sigMouseDownPictureDrawStartPositiony1 = sigPictureDrawStartPositiony(intFirst(i, j)) + sigDrawPictureSizeHeight(intFirst(i, j)) - sigLineWidth(intFirst(i, j))
                                                         End If
                                                     End If
                                                 End If

@@ -286,15 +286,15 @@ Partial Public Class MainForm
                             sigPicture1StartPositionX = Data.sigPictureDrawStartPositionX(m) - Data.sigLineWidth(m)
                             sigPicture1SizeWidth = Data.sigPictureDrawStartPositiony(m) + (Data.sigLineWidth(m) * 2)
                         ElseIf Data.sigDrawPictureSizeWidth(m) < 0 And Data.sigDrawPictureSizeHeight(m) >= 0 Then
-                            sigPicture1StartPositionX = Data.sigPictureDrawStartPositionX(m) + Data.sigLineWidth(m)
+                            sigPicture1SizeHeight = Data.sigPictureDrawStartPositionX(m) + Data.sigLineWidth(m)
                             sigPicture1SizeWidth = Data.sigPictureDrawStartPositiony(m) + Data.sigDrawPictureSizeHeight(m) + Data.sigLineWidth(m)
-                            sigPicture1SizeHeight = Data.sigPictureDrawStartPositionX(m) + Data.sigDrawPictureSizeWidth(m) - Data.sigLineWidth(m)
+                            sigPicture1StartPositionX = Data.sigPictureDrawStartPositionX(m) + Data.sigDrawPictureSizeWidth(m) - Data.sigLineWidth(m)
                             sigPicture1StartPositiony = Data.sigPictureDrawStartPositiony(m) - Data.sigLineWidth(m)
                         ElseIf Data.sigDrawPictureSizeWidth(m) < 0 And Data.sigDrawPictureSizeHeight(m) < 0 Then
-                            sigPicture1StartPositionX = Data.sigPictureDrawStartPositionX(m) + Data.sigLineWidth(m)
-                            sigPicture1StartPositiony = Data.sigPictureDrawStartPositiony(m) + Data.sigLineWidth(m)
-                            sigPicture1SizeHeight = Data.sigPictureDrawStartPositionX(m) + Data.sigDrawPictureSizeWidth(m) - Data.sigLineWidth(m)
-                            sigPicture1SizeWidth = Data.sigPictureDrawStartPositiony(m) + Data.sigDrawPictureSizeHeight(m) - Data.sigLineWidth(m)
+                            sigPicture1SizeHeight = Data.sigPictureDrawStartPositionX(m) + Data.sigLineWidth(m)
+                            sigPicture1SizeWidth = Data.sigPictureDrawStartPositiony(m) + Data.sigLineWidth(m)
+                            sigPicture1StartPositionX = Data.sigPictureDrawStartPositionX(m) + Data.sigDrawPictureSizeWidth(m) - Data.sigLineWidth(m)
+                            sigPicture1StartPositiony = Data.sigPictureDrawStartPositiony(m) + Data.sigDrawPictureSizeHeight(m) - Data.sigLineWidth(m)
                         End If
                         If sigPicture1SizeHeight > Data.intActiveFormW Then
                             sigPicture1SizeHeight = Data.intActiveFormW
@@ -487,15 +487,15 @@ Partial Public Class MainForm
                             sigPicture2StartPositionX = Data.sigPictureDrawStartPositionX(n) - Data.sigLineWidth(n)
                             sigPicture2SizeWidth = Data.sigPictureDrawStartPositiony(n) + (Data.sigLineWidth(n) * 2)
                         ElseIf Data.sigDrawPictureSizeWidth(n) < 0 And Data.sigDrawPictureSizeHeight(n) >= 0 Then
-                            sigPicture2StartPositionX = Data.sigPictureDrawStartPositionX(n) + Data.sigLineWidth(n)
+                            sigPicture2SizeHeight = Data.sigPictureDrawStartPositionX(n) + Data.sigLineWidth(n)
                             sigPicture2SizeWidth = Data.sigPictureDrawStartPositiony(n) + Data.sigDrawPictureSizeHeight(n) + Data.sigLineWidth(n)
-                            sigPicture2SizeHeight = Data.sigPictureDrawStartPositionX(n) + Data.sigDrawPictureSizeWidth(n) - Data.sigLineWidth(n)
+                            sigPicture2StartPositionX = Data.sigPictureDrawStartPositionX(n) + Data.sigDrawPictureSizeWidth(n) - Data.sigLineWidth(n)
                             sigPicture2StartPositiony = Data.sigPictureDrawStartPositiony(n) - Data.sigLineWidth(n)
                         ElseIf Data.sigDrawPictureSizeWidth(n) < 0 And Data.sigDrawPictureSizeHeight(n) < 0 Then
-                            sigPicture2StartPositionX = Data.sigPictureDrawStartPositionX(n) + Data.sigLineWidth(n)
-                            sigPicture2StartPositiony = Data.sigPictureDrawStartPositiony(n) + Data.sigLineWidth(n)
-                            sigPicture2SizeHeight = Data.sigPictureDrawStartPositionX(n) + Data.sigDrawPictureSizeWidth(n) - Data.sigLineWidth(n)
-                            sigPicture2SizeWidth = Data.sigPictureDrawStartPositiony(n) + Data.sigDrawPictureSizeHeight(n) - Data.sigLineWidth(n)
+                            sigPicture2SizeHeight = Data.sigPictureDrawStartPositionX(n) + Data.sigLineWidth(n)
+                            sigPicture2SizeWidth = Data.sigPictureDrawStartPositiony(n) + Data.sigLineWidth(n)
+                            sigPicture2StartPositionX = Data.sigPictureDrawStartPositionX(n) + Data.sigDrawPictureSizeWidth(n) - Data.sigLineWidth(n)
+                            sigPicture2StartPositiony = Data.sigPictureDrawStartPositiony(n) + Data.sigDrawPictureSizeHeight(n) - Data.sigLineWidth(n)
                         End If
                         If sigPicture2SizeHeight > Data.intActiveFormW Then
                             sigPicture2SizeHeight = Data.intActiveFormW
@@ -595,7 +595,6 @@ Partial Public Class MainForm
                 ' A row with no partners is never used as the left side of a merge. Its picture
                 ' can still be absorbed when an earlier row lists it.
                 If Data.intCount(m) = 0 Then
-                    isContinue = False
                 Else
                     For n As Integer = m + 1 To Data.intLength - 1
                         For m1 As Integer = 0 To Data.intCount(m)
@@ -667,15 +666,13 @@ bu:
                     Next
                 End If
 there2:
-                ' Reaching the last live row ends the merge, because the last row has no later row
+                ' Reaching the last live row ends this pass, because the last row has no later row
                 ' to compare with.
                 If m >= Data.intLength - 1 Then
-                    isContinue = False
-                    GoTo out1
+                    Exit For
                 End If
             Next
         Loop
-out1:
         ' intDrawMode selects the working bitmap: 0 fills the black one and 1 fills the grey one.
         ' Any other value does no fill.
         Select Case Data.intDrawMode
@@ -814,15 +811,15 @@ out1:
                                 sigPictureStartPositionX = Data.sigPictureDrawStartPositionX(m) - Data.sigLineWidth(m)
                                 sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(m) + (Data.sigLineWidth(m) * 2)
                             ElseIf Data.sigDrawPictureSizeWidth(m) < 0 And Data.sigDrawPictureSizeHeight(m) >= 0 Then
-                                sigPictureStartPositionX = Data.sigPictureDrawStartPositionX(m) + Data.sigLineWidth(m)
+                                sigPictureSizeHeight = Data.sigPictureDrawStartPositionX(m) + Data.sigLineWidth(m)
                                 sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(m) + Data.sigDrawPictureSizeHeight(m) + Data.sigLineWidth(m)
-                                sigPictureSizeHeight = Data.sigPictureDrawStartPositionX(m) + Data.sigDrawPictureSizeWidth(m) - Data.sigLineWidth(m)
+                                sigPictureStartPositionX = Data.sigPictureDrawStartPositionX(m) + Data.sigDrawPictureSizeWidth(m) - Data.sigLineWidth(m)
                                 sigPictureStartPositiony = Data.sigPictureDrawStartPositiony(m) - Data.sigLineWidth(m)
                             ElseIf Data.sigDrawPictureSizeWidth(m) < 0 And Data.sigDrawPictureSizeHeight(m) < 0 Then
-                                sigPictureStartPositionX = Data.sigPictureDrawStartPositionX(m) + Data.sigLineWidth(m)
-                                sigPictureStartPositiony = Data.sigPictureDrawStartPositiony(m) + Data.sigLineWidth(m)
-                                sigPictureSizeHeight = Data.sigPictureDrawStartPositionX(m) + Data.sigDrawPictureSizeWidth(m) - Data.sigLineWidth(m)
-                                sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(m) + Data.sigDrawPictureSizeHeight(m) - Data.sigLineWidth(m)
+                                sigPictureSizeHeight = Data.sigPictureDrawStartPositionX(m) + Data.sigLineWidth(m)
+                                sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(m) + Data.sigLineWidth(m)
+                                sigPictureStartPositionX = Data.sigPictureDrawStartPositionX(m) + Data.sigDrawPictureSizeWidth(m) - Data.sigLineWidth(m)
+                                sigPictureStartPositiony = Data.sigPictureDrawStartPositiony(m) + Data.sigDrawPictureSizeHeight(m) - Data.sigLineWidth(m)
                             End If
                             If sigPictureSizeHeight > Data.intActiveFormW Then
                                 sigPictureSizeHeight = Data.intActiveFormW
@@ -1270,15 +1267,15 @@ out1:
                                 sigPictureStartPositionX = Data.sigPictureDrawStartPositionX(m) - Data.sigLineWidth(m)
                                 sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(m) + (Data.sigLineWidth(m) * 2)
                             ElseIf Data.sigDrawPictureSizeWidth(m) < 0 And Data.sigDrawPictureSizeHeight(m) >= 0 Then
-                                sigPictureStartPositionX = Data.sigPictureDrawStartPositionX(m) + Data.sigLineWidth(m)
+                                sigPictureSizeHeight = Data.sigPictureDrawStartPositionX(m) + Data.sigLineWidth(m)
                                 sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(m) + Data.sigDrawPictureSizeHeight(m) + Data.sigLineWidth(m)
-                                sigPictureSizeHeight = Data.sigPictureDrawStartPositionX(m) + Data.sigDrawPictureSizeWidth(m) - Data.sigLineWidth(m)
+                                sigPictureStartPositionX = Data.sigPictureDrawStartPositionX(m) + Data.sigDrawPictureSizeWidth(m) - Data.sigLineWidth(m)
                                 sigPictureStartPositiony = Data.sigPictureDrawStartPositiony(m) - Data.sigLineWidth(m)
                             ElseIf Data.sigDrawPictureSizeWidth(m) < 0 And Data.sigDrawPictureSizeHeight(m) < 0 Then
-                                sigPictureStartPositionX = Data.sigPictureDrawStartPositionX(m) + Data.sigLineWidth(m)
-                                sigPictureStartPositiony = Data.sigPictureDrawStartPositiony(m) + Data.sigLineWidth(m)
-                                sigPictureSizeHeight = Data.sigPictureDrawStartPositionX(m) + Data.sigDrawPictureSizeWidth(m) - Data.sigLineWidth(m)
-                                sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(m) + Data.sigDrawPictureSizeHeight(m) - Data.sigLineWidth(m)
+                                sigPictureSizeHeight = Data.sigPictureDrawStartPositionX(m) + Data.sigLineWidth(m)
+                                sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(m) + Data.sigLineWidth(m)
+                                sigPictureStartPositionX = Data.sigPictureDrawStartPositionX(m) + Data.sigDrawPictureSizeWidth(m) - Data.sigLineWidth(m)
+                                sigPictureStartPositiony = Data.sigPictureDrawStartPositiony(m) + Data.sigDrawPictureSizeHeight(m) - Data.sigLineWidth(m)
                             End If
                             If sigPictureSizeHeight > Data.intActiveFormW Then
                                 sigPictureSizeHeight = Data.intActiveFormW
@@ -1492,15 +1489,15 @@ out1:
                                     sigPictureStartPositionX = Data.sigPictureDrawStartPositionX(Data.intFirst(m, n)) - Data.sigLineWidth(Data.intFirst(m, n))
                                     sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(Data.intFirst(m, n)) + (Data.sigLineWidth(Data.intFirst(m, n)) * 2)
                                 ElseIf Data.sigDrawPictureSizeWidth(Data.intFirst(m, n)) < 0 And Data.sigDrawPictureSizeHeight(Data.intFirst(m, n)) >= 0 Then
-                                    sigPictureStartPositionX = Data.sigPictureDrawStartPositionX(Data.intFirst(m, n)) + Data.sigLineWidth(Data.intFirst(m, n))
+                                    sigPictureSizeHeight = Data.sigPictureDrawStartPositionX(Data.intFirst(m, n)) + Data.sigLineWidth(Data.intFirst(m, n))
                                     sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(Data.intFirst(m, n)) + Data.sigDrawPictureSizeHeight(Data.intFirst(m, n)) + Data.sigLineWidth(Data.intFirst(m, n))
-                                    sigPictureSizeHeight = Data.sigPictureDrawStartPositionX(Data.intFirst(m, n)) + Data.sigDrawPictureSizeWidth(Data.intFirst(m, n)) - Data.sigLineWidth(Data.intFirst(m, n))
+                                    sigPictureStartPositionX = Data.sigPictureDrawStartPositionX(Data.intFirst(m, n)) + Data.sigDrawPictureSizeWidth(Data.intFirst(m, n)) - Data.sigLineWidth(Data.intFirst(m, n))
                                     sigPictureStartPositiony = Data.sigPictureDrawStartPositiony(Data.intFirst(m, n)) - Data.sigLineWidth(Data.intFirst(m, n))
                                 ElseIf Data.sigDrawPictureSizeWidth(Data.intFirst(m, n)) < 0 And Data.sigDrawPictureSizeHeight(Data.intFirst(m, n)) < 0 Then
-                                    sigPictureStartPositionX = Data.sigPictureDrawStartPositionX(Data.intFirst(m, n)) + Data.sigLineWidth(Data.intFirst(m, n))
-                                    sigPictureStartPositiony = Data.sigPictureDrawStartPositiony(Data.intFirst(m, n)) + Data.sigLineWidth(Data.intFirst(m, n))
-                                    sigPictureSizeHeight = Data.sigPictureDrawStartPositionX(Data.intFirst(m, n)) + Data.sigDrawPictureSizeWidth(Data.intFirst(m, n)) - Data.sigLineWidth(Data.intFirst(m, n))
-                                    sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(Data.intFirst(m, n)) + Data.sigDrawPictureSizeHeight(Data.intFirst(m, n)) - Data.sigLineWidth(Data.intFirst(m, n))
+                                    sigPictureSizeHeight = Data.sigPictureDrawStartPositionX(Data.intFirst(m, n)) + Data.sigLineWidth(Data.intFirst(m, n))
+                                    sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(Data.intFirst(m, n)) + Data.sigLineWidth(Data.intFirst(m, n))
+                                    sigPictureStartPositionX = Data.sigPictureDrawStartPositionX(Data.intFirst(m, n)) + Data.sigDrawPictureSizeWidth(Data.intFirst(m, n)) - Data.sigLineWidth(Data.intFirst(m, n))
+                                    sigPictureStartPositiony = Data.sigPictureDrawStartPositiony(Data.intFirst(m, n)) + Data.sigDrawPictureSizeHeight(Data.intFirst(m, n)) - Data.sigLineWidth(Data.intFirst(m, n))
                                 End If
                                 If sigPictureSizeHeight > Data.intActiveFormW Then
                                     sigPictureSizeHeight = Data.intActiveFormW
