@@ -134,6 +134,13 @@ Public Class EditTests
                    ' The last cell is 3rd along X (2 steps of 20 + 1 mm) and 2nd along Y (5 + 2 mm).
                    Assert.Equal({52.0F, 17.0F, 20.0F}, {sigPictureDrawStartPositionX(5), sigPictureDrawStartPositiony(5), sigDrawPictureSizeWidth(5)})
                    Assert.Equal(3, intContainType(5))
+                   ' No rows: nothing is added and no item is lost.
+                   Ui.AnswerDialog(Of ArrayPropertyForm)(Sub(d)
+                                                             d.tboxArrayLineNum.Text = "0"
+                                                             d.btnOK.PerformClick()
+                                                         End Sub, DialogResult.OK)
+                   Ui.Main.tsbArray.PerformClick()
+                   Assert.Equal(6, intPictureCount)
                End Sub)
     End Sub
 
@@ -223,6 +230,30 @@ Public Class EditTests
                    Assert.Equal({1, 100}, {intTextType(0), intTextAngel(0)})
                    Assert.Equal(25, sigTextR(0))
                    Assert.True(fontTextFont(0).Bold)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TextDialogAppliesStraightTextWithAnEmptyFirstLine()
+        Ui.Run(Sub()
+                   Canvas({}, {10, 10, 20, 20})
+                   intContainType(0) = 1
+                   strTextString(0) = "x"
+                   fontTextFont(0) = New Font("Arial", 15)
+                   bitmapActivePicture(0) = New Bitmap(1, 1)
+                   sigTextWidthPro(0) = 1 : sigTextHeightPro(0) = 1
+                   Ui.AnswerDialog(Of TextPropertyForm)(Sub(d)
+                                                            d.tboxTextString.Text = vbCrLf & "Engrave"
+                                                            d.btnOK.PerformClick()
+                                                        End Sub, DialogResult.OK)
+                   DoubleClickOn(0)
+                   Assert.Equal(vbLf & "Engrave", strTextString(0))
+                   ' The canvas and the engraving picture both hold the empty line above the word.
+                   Dim lineHeight = NewActiveForm.pboxActive.CreateGraphics().MeasureString("好", fontTextFont(0)).Height
+                   Assert.True(bitmapActivePicture(0).Height > lineHeight * 1.5)
+                   Ui.Main.RefreshDrawActive()
+                   Dim engraveFont As New Font("Arial", 15 * 100 / intShowAccurance)
+                   Assert.True(bitmapActivePicture(0).Height > NewActiveForm.pboxActive.CreateGraphics().MeasureString("好", engraveFont).Height * 1.5)
                End Sub)
     End Sub
 End Class

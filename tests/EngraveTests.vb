@@ -43,6 +43,11 @@ Public Class EngraveTests
 
     ''' <summary>Connects, makes a 38 x 38 mm low-precision design with a w x h mm rectangle at (5, 5) and opens the engraving window.</summary>
     Private Shared Function OpenDesign(ByVal mode As Integer, ByVal w As Single, ByVal h As Single) As Integer
+        Return OpenDesign(mode, {5, 5, w, h})
+    End Function
+
+    ''' <summary>The same with rectangles {x, y, w, h} in mm.</summary>
+    Private Shared Function OpenDesign(ByVal mode As Integer, ByVal ParamArray boxes As Single()()) As Integer
         Connect(mode)
         Ui.Run(Sub()
                    Ui.Main.tsmCloseFile.PerformClick()
@@ -52,12 +57,14 @@ Public Class EngraveTests
                                                             f.btnAFOOK.PerformClick()
                                                         End Sub, DialogResult.OK)
                    Ui.Main.tsmNewFile.PerformClick()
-                   FunctionCollection.RedimPreData(0)
-                   Data.intContainType(0) = 3
-                   Data.sigLineWidth(0) = 0.1
-                   FunctionCollection.RefreshPictureLocation(5, 5, 0)
-                   FunctionCollection.RefreshPictureSize(w, h, 0)
-                   Data.intPictureCount = 1
+                   FunctionCollection.RedimPreData(boxes.Length - 1)
+                   For i = 0 To boxes.Length - 1
+                       Data.intContainType(i) = 3
+                       Data.sigLineWidth(i) = 0.1
+                       FunctionCollection.RefreshPictureLocation(boxes(i)(0), boxes(i)(1), i)
+                       FunctionCollection.RefreshPictureSize(boxes(i)(2), boxes(i)(3), i)
+                   Next
+                   Data.intPictureCount = boxes.Length
                    Ui.Main.RefreshButton()
                    Ui.Main.tsmBeginDraw.PerformClick()
                End Sub)
@@ -98,6 +105,32 @@ Public Class EngraveTests
             Assert.Equal(r(3) * ((r(2) + 7) \ 8) \ 64 + 1, packets.Length)
             Assert.Equal("100%", Form1.tsslEngravingSchedule.Text)
         Next
+    End Sub
+
+    <Fact>
+    Public Sub TouchingItemsEngraveAsOneRegionEach()
+        ' 0 touches 1 and 3, which do not touch each other, and 2 stands apart.
+        OpenDesign(0, {2, 2, 10, 10}, {11, 2, 4, 4}, {30, 30, 4, 4}, {2, 11, 4, 4})
+        Assert.Equal(2, Data.intLength)
+        ' Lets the engraving window come to the front, as between a user's steps.
+        Thread.Sleep(1000)
+        ' 0 touches 4, 1 touches 3, 3 touches 4, and 2 stands apart.
+        OpenDesign(0, {2, 2, 4, 4}, {12, 1, 4, 2}, {30, 30, 4, 4}, {12, 3, 4, 4}, {5, 5, 8, 4})
+        Assert.Equal(2, Data.intLength)
+    End Sub
+
+    <Fact>
+    Public Sub GrayDithersAGreyIntoBlackAndWhiteDots()
+        Dim bmp As New Bitmap(40, 20)
+        Using g = Graphics.FromImage(bmp)
+            g.Clear(Color.FromArgb(30, 30, 30))
+        End Using
+        FunctionCollection.Gray(bmp, 0, 0, 20, 40)
+        ' The bitmap's last column and row stay out of the region.
+        Dim dots = (From x In Enumerable.Range(0, 39) From y In Enumerable.Range(0, 19) Select bmp.GetPixel(x, y)).ToArray()
+        Assert.All(dots, Sub(c) Assert.True(c.B = c.R AndAlso c.G = c.R AndAlso (c.R = 0 OrElse c.R = 255)))
+        ' A dark grey burns most dots, but not all.
+        Assert.InRange(dots.Count(Function(c) c.R = 0) / dots.Length, 0.8, 0.95)
     End Sub
 
     <Fact>
@@ -180,6 +213,13 @@ Public Class EngraveTests
         Click(Function(f) f.tsbStartDraw)
         WaitIdle()
         Assert.Equal({"E23", "E23", "E23", "S100"}, Got(mark).Take(4))
+        Assert.Equal("E24", Got(mark).Last())
+        ' The frame that needed two resends leaves the next job's frames their own three tries.
+        mark = Engraver.Lines.Count
+        Engraver.Tell("fault 1")
+        Click(Function(f) f.tsbStartDraw)
+        WaitIdle()
+        Assert.Equal({"E23", "E23", "S100"}, Got(mark).Take(3))
         Assert.Equal("E24", Got(mark).Last())
     End Sub
 
