@@ -432,13 +432,7 @@ Partial Public Class ActiveForm
                         penStrikeBlack.Dispose()
                         penUnderlineWhite.Dispose()
                         penStrikeWhite.Dispose()
-                        For Each bitmapLine As Bitmap() In bitmapLineTotalCharacter
-                            If bitmapLine IsNot Nothing Then
-                                For Each bitmapCharacter As Bitmap In bitmapLine
-                                    bitmapCharacter.Dispose()
-                                Next
-                            End If
-                        Next
+                        DisposeCharacterBitmaps(bitmapLineTotalCharacter)
                     ElseIf intTextType(intFor) = 1 Then
                         ' Circular text is built by TextOnPath along a circle of radius sigTextR.
                         ' It is always black. bolTextOpposite, intFontStyle, intWordDis and the

@@ -15,6 +15,20 @@ Partial Module FunctionCollection
     End Function
 
 
+    ''' <summary>
+    ''' Releases the per-character bitmaps of a straight text, one row per line; rows of empty
+    ''' lines are Nothing.
+    ''' </summary>
+    Public Sub DisposeCharacterBitmaps(ByVal lines As Bitmap()())
+        For Each bitmapLine As Bitmap() In lines
+            If bitmapLine IsNot Nothing Then
+                For Each bitmapCharacter As Bitmap In bitmapLine
+                    bitmapCharacter.Dispose()
+                Next
+            End If
+        Next
+    End Sub
+
     '刷新容器大小：绘图大小（毫米）与显示大小同步
     Public Sub RefreshPictureSize(ByVal w As Single, ByVal h As Single, ByVal index As Integer)
         sigDrawPictureSizeWidth(index) = w

@@ -372,13 +372,7 @@ Partial Public Class MainForm
                                 Next
                         End Select
                         g_W.Dispose()
-                        For Each bitmapLine As Bitmap() In textString
-                            If bitmapLine IsNot Nothing Then
-                                For Each bitmapCharacter As Bitmap In bitmapLine
-                                    bitmapCharacter.Dispose()
-                                Next
-                            End If
-                        Next
+                        FunctionCollection.DisposeCharacterBitmaps(textString)
                     ElseIf Data.intTextType(i) = 1 Then
                         Dim np As New TextOnPath
                         Dim textonpath As New GraphicsPath

@@ -27,6 +27,16 @@ Public Class EditTests
         Ui.Main.RefreshButton()
     End Sub
 
+    ''' <summary>A new canvas holding one straight text "x" in Arial 15.</summary>
+    Private Shared Sub TextCanvas()
+        Canvas({}, {10, 10, 20, 20})
+        intContainType(0) = 1
+        strTextString(0) = "x"
+        fontTextFont(0) = New Font("Arial", 15)
+        bitmapActivePicture(0) = New Bitmap(1, 1)
+        sigTextWidthPro(0) = 1 : sigTextHeightPro(0) = 1
+    End Sub
+
     ''' <summary>A user's double-click in the middle of item i as the canvas shows it.</summary>
     Private Shared Sub DoubleClickOn(ByVal i As Integer)
         Dim box As PictureBox = NewActiveForm.pboxActive
@@ -213,12 +223,7 @@ Public Class EditTests
     <Fact>
     Public Sub TextDialogAppliesCircleText()
         Ui.Run(Sub()
-                   Canvas({}, {10, 10, 20, 20})
-                   intContainType(0) = 1
-                   strTextString(0) = "x"
-                   fontTextFont(0) = New Font("Arial", 15)
-                   bitmapActivePicture(0) = New Bitmap(1, 1)
-                   sigTextWidthPro(0) = 1 : sigTextHeightPro(0) = 1
+                   TextCanvas()
                    Ui.AnswerDialog(Of TextPropertyForm)(Sub(d)
                                                             d.tboxTextString.Text = "Easy" & vbCrLf & "Engrave"
                                                             d.cboxTextType.SelectedIndex = 1 : d.tboxTextR.Text = "25"
@@ -236,12 +241,7 @@ Public Class EditTests
     <Fact>
     Public Sub TextDialogAppliesStraightTextWithAnEmptyFirstLine()
         Ui.Run(Sub()
-                   Canvas({}, {10, 10, 20, 20})
-                   intContainType(0) = 1
-                   strTextString(0) = "x"
-                   fontTextFont(0) = New Font("Arial", 15)
-                   bitmapActivePicture(0) = New Bitmap(1, 1)
-                   sigTextWidthPro(0) = 1 : sigTextHeightPro(0) = 1
+                   TextCanvas()
                    Ui.AnswerDialog(Of TextPropertyForm)(Sub(d)
                                                             d.tboxTextString.Text = vbCrLf & "Engrave"
                                                             d.btnOK.PerformClick()
