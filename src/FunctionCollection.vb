@@ -22,19 +22,15 @@ Partial Module FunctionCollection
                     Dim image As Bitmap
                     Dim handle As IntPtr
                     Dim newCursor As Cursor
-                    ' Image modes build a new Bitmap and icon handle on every call, so each call
-                    ' returns a separate Cursor object rather than a reused one.
-                    image = New Bitmap(My.Resources.image)
-                    handle = image.GetHicon()
-                    newCursor = New Cursor(handle)
+                    ' Image modes build their Bitmap and icon handle once per mode, and later calls
+                    ' return the same Cursor object for that mode.
+                    newCursor = ImageCursor(a, My.Resources.image)
                     Return newCursor
                 Case Data.CursorStatue.AddText
                     Dim image As Bitmap
                     Dim handle As IntPtr
                     Dim newCursor As Cursor
-                    image = New Bitmap(My.Resources.base_text)
-                    handle = image.GetHicon()
-                    newCursor = New Cursor(handle)
+                    newCursor = ImageCursor(a, My.Resources.base_text)
                     Return newCursor
                 Case Data.CursorStatue.Normal
                     ' Resize, move and normal modes return the shared system pointers from Cursors
@@ -56,53 +52,53 @@ Partial Module FunctionCollection
                     Dim image As Bitmap
                     Dim handle As IntPtr
                     Dim newCursor As Cursor
-                    image = New Bitmap(My.Resources.d)
-                    handle = image.GetHicon()
-                    newCursor = New Cursor(handle)
+                    newCursor = ImageCursor(a, My.Resources.d)
                     Return newCursor
                 Case Data.CursorStatue.Shrink
                     Dim image As Bitmap
                     Dim handle As IntPtr
                     Dim newCursor As Cursor
-                    image = New Bitmap(My.Resources.x)
-                    handle = image.GetHicon()
-                    newCursor = New Cursor(handle)
+                    newCursor = ImageCursor(a, My.Resources.x)
                     Return newCursor
                 Case Data.CursorStatue.AddLine
                     Dim image As Bitmap
                     Dim handle As IntPtr
                     Dim newCursor As Cursor
-                    image = New Bitmap(My.Resources.LineControl_10293)
-                    handle = image.GetHicon()
-                    newCursor = New Cursor(handle)
+                    newCursor = ImageCursor(a, My.Resources.LineControl_10293)
                     Return newCursor
                 Case Data.CursorStatue.AddRec
                     Dim image As Bitmap
                     Dim handle As IntPtr
                     Dim newCursor As Cursor
-                    image = New Bitmap(My.Resources.RectangleElement_10723)
-                    handle = image.GetHicon()
-                    newCursor = New Cursor(handle)
+                    newCursor = ImageCursor(a, My.Resources.RectangleElement_10723)
                     Return newCursor
                 Case Data.CursorStatue.AddEllipse
                     Dim image As Bitmap
                     Dim handle As IntPtr
                     Dim newCursor As Cursor
-                    image = New Bitmap(My.Resources.EllipseElement_10707)
-                    handle = image.GetHicon()
-                    newCursor = New Cursor(handle)
+                    newCursor = ImageCursor(a, My.Resources.EllipseElement_10707)
                     Return newCursor
                 Case Data.CursorStatue.AnyLocation
                     Dim image As Bitmap
                     Dim handle As IntPtr
                     Dim newCursor As Cursor
-                    image = New Bitmap(My.Resources._1859961616)
-                    handle = image.GetHicon()
-                    newCursor = New Cursor(handle)
+                    newCursor = ImageCursor(a, My.Resources._1859961616)
                     Return newCursor
             End Select
         Catch e As Exception
         End Try
+    End Function
+
+    Private ImageCursors As New Dictionary(Of Object, Cursor)
+
+    Private Function ImageCursor(ByVal key As Object, ByVal source As Image) As Cursor
+        Dim cached As Cursor = Nothing
+        If ImageCursors.TryGetValue(key, cached) Then Return cached
+        Using image As New Bitmap(source)
+            cached = New Cursor(image.GetHicon())
+        End Using
+        ImageCursors(key) = cached
+        Return cached
     End Function
 
 
