@@ -59,6 +59,7 @@ Partial Public Class MainForm
                 tsbDelete.Enabled = False : tsmDelete.Enabled = False
                 tsbCopy.Enabled = False : tsmCopy.Enabled = False
                 tsbCut.Enabled = False : tsmCut.Enabled = False
+                tsmMoveFront.Enabled = False : tsmMoveBehind.Enabled = False
             End If
 
 
@@ -87,6 +88,7 @@ Partial Public Class MainForm
             tsbDelete.Enabled = False : tsmDelete.Enabled = False
             tsbCopy.Enabled = False : tsmCopy.Enabled = False
             tsbCut.Enabled = False : tsmCut.Enabled = False
+            tsmMoveFront.Enabled = False : tsmMoveBehind.Enabled = False
             tsbPaste.Enabled = False : tsmPaste.Enabled = False
 
             ' With no active design, saving stays possible only in draw mode 2 while BeginDrawForm
