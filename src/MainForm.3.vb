@@ -23,6 +23,7 @@ Partial Public Class MainForm
         pathFile = FileName
         ' FileShare.Read lets other readers open the file while it is being loaded.
         file = New FileStream(pathFile, FileMode.Open, FileAccess.Read, FileShare.Read)
+        Try
         br = New BinaryReader(file)
         '读文件头标识，是E雕文件还时2007前E雕文件
         intData = br.ReadBytes(Convert.ToInt32(4))
@@ -323,12 +324,14 @@ Partial Public Class MainForm
             '直到读取到V2才开始读
             While True
                 SingleData = br.ReadBytes(Convert.ToInt32(1))
+                If SingleData.Length = 0 Then Throw New EndOfStreamException()
                 ' The older format is found by scanning single bytes for 0x56 followed by 0x32,
                 ' the ASCII letters "V2", and reading starts right after them. After a 0x56 the
                 ' next byte is consumed either way, so a 0x56 directly after another 0x56 is not
                 ' tried as a new start.
                 If SingleData(0) = &H56 Then
                     SingleData = br.ReadBytes(Convert.ToInt32(1))
+                    If SingleData.Length = 0 Then Throw New EndOfStreamException()
                     If SingleData(0) = &H32 Then
                         Exit While
                     End If
@@ -589,6 +592,10 @@ Partial Public Class MainForm
 
             End If
         End If
+        Finally
+            If br IsNot Nothing Then br.Close()
+            file.Close()
+        End Try
 
     End Function
 
