@@ -97,6 +97,9 @@ Partial Public Class MainForm
 
             RedimData(intPictureCount)
 
+        Else
+            RefreshButton()
+            Exit Sub
         End If
         ' Cut sets bolHavePasteData, while copy sets bolHaveCopyData.
         bolHavePasteData = True
@@ -181,26 +184,24 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Each selected item swaps with the item one index above it, in three passes. The first pass
-    ''' saves the neighbours, the second copies the selected items onto them, and the third writes
-    ''' the saved neighbours back. Doing these in another order would overwrite data before it is
-    ''' saved.
+    ''' Each selected item swaps with the item one index above it, one item at a time from the
+    ''' highest index down. For each, the neighbour is saved, the selected item is copied onto it,
+    ''' and the saved neighbour is written back. Doing these in another order would overwrite data
+    ''' before it is saved.
     ''' </summary>
     Private Sub tsmMoveFront_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmMoveFront.Click
         Dim i As Integer
 
+        Dim intOrder(intSelectedPictureTotal - 1) As Integer
+        Array.Copy(intSelectedPictureCount, intOrder, intSelectedPictureTotal)
+        Array.Sort(intOrder)
+        If intSelectedPictureTotal > 0 AndAlso intOrder(intSelectedPictureTotal - 1) >= intPictureCount - 1 Then Exit Sub
+
         ReDim strMoveContainProperty(intSelectedPictureTotal)
-        For i = 0 To intSelectedPictureTotal - 1
-            PassDataDifArray(strMoveContainProperty, i, intSelectedPictureCount(i) + 1)
-
-        Next i
-        For i = 0 To intSelectedPictureTotal - 1
-            PassData(intSelectedPictureCount(i) + 1, intSelectedPictureCount(i))
-
-
-        Next i
-        For i = 0 To intSelectedPictureTotal - 1
-            PassDataDifArray1(strMoveContainProperty, i, intSelectedPictureCount(i))
+        For i = intSelectedPictureTotal - 1 To 0 Step -1
+            PassDataDifArray(strMoveContainProperty, i, intOrder(i) + 1)
+            PassData(intOrder(i) + 1, intOrder(i))
+            PassDataDifArray1(strMoveContainProperty, i, intOrder(i))
 
         Next i
         ' Selection indices are moved so they still point at the same items after the swap.
@@ -221,18 +222,16 @@ Partial Public Class MainForm
 
         Dim i As Integer
 
+        Dim intOrder(intSelectedPictureTotal - 1) As Integer
+        Array.Copy(intSelectedPictureCount, intOrder, intSelectedPictureTotal)
+        Array.Sort(intOrder)
+        If intSelectedPictureTotal > 0 AndAlso intOrder(0) <= 0 Then Exit Sub
+
         ReDim strMoveContainProperty(intSelectedPictureTotal)
         For i = 0 To intSelectedPictureTotal - 1
-            PassDataDifArray(strMoveContainProperty, i, intSelectedPictureCount(i) - 1)
-
-        Next i
-        For i = 0 To intSelectedPictureTotal - 1
-            PassData(intSelectedPictureCount(i) - 1, intSelectedPictureCount(i))
-
-
-        Next i
-        For i = 0 To intSelectedPictureTotal - 1
-            PassDataDifArray1(strMoveContainProperty, i, intSelectedPictureCount(i))
+            PassDataDifArray(strMoveContainProperty, i, intOrder(i) - 1)
+            PassData(intOrder(i) - 1, intOrder(i))
+            PassDataDifArray1(strMoveContainProperty, i, intOrder(i))
 
         Next i
         For i = 0 To intSelectedPictureTotal - 1
