@@ -71,6 +71,7 @@ Partial Module FunctionCollection
                         Dim cTotal As UInteger
                         c = 0
                         cTotal = 0
+                        bitmapWhole.Dispose()
                         ' Rows are scanned top to bottom and each row left to right; GetPixel
                         ' takes x before y. Only the red channel is tested. Each byte holds eight
                         ' pixels with the first in the high bit, so the preview is 2048 bytes.
@@ -97,6 +98,7 @@ Partial Module FunctionCollection
                                 End If
                             Next
                         Next
+                        bitmapTemp.Dispose()
                     Else
                         ' For a tall or square source, the height maps to 128. Example: 250×500
                         ' gives W = 64 and intXS = 32. A square image gives W = 128 and intXS = 0.
@@ -117,6 +119,7 @@ Partial Module FunctionCollection
                         G = System.Drawing.Graphics.FromImage(bitmapTemp)
                         G.DrawImage(bitmapWhole, intXS, intYS)
                         G.Dispose()
+                        bitmapWhole.Dispose()
                         Dim i As Integer
                         Dim j As Integer
                         Dim c As UInteger
@@ -141,6 +144,7 @@ Partial Module FunctionCollection
                                 End If
                             Next
                         Next
+                        bitmapTemp.Dispose()
                     End If
                 Else
                     If bitmapWholeActivePicture.Width > bitmapWholeActivePicture.Height Then
@@ -161,6 +165,7 @@ Partial Module FunctionCollection
                         G = System.Drawing.Graphics.FromImage(bitmapTemp)
                         G.DrawImage(bitmapWhole, intXS, intYS)
                         G.Dispose()
+                        bitmapWhole.Dispose()
                         Select Case intDrawMode
                             Case 0
                                 ' Black and Gray take the height before the width, the same order
@@ -196,6 +201,7 @@ Partial Module FunctionCollection
                                 End If
                             Next
                         Next
+                        bitmapTemp.Dispose()
                     Else
                         W = H * bitmapWholeActivePicture.Width / bitmapWholeActivePicture.Height
                         Dim singleProportion As Single
@@ -214,6 +220,7 @@ Partial Module FunctionCollection
                         G = System.Drawing.Graphics.FromImage(bitmapTemp)
                         G.DrawImage(bitmapWhole, intXS, intYS)
                         G.Dispose()
+                        bitmapWhole.Dispose()
                         Select Case intDrawMode
                             Case 0
                                 bitmapTemp = Black(bitmapTemp, 0, 0, bitmapTemp.Height, bitmapTemp.Width)
@@ -244,6 +251,7 @@ Partial Module FunctionCollection
                                 End If
                             Next
                         Next
+                        bitmapTemp.Dispose()
                     End If
                 End If
                 ' When BeginDrawForm is visible, this whole rebuild is skipped. The command stream
@@ -2131,13 +2139,13 @@ a1:
                         End Select
                         For counts = 0 To intLength - 1
                             bytLine = 1
-                            bw.Write(SendSeriesData("E20," & CInt(intStartPointX(counts) * intAccurance).ToString & "," & CInt(intStartPointY(counts) * intAccurance).ToString & "," & (CInt(intEndPointX(counts) * intAccurance) - CInt(intStartPointX(counts) * intAccurance) + 1).ToString & "," & (CInt(intEndPointY(counts) * intAccurance) - CInt(intStartPointY(counts) * intAccurance) + 1).ToString)) '设置画图最大字节数
                             If CInt(intEndPointY(counts) * intAccurance) = bitmapWholeGrayActivePicture.Height Then
                                 intEndPointY(counts) = (bitmapWholeGrayActivePicture.Height - 1) / intAccurance
                             End If
                             If CInt(intEndPointX(counts) * intAccurance) = bitmapWholeGrayActivePicture.Width Then
                                 intEndPointX(counts) = (bitmapWholeGrayActivePicture.Width - 1) / intAccurance
                             End If
+                            bw.Write(SendSeriesData("E20," & CInt(intStartPointX(counts) * intAccurance).ToString & "," & CInt(intStartPointY(counts) * intAccurance).ToString & "," & (CInt(intEndPointX(counts) * intAccurance) - CInt(intStartPointX(counts) * intAccurance) + 1).ToString & "," & (CInt(intEndPointY(counts) * intAccurance) - CInt(intStartPointY(counts) * intAccurance) + 1).ToString)) '设置画图最大字节数
                             For pi As Integer = CInt(intStartPointY(counts) * intAccurance) To CInt(intEndPointY(counts) * intAccurance)
                                 For pj As Integer = CInt(intStartPointX(counts) * intAccurance) To CInt(intEndPointX(counts) * intAccurance)
                                     Dim originalColor As Color
