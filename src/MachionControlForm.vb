@@ -25,7 +25,7 @@ Public Class MachionControlForm
         thrSendLaserData = New Thread(AddressOf SendData)
         ' Val keeps only the leading number of the step text, so "10mm" sends "E12,10" and text
         ' with no leading number sends a step of 0.
-        thrSendLaserData.Start("E12," & Val(cboxMoveLength.Text).ToString)
+        thrSendLaserData.Start("E12," & Val(cboxMoveLength.Text).ToString(System.Globalization.CultureInfo.InvariantCulture))
         ' Join blocks the UI thread until SendData has finished, so the form does not respond
         ' while a command is in flight, and the IsAlive loop after it ends at once.
         thrSendLaserData.Join()
@@ -271,8 +271,11 @@ Public Class MachionControlForm
     ''' </summary>
     Public Function StartFramLocation() As Boolean
         ' Start corners begin at the far side of the form and end corners at 0, so any picture
-        ' widens the box. With intPictureCount 0 nothing moves them and the size sent is negative:
-        ' a 400 x 300 form with intAccurance 10 sends "E00,4000,3000,-4000,-3000".
+        ' widens the box. With intPictureCount 0 there is no box, so nothing is sent and False is
+        ' returned.
+        If intPictureCount = 0 Then
+            Return False
+        End If
         intStartPointXFram = intActiveFormW
         intStartPointYFram = intActiveFormH
         intEndPointXFram = 0
@@ -523,11 +526,11 @@ Public Class MachionControlForm
             End If
 
         Next
-        ' Only the far edges are compared with machine travel. An oversized job shows strlarge but
-        ' returns True, so the option stays selected and no command is sent.
+        ' Only the far edges are compared with machine travel. An oversized job shows strlarge and
+        ' returns False, so the option is cleared and no outline command is sent.
         If intEndPointXFram > Val(ReadData.strMachineTravelX) Or intEndPointYFram > Val(ReadData.strMachineTravelY) Then
             SendMassageBox(strlarge)
-            Return True
+            Return False
         Else
             Dim thrSendLaserData As System.Threading.Thread
             thrSendLaserData = New Thread(AddressOf SendData)
@@ -636,7 +639,7 @@ Public Class MachionControlForm
     Public Function MoveDown() As Boolean
         Dim thrSendLaserData As System.Threading.Thread
         thrSendLaserData = New Thread(AddressOf SendData)
-        thrSendLaserData.Start("E13," & Val(cboxMoveLength.Text).ToString)
+        thrSendLaserData.Start("E13," & Val(cboxMoveLength.Text).ToString(System.Globalization.CultureInfo.InvariantCulture))
         thrSendLaserData.Join()
         Do While (thrSendLaserData.IsAlive)
         Loop
@@ -662,7 +665,7 @@ Public Class MachionControlForm
     Public Function MoveLeft() As Boolean
         Dim thrSendLaserData As System.Threading.Thread
         thrSendLaserData = New Thread(AddressOf SendData)
-        thrSendLaserData.Start("E10," & Val(cboxMoveLength.Text).ToString)
+        thrSendLaserData.Start("E10," & Val(cboxMoveLength.Text).ToString(System.Globalization.CultureInfo.InvariantCulture))
         thrSendLaserData.Join()
         Do While (thrSendLaserData.IsAlive)
         Loop
@@ -688,7 +691,7 @@ Public Class MachionControlForm
     Public Function MoveRight() As Boolean
         Dim thrSendLaserData As System.Threading.Thread
         thrSendLaserData = New Thread(AddressOf SendData)
-        thrSendLaserData.Start("E11," & Val(cboxMoveLength.Text).ToString)
+        thrSendLaserData.Start("E11," & Val(cboxMoveLength.Text).ToString(System.Globalization.CultureInfo.InvariantCulture))
         thrSendLaserData.Join()
         Do While (thrSendLaserData.IsAlive)
         Loop
@@ -973,10 +976,10 @@ Public Class MachionControlForm
 
         Next
 
-        ' As for the outline, an oversized job shows strlarge, returns True and sends nothing.
+        ' As for the outline, an oversized job shows strlarge, returns False and sends no E01.
         If intEndPointXFram > Val(ReadData.strMachineTravelX) Or intEndPointYFram > Val(ReadData.strMachineTravelY) Then
             SendMassageBox(strlarge)
-            Return True
+            Return False
         Else
             Dim thrSendLaserData As System.Threading.Thread
             thrSendLaserData = New Thread(AddressOf SendData)
