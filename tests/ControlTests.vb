@@ -47,6 +47,15 @@ Public Class ControlTests
         Assert.Equal({"E11,50", "E13,50", "E10,1", "E12,1"}, got.Select(Function(l) l.Split(" "c)(0)))
         Assert.EndsWith("head at X 50 Y 0", got(0))
         Assert.EndsWith("head at X 49 Y 49", got(3))
+        ' A decimal comma in the system's number format stays out of the command.
+        got = Sent(Sub()
+                       Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+                       Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+                       f.cboxMoveLength.Text = "0.5"
+                       f.btnMoveRight.PerformClick()
+                       Threading.Thread.CurrentThread.CurrentCulture = culture
+                   End Sub)
+        Assert.StartsWith("E11,0.5 ", got(0))
     End Sub
 
     <Fact>
@@ -88,6 +97,22 @@ Public Class ControlTests
         Assert.Empty(got)
         got = Sent(Sub() f.rbtCancel.Checked = True)
         Assert.StartsWith("E03 ", got(0))
+        ' Deleting the last item leaves the outline on. With no item left, the next click on the
+        ' canvas clears it and only stops.
+        Ui.Run(Sub()
+                   CanvasTests.NewCanvas(100, 60, 1)
+                   OneItemDesign()
+                   Ui.Main.RefreshButton()
+               End Sub)
+        Sent(Sub() f.rbtnFramLocation.Checked = True)
+        Ui.Run(Sub()
+                   Data.intSelectedPictureTotal = 1 : Data.intSelectedPictureCount = {0}
+                   Ui.Main.RefreshButton()
+                   Ui.Main.tsbDelete.PerformClick()
+               End Sub)
+        got = Sent(Sub() MouseTests.Click(160, 80))
+        Assert.DoesNotContain(got, Function(l) l.StartsWith("E00"))
+        Assert.False(f.rbtnFramLocation.Checked)
     End Sub
 
     <Fact>

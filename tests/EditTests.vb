@@ -109,6 +109,22 @@ Public Class EditTests
                    Ui.Main.tsmMoveBehind.PerformClick()
                    Assert.Equal({10.0F, 20.0F}, {sigPictureDrawStartPositionX(0), sigPictureDrawStartPositionX(1)})
                    Assert.Equal(0, intSelectedPictureCount(0))
+                   ' Two neighbours selected together move as a block and keep their order.
+                   Canvas({1, 2}, {10, 10, 5, 5}, {20, 10, 5, 5}, {30, 10, 5, 5}, {40, 10, 5, 5})
+                   Ui.Main.tsmMoveFront.PerformClick()
+                   Assert.Equal({10.0F, 40.0F, 20.0F, 30.0F}, sigPictureDrawStartPositionX.Take(4))
+                   Ui.Main.tsmMoveBehind.PerformClick()
+                   Assert.Equal({10.0F, 20.0F, 30.0F, 40.0F}, sigPictureDrawStartPositionX.Take(4))
+                   ' A delete leaves both items on, so back is offered to the item now first and
+                   ' front to the only item left; neither moves it.
+                   Canvas({1}, {10, 10, 5, 5}, {20, 10, 5, 5}, {30, 10, 5, 5})
+                   Ui.Main.tsbDelete.PerformClick()
+                   Ui.Main.tsmMoveBehind.PerformClick()
+                   Assert.Equal({10.0F, 30.0F}, sigPictureDrawStartPositionX.Take(2))
+                   Ui.Main.tsbDelete.PerformClick()
+                   Ui.Main.tsmMoveFront.PerformClick()
+                   Assert.Equal({1, 0}, {intPictureCount, intSelectedPictureCount(0)})
+                   Assert.Equal(30.0F, sigPictureDrawStartPositionX(0))
                End Sub)
     End Sub
 
