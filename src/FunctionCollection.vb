@@ -19,18 +19,14 @@ Partial Module FunctionCollection
             ' Modes not listed here fall out of the Select and also return Nothing.
             Select Case a
                 Case Data.CursorStatue.AddPicture
-                    Dim image As Bitmap
-                    Dim handle As IntPtr
                     Dim newCursor As Cursor
                     ' Image modes build their Bitmap and icon handle once per mode, and later calls
                     ' return the same Cursor object for that mode.
-                    newCursor = ImageCursor(a, My.Resources.image)
+                    newCursor = ImageCursor(a, Function() My.Resources.image)
                     Return newCursor
                 Case Data.CursorStatue.AddText
-                    Dim image As Bitmap
-                    Dim handle As IntPtr
                     Dim newCursor As Cursor
-                    newCursor = ImageCursor(a, My.Resources.base_text)
+                    newCursor = ImageCursor(a, Function() My.Resources.base_text)
                     Return newCursor
                 Case Data.CursorStatue.Normal
                     ' Resize, move and normal modes return the shared system pointers from Cursors
@@ -49,40 +45,28 @@ Partial Module FunctionCollection
                 ' Enlarge and Shrink use separate image resources, so the zoom direction is shown
                 ' by the pointer alone.
                 Case Data.CursorStatue.Enlarge
-                    Dim image As Bitmap
-                    Dim handle As IntPtr
                     Dim newCursor As Cursor
-                    newCursor = ImageCursor(a, My.Resources.d)
+                    newCursor = ImageCursor(a, Function() My.Resources.d)
                     Return newCursor
                 Case Data.CursorStatue.Shrink
-                    Dim image As Bitmap
-                    Dim handle As IntPtr
                     Dim newCursor As Cursor
-                    newCursor = ImageCursor(a, My.Resources.x)
+                    newCursor = ImageCursor(a, Function() My.Resources.x)
                     Return newCursor
                 Case Data.CursorStatue.AddLine
-                    Dim image As Bitmap
-                    Dim handle As IntPtr
                     Dim newCursor As Cursor
-                    newCursor = ImageCursor(a, My.Resources.LineControl_10293)
+                    newCursor = ImageCursor(a, Function() My.Resources.LineControl_10293)
                     Return newCursor
                 Case Data.CursorStatue.AddRec
-                    Dim image As Bitmap
-                    Dim handle As IntPtr
                     Dim newCursor As Cursor
-                    newCursor = ImageCursor(a, My.Resources.RectangleElement_10723)
+                    newCursor = ImageCursor(a, Function() My.Resources.RectangleElement_10723)
                     Return newCursor
                 Case Data.CursorStatue.AddEllipse
-                    Dim image As Bitmap
-                    Dim handle As IntPtr
                     Dim newCursor As Cursor
-                    newCursor = ImageCursor(a, My.Resources.EllipseElement_10707)
+                    newCursor = ImageCursor(a, Function() My.Resources.EllipseElement_10707)
                     Return newCursor
                 Case Data.CursorStatue.AnyLocation
-                    Dim image As Bitmap
-                    Dim handle As IntPtr
                     Dim newCursor As Cursor
-                    newCursor = ImageCursor(a, My.Resources._1859961616)
+                    newCursor = ImageCursor(a, Function() My.Resources._1859961616)
                     Return newCursor
             End Select
         Catch e As Exception
@@ -91,10 +75,14 @@ Partial Module FunctionCollection
 
     Private ImageCursors As New Dictionary(Of Object, Cursor)
 
-    Private Function ImageCursor(ByVal key As Object, ByVal source As Image) As Cursor
+    ''' <summary>
+    ''' The cursor for an image mode, built from its resource on the first call only; reading a
+    ''' resource makes a new Bitmap each time, so it is not read again once the cursor exists.
+    ''' </summary>
+    Private Function ImageCursor(ByVal key As Object, ByVal source As Func(Of Bitmap)) As Cursor
         Dim cached As Cursor = Nothing
         If ImageCursors.TryGetValue(key, cached) Then Return cached
-        Using image As New Bitmap(source)
+        Using resource As Bitmap = source(), image As New Bitmap(resource)
             cached = New Cursor(image.GetHicon())
         End Using
         ImageCursors(key) = cached
