@@ -140,9 +140,20 @@ Partial Public Class MainForm
                 NewActiveForm.Refresh()
                 NewActiveForm.RefreshActive()
 
-                ' Image.Save with only a path picks the encoder from the image's own format, not
-                ' from the chosen extension.
-                bitmapWholeActivePicture.Save(SaveFileDialog1.FileName)
+                ' The encoder follows the chosen extension; any other extension uses the image's
+                ' own format.
+                Select Case System.IO.Path.GetExtension(SaveFileDialog1.FileName).ToLowerInvariant()
+                    Case ".jpg", ".jpeg"
+                        bitmapWholeActivePicture.Save(SaveFileDialog1.FileName, Imaging.ImageFormat.Jpeg)
+                    Case ".gif"
+                        bitmapWholeActivePicture.Save(SaveFileDialog1.FileName, Imaging.ImageFormat.Gif)
+                    Case ".bmp"
+                        bitmapWholeActivePicture.Save(SaveFileDialog1.FileName, Imaging.ImageFormat.Bmp)
+                    Case ".tif", ".tiff"
+                        bitmapWholeActivePicture.Save(SaveFileDialog1.FileName, Imaging.ImageFormat.Tiff)
+                    Case Else
+                        bitmapWholeActivePicture.Save(SaveFileDialog1.FileName)
+                End Select
             End If
         Catch ex As Exception
             ' A save failure shows the strFile message, not the exception text.
@@ -180,6 +191,7 @@ Partial Public Class MainForm
         End If
 
         chineseSubRegisterKey.SetValue("language", "chinese")
+        chineseSubRegisterKey.Close()
 
     End Sub
     Private Sub tsmEnglish_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmEnglish.Click
@@ -200,6 +212,7 @@ Partial Public Class MainForm
         End If
 
         englishSubRegisterKey.SetValue("language", "english")
+        englishSubRegisterKey.Close()
 
 
         
