@@ -87,5 +87,5 @@ Partial Public Class MainForm
     ''' no form instance. It takes no arguments and returns the system default locale identifier
     ''' straight from kernel32, not from the .NET culture classes.
     ''' </summary>
-    Public Declare Function GetSystemDefaultLCID Lib "kernel32" () As Long
+    Public Declare Function GetSystemDefaultLCID Lib "kernel32" () As Integer
 End Class
