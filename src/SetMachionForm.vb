@@ -130,6 +130,7 @@ Public Class SetMachionForm
         Dim nBagSize As Integer = 256
         Cursor = Cursors.WaitCursor
         Dim SendDatadat As Byte() = br.ReadBytes(FileLen(Data.strProgramPath))
+        br.Close()
         Dim nBagCount As Integer
         ' Always one more packet than full 256-byte blocks: 1000 bytes gives 4 packets, and 1024
         ' bytes gives 5, the last all padding.
@@ -152,6 +153,7 @@ Public Class SetMachionForm
             SendMassageBox(strSendWrong)
             ' Reset to 0 because SendData and SendDataByte spin until the state is 0.
             intSeriesStatue = 0
+            Cursor = Cursors.Default
             Exit Sub
         End If
         For i As Integer = 0 To (nBagCount - 1)
@@ -171,6 +173,7 @@ Public Class SetMachionForm
             Else
                 MsgBox(strUpDataWrong)
                 ' One failed packet stops the upload; later packets are not sent.
+                Cursor = Cursors.Default
                 Exit Sub
             End If
 
