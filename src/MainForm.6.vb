@@ -179,6 +179,10 @@ Partial Public Class MainForm
                         ' three 30 px lines, fontHeight 30, intTextDis 20 and sigTextHeightPro 1
                         ' give 90 + 2 × 6 = 102.
                         stringLines2 = (stringLines2 + lineCount * Data.intTextDis(i) / 100 * fontHeight) * Data.sigTextHeightPro(i)
+                        Dim penUnderlineBlack As New Pen(Brushes.Black, fontHeight / 23)
+                        Dim penStrikeBlack As New Pen(Brushes.Black, fontHeight / 25)
+                        Dim penUnderlineWhite As New Pen(Brushes.White, fontHeight / 23)
+                        Dim penStrikeWhite As New Pen(Brushes.White, fontHeight / 25)
                         g_W = Graphics.FromImage(Data.bitmapActivePicture(i))
 
                         '向位图里面写文字
@@ -212,25 +216,25 @@ Partial Public Class MainForm
                                                 Case Is = 3
                                                     '上划线
                                                     If Not Data.bolTextOpposite(i) Then
-                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 25), oldx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), nx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
+                                                        g_W.DrawLine(penStrikeBlack, oldx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), nx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
                                                     Else
-                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 25), oldx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), nx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
+                                                        g_W.DrawLine(penStrikeWhite, oldx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), nx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
                                                     End If
                                                 Case Is = 2
                                                     '镂空
                                                     If Not Data.bolTextOpposite(i) Then
-                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 25), oldx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), nx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
-                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 23), oldx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), nx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
+                                                        g_W.DrawLine(penStrikeBlack, oldx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), nx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
+                                                        g_W.DrawLine(penUnderlineBlack, oldx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), nx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
                                                     Else
-                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 25), oldx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), nx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
-                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 23), oldx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), nx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
+                                                        g_W.DrawLine(penStrikeWhite, oldx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), nx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
+                                                        g_W.DrawLine(penUnderlineWhite, oldx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), nx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
                                                     End If
                                                 Case Is = 1
                                                     '底划线
                                                     If Not Data.bolTextOpposite(i) Then
-                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 23), oldx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), nx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
+                                                        g_W.DrawLine(penUnderlineBlack, oldx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), nx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
                                                     Else
-                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 23), oldx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), nx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
+                                                        g_W.DrawLine(penUnderlineWhite, oldx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), nx, ny + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
                                                     End If
                                             End Select
                                         Next
@@ -279,25 +283,25 @@ Partial Public Class MainForm
                                                 Case Is = 3
                                                     '上划线
                                                     If Not Data.bolTextOpposite(i) Then
-                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 25), oldx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), zoomx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
+                                                        g_W.DrawLine(penStrikeBlack, oldx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), zoomx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
                                                     Else
-                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 25), oldx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), zoomx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
+                                                        g_W.DrawLine(penStrikeWhite, oldx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), zoomx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
                                                     End If
                                                 Case Is = 2
                                                     '镂空
                                                     If Not Data.bolTextOpposite(i) Then
-                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 25), oldx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), zoomx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
-                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 23), oldx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), zoomx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
+                                                        g_W.DrawLine(penStrikeBlack, oldx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), zoomx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
+                                                        g_W.DrawLine(penUnderlineBlack, oldx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), zoomx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
                                                     Else
-                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 25), oldx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), zoomx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
-                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 23), oldx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), zoomx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
+                                                        g_W.DrawLine(penStrikeWhite, oldx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), zoomx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
+                                                        g_W.DrawLine(penUnderlineWhite, oldx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), zoomx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
                                                     End If
                                                 Case Is = 1
                                                     '底划线
                                                     If Not Data.bolTextOpposite(i) Then
-                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 23), oldx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), zoomx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
+                                                        g_W.DrawLine(penUnderlineBlack, oldx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), zoomx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
                                                     Else
-                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 23), oldx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), zoomx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
+                                                        g_W.DrawLine(penUnderlineWhite, oldx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), zoomx, zoomy + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
                                                     End If
                                             End Select
                                         Next
@@ -341,25 +345,25 @@ Partial Public Class MainForm
                                                 Case Is = 3
                                                     '上划线
                                                     If Not Data.bolTextOpposite(i) Then
-                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 25), oldx, yx + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), xy, yx + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
+                                                        g_W.DrawLine(penStrikeBlack, oldx, yx + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), xy, yx + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
                                                     Else
-                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 25), oldx, yx + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), xy, yx + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
+                                                        g_W.DrawLine(penStrikeWhite, oldx, yx + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), xy, yx + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
                                                     End If
                                                 Case Is = 2
                                                     '镂空
                                                     If Not Data.bolTextOpposite(i) Then
-                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 25), oldx, yx + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), xy, yx + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
-                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 23), oldx, yx + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), xy, yx + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
+                                                        g_W.DrawLine(penStrikeBlack, oldx, yx + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), xy, yx + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
+                                                        g_W.DrawLine(penUnderlineBlack, oldx, yx + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), xy, yx + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
                                                     Else
-                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 25), oldx, yx + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), xy, yx + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
-                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 23), oldx, yx + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), xy, yx + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
+                                                        g_W.DrawLine(penStrikeWhite, oldx, yx + CInt(fontHeight * Data.sigTextHeightPro(i) / 2), xy, yx + CInt(fontHeight * Data.sigTextHeightPro(i) / 2))
+                                                        g_W.DrawLine(penUnderlineWhite, oldx, yx + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), xy, yx + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
                                                     End If
                                                 Case Is = 1
                                                     '底划线
                                                     If Not Data.bolTextOpposite(i) Then
-                                                        g_W.DrawLine(New Pen(Brushes.Black, fontHeight / 23), oldx, yx + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), xy, yx + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
+                                                        g_W.DrawLine(penUnderlineBlack, oldx, yx + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), xy, yx + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
                                                     Else
-                                                        g_W.DrawLine(New Pen(Brushes.White, fontHeight / 23), oldx, yx + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), xy, yx + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
+                                                        g_W.DrawLine(penUnderlineWhite, oldx, yx + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5), xy, yx + CInt(fontHeight * Data.sigTextHeightPro(i) * 4 / 5))
                                                     End If
                                             End Select
                                         Next
@@ -372,6 +376,11 @@ Partial Public Class MainForm
                                 Next
                         End Select
                         g_W.Dispose()
+                        newfont.Dispose()
+                        penUnderlineBlack.Dispose()
+                        penStrikeBlack.Dispose()
+                        penUnderlineWhite.Dispose()
+                        penStrikeWhite.Dispose()
                         FunctionCollection.DisposeCharacterBitmaps(textString)
                     ElseIf Data.intTextType(i) = 1 Then
                         Dim np As New TextOnPath
@@ -451,7 +460,9 @@ Partial Public Class MainForm
                     End Select
                     ' The end point is start plus size. The size may be negative, which gives the
                     ' direction.
-                    g.DrawLine(New Pen(Brushes.Black, FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigLineWidth(i))), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositionX(i)), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositiony(i)), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositionX(i) + Data.sigDrawPictureSizeWidth(i)), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeHeight(i) + Data.sigPictureDrawStartPositiony(i)))
+                    Using penLine As New Pen(Brushes.Black, FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigLineWidth(i)))
+                        g.DrawLine(penLine, FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositionX(i)), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositiony(i)), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositionX(i) + Data.sigDrawPictureSizeWidth(i)), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeHeight(i) + Data.sigPictureDrawStartPositiony(i)))
+                    End Using
                 Case 3
                     ' A quarter turn either way keeps the corner at X + width, Y fixed and swaps
                     ' the extents with the new width negated, so the box reaches left of that
@@ -474,15 +485,17 @@ Partial Public Class MainForm
                     ' edges. Example: X 0, width 10, line width 2 give x 1, width 8, stroke from 0
                     ' to 10; X 10, width -4 give x 7, width 2, stroke from 6 to 10. A zero width
                     ' or height matches no branch and draws nothing.
+                    Dim penShape As New Pen(Brushes.Black, FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigLineWidth(i)))
                     If Data.sizePictureSize(i).Width > 0 And Data.sizePictureSize(i).Height > 0 Then
-                        g.DrawRectangle(New Pen(Brushes.Black, FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigLineWidth(i))), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositionX(i) + Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositiony(i) + Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeWidth(i) - Data.sigLineWidth(i)), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeHeight(i) - Data.sigLineWidth(i)))
+                        g.DrawRectangle(penShape, FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositionX(i) + Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositiony(i) + Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeWidth(i) - Data.sigLineWidth(i)), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeHeight(i) - Data.sigLineWidth(i)))
                     ElseIf Data.sizePictureSize(i).Width < 0 And Data.sizePictureSize(i).Height > 0 Then
-                        g.DrawRectangle(New Pen(Brushes.Black, FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigLineWidth(i))), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositionX(i) + Data.sigDrawPictureSizeWidth(i) + Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositiony(i) + Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(-Data.sigDrawPictureSizeWidth(i) - Data.sigLineWidth(i)), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeHeight(i) - Data.sigLineWidth(i)))
+                        g.DrawRectangle(penShape, FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositionX(i) + Data.sigDrawPictureSizeWidth(i) + Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositiony(i) + Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(-Data.sigDrawPictureSizeWidth(i) - Data.sigLineWidth(i)), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeHeight(i) - Data.sigLineWidth(i)))
                     ElseIf Data.sizePictureSize(i).Width > 0 And Data.sizePictureSize(i).Height < 0 Then
-                        g.DrawRectangle(New Pen(Brushes.Black, FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigLineWidth(i))), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositionX(i) + Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositiony(i) + Data.sigDrawPictureSizeHeight(i) + Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeWidth(i) - Data.sigLineWidth(i)), FunctionCollection.DrawDistanceToDrawAccDistance(-Data.sigDrawPictureSizeHeight(i) - Data.sigLineWidth(i)))
+                        g.DrawRectangle(penShape, FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositionX(i) + Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositiony(i) + Data.sigDrawPictureSizeHeight(i) + Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeWidth(i) - Data.sigLineWidth(i)), FunctionCollection.DrawDistanceToDrawAccDistance(-Data.sigDrawPictureSizeHeight(i) - Data.sigLineWidth(i)))
                     ElseIf Data.sizePictureSize(i).Width < 0 And Data.sizePictureSize(i).Height < 0 Then
-                        g.DrawRectangle(New Pen(Brushes.Black, FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigLineWidth(i))), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositionX(i) + Data.sigDrawPictureSizeWidth(i) + Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositiony(i) + Data.sigDrawPictureSizeHeight(i) + Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(-Data.sigDrawPictureSizeWidth(i) - Data.sigLineWidth(i)), FunctionCollection.DrawDistanceToDrawAccDistance(-Data.sigDrawPictureSizeHeight(i) - Data.sigLineWidth(i)))
+                        g.DrawRectangle(penShape, FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositionX(i) + Data.sigDrawPictureSizeWidth(i) + Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositiony(i) + Data.sigDrawPictureSizeHeight(i) + Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(-Data.sigDrawPictureSizeWidth(i) - Data.sigLineWidth(i)), FunctionCollection.DrawDistanceToDrawAccDistance(-Data.sigDrawPictureSizeHeight(i) - Data.sigLineWidth(i)))
                     End If
+                    penShape.Dispose()
                 Case 4
                     ' Same quarter turn as for the rectangle, keeping the corner at X + width, Y.
                     Select Case Data.intTurn(i)
@@ -498,15 +511,17 @@ Partial Public Class MainForm
                     End Select
                     ' With positive width and height the ellipse is inset like the rectangle. A
                     ' zero width or height matches no branch and draws nothing.
+                    Dim penShape As New Pen(Brushes.Black, FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigLineWidth(i)))
                     If Data.sizePictureSize(i).Width > 0 And Data.sizePictureSize(i).Height > 0 Then
-                        g.DrawEllipse(New Pen(Brushes.Black, FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigLineWidth(i))), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositionX(i) + Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositiony(i) + Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeWidth(i) - Data.sigLineWidth(i)), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeHeight(i) - Data.sigLineWidth(i)))
+                        g.DrawEllipse(penShape, FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositionX(i) + Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositiony(i) + Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeWidth(i) - Data.sigLineWidth(i)), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeHeight(i) - Data.sigLineWidth(i)))
                     ElseIf Data.sizePictureSize(i).Width < 0 And Data.sizePictureSize(i).Height > 0 Then
-                        g.DrawEllipse(New Pen(Brushes.Black, FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigLineWidth(i))), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositionX(i) - Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositiony(i) + Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeWidth(i) + Data.sigLineWidth(i)), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeHeight(i) - Data.sigLineWidth(i)))
+                        g.DrawEllipse(penShape, FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositionX(i) - Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositiony(i) + Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeWidth(i) + Data.sigLineWidth(i)), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeHeight(i) - Data.sigLineWidth(i)))
                     ElseIf Data.sizePictureSize(i).Width > 0 And Data.sizePictureSize(i).Height < 0 Then
-                        g.DrawEllipse(New Pen(Brushes.Black, FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigLineWidth(i))), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositionX(i) + Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositiony(i) - Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeWidth(i) - Data.sigLineWidth(i)), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeHeight(i) + Data.sigLineWidth(i)))
+                        g.DrawEllipse(penShape, FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositionX(i) + Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositiony(i) - Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeWidth(i) - Data.sigLineWidth(i)), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeHeight(i) + Data.sigLineWidth(i)))
                     ElseIf Data.sizePictureSize(i).Width < 0 And Data.sizePictureSize(i).Height < 0 Then
-                        g.DrawEllipse(New Pen(Brushes.Black, FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigLineWidth(i))), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositionX(i) - Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositiony(i) - Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeWidth(i) + Data.sigLineWidth(i)), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeHeight(i) + Data.sigLineWidth(i)))
+                        g.DrawEllipse(penShape, FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositionX(i) - Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositiony(i) - Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeWidth(i) + Data.sigLineWidth(i)), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeHeight(i) + Data.sigLineWidth(i)))
                     End If
+                    penShape.Dispose()
             End Select
         Next
 
