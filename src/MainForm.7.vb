@@ -65,8 +65,8 @@ Partial Public Class MainForm
 
                     intRound = 0
 
-                    ' Lines are split on CR LF only.
-                    strSplitLine = Split(strInput, vbNewLine)
+                    ' Lines are split on CR LF or LF.
+                    strSplitLine = Split(strInput.Replace(vbCrLf, vbLf), vbLf)
 
                     ' One more slot than lines; unfilled slots stay Nothing, which compares equal
                     ' to "" and is skipped below.
@@ -78,10 +78,10 @@ Partial Public Class MainForm
 
                             If strSplitLine(intSkip)(0) = "N" Then
 
-                                ' Strips the N word: the kept text starts at the first space, so
-                                ' "N10 G1 X5" becomes " G1 X5"; the leading space goes later when
-                                ' the text before G is cut off.
-                                strSplit(intRound) = Mid(strSplitLine(intSkip), InStr(strSplitLine(intSkip), " "), strSplitLine(intSkip).Length)
+                                ' Strips the N word, the N and its digits, so "N10 G1 X5" becomes
+                                ' " G1 X5" and "N10G1 X5" becomes "G1 X5"; the leading space goes
+                                ' later when the text before G is cut off.
+                                strSplit(intRound) = strSplitLine(intSkip).TrimStart("N0123456789".ToCharArray())
 
                             Else
 
@@ -188,7 +188,12 @@ Partial Public Class MainForm
 
                                         ' Expects the words in the order X, Y, I, J; each value is
                                         ' the text between one letter and the next, read by Val,
-                                        ' so "G02 X10 Y5 I2 J0" gives X 10, Y 5, I 2, J 0.
+                                        ' so "G02 X10 Y5 I2 J0" gives X 10, Y 5, I 2, J 0. A
+                                        ' missing I or J is read as 0.
+                                        If InStr(strInput, "I") = 0 Then strInput = strInput.Replace("J", "I0 J")
+
+                                        If InStr(strInput, "J") = 0 Then strInput = strInput & " J0"
+
                                         strGRBLCommand(intSkip).strCommand = Mid(strInput, 1, InStr(strInput, "X") - 1)
 
                                         strInput = Mid(strInput, InStr(strInput, "X"), (strInput.Length - InStr(strInput, "X") + 1))
@@ -562,7 +567,7 @@ Partial Public Class MainForm
 
             ElseIf intSeriesStatue = 0 Then
 
-                aTimer.Dispose()
+                If aTimer IsNot Nothing Then aTimer.Dispose()
                 intSendDataTime = 0
 
             End If
