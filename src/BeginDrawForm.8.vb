@@ -914,7 +914,10 @@ Partial Public Class BeginDrawForm
                                 If Not InStr(strGRBLCommand, "I") = 0 Or Not InStr(strGRBLCommand, "J") = 0 Then
                                     ' The command word is everything before X, for example
                                     ' "G02" from "G02X10Y20I5J-3". Surrounding spaces are
-                                    ' removed later by Trim, when the word is compared.
+                                    ' removed later by Trim, when the word is compared. A
+                                    ' missing I or J is read as 0.
+                                    If InStr(strGRBLCommand, "I") = 0 Then strGRBLCommand = strGRBLCommand.Replace("J", "I0J")
+                                    If InStr(strGRBLCommand, "J") = 0 Then strGRBLCommand = strGRBLCommand & "J0"
                                     Data.strGRBLCommand(lngCount).strCommand = Mid(strGRBLCommand, 1, InStr(strGRBLCommand, "X") - 1)
                                     strGRBLCommand = Mid(strGRBLCommand, InStr(strGRBLCommand, "X"), strGRBLCommand.Length - InStr(strGRBLCommand, "X") + 1)
                                     ' Each Mid skips the letter and stops before the next one,
