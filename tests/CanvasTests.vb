@@ -141,6 +141,16 @@ Public Class CanvasTests
             Dim blue = From x In Enumerable.Range(0, 500) From y In Enumerable.Range(0, 400) Where img.GetPixel(x, y).ToArgb() = Color.LightBlue.ToArgb()
             Assert.Empty(blue)
         End Using
+        ' another extension, another format
+        Dim bmp = Folder("canvas-test.bmp")
+        File.Delete(bmp)
+        Ui.Run(Sub()
+                   AnswerFile(bmp)
+                   Ui.Main.tsbSaveFile.PerformClick()
+               End Sub)
+        Using img As New Bitmap(bmp)
+            Assert.Equal(Imaging.ImageFormat.Bmp, img.RawFormat)
+        End Using
     End Sub
 
     <Fact>

@@ -73,9 +73,14 @@ Public Class EngraveTests
 
     ''' <summary>Opens an NC file of n cutting lines through the menu; returns the lines the job sends.</summary>
     Private Shared Function OpenGcode(ByVal n As Integer) As String()
+        Return OpenGcode(String.Join(vbCrLf, {"G21", "G0 X0 Y0"}.Concat(Enumerable.Range(1, n).Select(Function(i) "G1 X" & i Mod 300 & " Y" & i Mod 2 + 1))))
+    End Function
+
+    ''' <summary>The same with the file's text as given.</summary>
+    Private Shared Function OpenGcode(ByVal text As String) As String()
         Connect(2)
         Dim nc = Path.Combine(Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "engrave-tests")).FullName, "job.nc")
-        File.WriteAllText(nc, String.Join(vbCrLf, {"G21", "G0 X0 Y0"}.Concat(Enumerable.Range(1, n).Select(Function(i) "G1 X" & i Mod 300 & " Y" & i Mod 2 + 1))))
+        File.WriteAllText(nc, text)
         Ui.Run(Sub()
                    Ui.Main.RefreshButton()
                    Ui.Main.OpenFileDialog1.FileName = nc
@@ -142,6 +147,17 @@ Public Class EngraveTests
         Assert.Equal({"E23", "S100", "F7000", "E06,0", "E21,0,0"}.Concat(lines).Concat({"E22", "E24"}), Got(mark))
         Assert.Equal("100%", Form1.tsslEngravingSchedule.Text)
         Assert.True(Ui.Main.tsbDraw.Enabled)
+
+        ' LF line ends, an N word with no space after it, arcs that give only I or only J
+        lines = OpenGcode(String.Join(vbLf, {"G21", "N10G0 X0 Y0", "G02 X10 Y10 I5", "G03 X0 Y20 J5"}))
+        Assert.Equal({"G21", "G0 X0 Y0", "M03", "G02 X10 Y10 I5", "G03 X0 Y20 J5"}, lines)
+        Assert.Equal(5.0F, Data.strGRBLCommand(4).J / Data.yscale) ' the preview scales the moves to pixels
+        mark = Engraver.Lines.Count
+        Click(Function(f) f.tsbStartDraw)
+        WaitIdle()
+        Assert.Equal({"E23", "S100", "F7000", "E06,0", "E21,0,0"}.Concat(lines).Concat({"E22", "E24"}), Got(mark))
+        ' the engraving window's preview reads the arc as well
+        Assert.Equal({10.0F, 5.0F}, {Data.strGRBLCommand(3).X / Data.Xscale, Data.strGRBLCommand(3).I / Data.Xscale})
     End Sub
 
     <Fact>
