@@ -196,17 +196,14 @@ Partial Public Class BeginDrawForm
                 ' After the third resend the status is set to 1, which matches neither branch
                 ' below, so the function returns False.
                 If Data.intSendDataTime >= 3 Then
-                    hTimer.Dispose()
                     Data.intSendDataTime = 0
                     Data.intSeriesStatue = 1
                     Exit While
                 End If
             End While
             If Data.intSeriesStatue = 4 Then
-                hTimer.Dispose()
                 Return False
             ElseIf Data.intSeriesStatue = 0 Then
-                hTimer.Dispose()
                 Data.intSendDataTime = 0
                 Return True
             End If
