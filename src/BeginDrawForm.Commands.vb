@@ -63,7 +63,7 @@ Partial Public Class BeginDrawForm
     Private Function SendData(ByVal data As String) As Boolean
         Return SendFrame(data, 1)
     End Function
-    Private Function _SendDateE20(ByVal data As String) As Boolean
+    Private Function SendDrawPositionAndSizeInThread(ByVal data As String) As Boolean
         Return SendData(data)
     End Function
     Private Function SendFinishDrawInThread(ByVal data As String) As Boolean

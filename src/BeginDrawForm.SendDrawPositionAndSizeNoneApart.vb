@@ -15,7 +15,7 @@ Partial Public Class BeginDrawForm
     ''' </summary>
     Function SendDrawPositionAndSizeNoneApart() As Boolean
 
-        Dim a As Thread
+        Dim BeginSend As Thread
         Dim k As Integer
 
         '-----------------获取选取区域的左上角和右下角点的位置，这@1般是以什么为参照呢，首先找出图片上的某1点作为参照呢---------------- 
@@ -453,15 +453,15 @@ Partial Public Class BeginDrawForm
                 End If
         End Select
 
-        ' Join makes this method wait for _SendDateE20 to end, so intSeriesStatue is read only
-        ' after the send thread has finished.
-        a = New Thread(AddressOf _SendDateE20)
+        ' Join makes this method wait for SendDrawPositionAndSizeInThread to end, so intSeriesStatue
+        ' is read only after the send thread has finished.
+        BeginSend = New Thread(AddressOf SendDrawPositionAndSizeInThread)
         ' The fields are start X, start Y, width and height, all multiplied by intAccurance and
         ' rounded with CInt. The width counts both edge pixels. For example, start X 10, end X 60
         ' and intAccurance 2 send X 20 and width 120 - 20 + 1 = 101.
-        a.Start("E20," + CInt(intStartPointXNoneApart * intAccurance).ToString + "," + CInt(intStartPointYNoneApart * intAccurance).ToString + "," + (CInt(intEndPointXNoneApart * intAccurance - CInt(intStartPointXNoneApart * intAccurance)) + 1).ToString + "," + (CInt(intEndPointYNoneApart * intAccurance - CInt(intStartPointYNoneApart * intAccurance)) + 1).ToString)
-        a.Join()
-        Do While (a.IsAlive)
+        BeginSend.Start("E20," + CInt(intStartPointXNoneApart * intAccurance).ToString + "," + CInt(intStartPointYNoneApart * intAccurance).ToString + "," + (CInt(intEndPointXNoneApart * intAccurance - CInt(intStartPointXNoneApart * intAccurance)) + 1).ToString + "," + (CInt(intEndPointYNoneApart * intAccurance - CInt(intStartPointYNoneApart * intAccurance)) + 1).ToString)
+        BeginSend.Join()
+        Do While (BeginSend.IsAlive)
         Loop
         ' A status of 0 is taken as success. Any other value is reported and cleared back to 0, so
         ' the next check starts from 0.
