@@ -34,7 +34,7 @@ Public Class ArrayPropertyForm
                     Else
                         ' Target index is the cell number plus the old count minus 1: old count 4,
                         ' cell 1 gives 4.
-                        Call PassDataDifArray1(strCutContainProperty, 0, CInt((intXDirectionNum - 1) * Val(tboxArrayColumnNum.Text) + (intYDirectionNum - 1) + intPictureCountTemporaray - 1))
+                        Call PassDataFromDifArray(strCutContainProperty, 0, CInt((intXDirectionNum - 1) * Val(tboxArrayColumnNum.Text) + (intYDirectionNum - 1) + intPictureCountTemporaray - 1))
                         ' Each step adds spacing plus picture size: start 10, width 20, spacing 1
                         ' puts the third at 52.
                         Call RefreshPictureLocation(CSng(sigPictureDrawStartPositionX(intSelectedPictureCount(0)) + (intXDirectionNum - 1) * Val(tboxArrayColumnApart.Text) + (intXDirectionNum - 1) * sigDrawPictureSizeWidth(intSelectedPictureCount(0))), CSng(sigPictureDrawStartPositiony(intSelectedPictureCount(0)) + (intYDirectionNum - 1) * Val(tboxArrayLineApart.Text) + (intYDirectionNum - 1) * sigDrawPictureSizeHeight(intSelectedPictureCount(0))), CInt((intXDirectionNum - 1) * Val(tboxArrayColumnNum.Text) + (intYDirectionNum - 1) + intPictureCountTemporaray - 1))

@@ -205,14 +205,14 @@ Partial Module FunctionCollection
     '传递不同数组对象的数据 传递某文字预设值到另一个文字预设值
     Public Function PassDataDifArray(ByVal dirarray As ContainProperty(), ByVal x As Integer, ByVal y As Integer)
 
-        ' Copies the presets of global item y into dirarray(x); PassDataDifArray1 copies the other
+        ' Copies the presets of global item y into dirarray(x); PassDataFromDifArray copies the other
         ' way.
         dirarray(x).intTextStartAngel = intTextStartAngel(y)
         dirarray(x).sigTextEllipesHeight = sigTextEllipesHeight(y)
         dirarray(x).sigTextEllipesWidth = sigTextEllipesWidth(y)
         dirarray(x).pointPictureStartPosition = pointPictureStartPosition(y)
         dirarray(x).sizePictureSize = sizePictureSize(y)
-        ' Unlike PassDataDifArray1, the picture is not copied: dirarray(x) and global item y share
+        ' Unlike PassDataFromDifArray, the picture is not copied: dirarray(x) and global item y share
         ' one Bitmap, so drawing on one changes the other.
         dirarray(x).bitmapActivePicture = bitmapActivePicture(y)
         dirarray(x).intContainType = intContainType(y)
@@ -249,7 +249,7 @@ Partial Module FunctionCollection
     End Function
 
     '传递不同数组对象的数据 传递某文字预设值到另一个文字预设值 1->0
-    Public Function PassDataDifArray1(ByVal dirarray As ContainProperty(), ByVal x As Integer, ByVal y As Integer)
+    Public Function PassDataFromDifArray(ByVal dirarray As ContainProperty(), ByVal x As Integer, ByVal y As Integer)
 
         intTextStartAngel(y) = dirarray(x).intTextStartAngel
         sigTextEllipesHeight(y) = dirarray(x).sigTextEllipesHeight
@@ -374,7 +374,7 @@ Partial Module FunctionCollection
         Dim BmpRect As New Rectangle(x, y, PlanWidth, PlanHeight)
         ' The loop steps 4 bytes per pixel and rewrites only blue, green and red, so the picture
         ' must be 32 bits per pixel; the alpha byte is left as it is. Bitmaps made by PassData and
-        ' PassDataDifArray1 have the default 32bppArgb format.
+        ' PassDataFromDifArray have the default 32bppArgb format.
         ' The whole bitmap is locked and the pointer moved to (x, y): Mono's LockBits of a part puts
         ' Scan0 at (0, 0).
         Bmd = TestPicture.LockBits(New Rectangle(Point.Empty, TestPicture.Size), Imaging.ImageLockMode.ReadWrite, TestPicture.PixelFormat)

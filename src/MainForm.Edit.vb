@@ -121,7 +121,7 @@ Partial Public Class MainForm
         For i = 0 To strCutContainProperty.Length - 2
             ' Pasted entries go after the existing items. For example, with 3 items and a buffer
             ' of Length 3, the count becomes 5 and entries 0 and 1 land at indices 3 and 4.
-            PassDataDifArray1(strCutContainProperty, i, intPictureCount - strCutContainProperty.Length + i + 1)
+            PassDataFromDifArray(strCutContainProperty, i, intPictureCount - strCutContainProperty.Length + i + 1)
 
         Next i
         RefreshPictureLocation(sigPictureDrawStartPositionX(intSelectedPictureCount(0)) - 1, sigPictureDrawStartPositiony(intSelectedPictureCount(0)) - 1, intSelectedPictureCount(0))
@@ -201,7 +201,7 @@ Partial Public Class MainForm
         For i = intSelectedPictureTotal - 1 To 0 Step -1
             PassDataDifArray(strMoveContainProperty, i, intOrder(i) + 1)
             PassData(intOrder(i) + 1, intOrder(i))
-            PassDataDifArray1(strMoveContainProperty, i, intOrder(i))
+            PassDataFromDifArray(strMoveContainProperty, i, intOrder(i))
 
         Next i
         ' Selection indices are moved so they still point at the same items after the swap.
@@ -231,7 +231,7 @@ Partial Public Class MainForm
         For i = 0 To intSelectedPictureTotal - 1
             PassDataDifArray(strMoveContainProperty, i, intOrder(i) - 1)
             PassData(intOrder(i) - 1, intOrder(i))
-            PassDataDifArray1(strMoveContainProperty, i, intOrder(i))
+            PassDataFromDifArray(strMoveContainProperty, i, intOrder(i))
 
         Next i
         For i = 0 To intSelectedPictureTotal - 1
