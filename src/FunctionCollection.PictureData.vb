@@ -307,40 +307,39 @@ Partial Module FunctionCollection
         ' intSelectedPictureTotal entries are read. With nothing selected the size text is hidden.
         If intSelectedPictureTotal > 0 Then
 
-            Dim sigTop As Single
             Dim sigLeft As Single
+            Dim sigTop As Single
             Dim sigHeight As Single
             Dim sigWidth As Single
             Dim i As Integer
             ' The box starts at the first selected item, which the loop visits again without
-            ' effect. sigTop takes the X position and sigLeft the Y position, and the label shows
-            ' them as X and Y.
-            sigTop = sigPictureDrawStartPositionX(intSelectedPictureCount(0))
-            sigLeft = sigPictureDrawStartPositiony(intSelectedPictureCount(0))
+            ' effect.
+            sigLeft = sigPictureDrawStartPositionX(intSelectedPictureCount(0))
+            sigTop = sigPictureDrawStartPositiony(intSelectedPictureCount(0))
             sigHeight = sigDrawPictureSizeHeight(intSelectedPictureCount(0))
             sigWidth = sigDrawPictureSizeWidth(intSelectedPictureCount(0))
             For i = 0 To intSelectedPictureTotal - 1
-                If sigTop > sigPictureDrawStartPositionX(intSelectedPictureCount(i)) Then
-                    sigWidth = sigWidth + sigTop - sigPictureDrawStartPositionX(intSelectedPictureCount(i))
-                    sigTop = sigPictureDrawStartPositionX(intSelectedPictureCount(i))
+                If sigLeft > sigPictureDrawStartPositionX(intSelectedPictureCount(i)) Then
+                    sigWidth = sigWidth + sigLeft - sigPictureDrawStartPositionX(intSelectedPictureCount(i))
+                    sigLeft = sigPictureDrawStartPositionX(intSelectedPictureCount(i))
                 End If
-                If sigLeft > sigPictureDrawStartPositiony(intSelectedPictureCount(i)) Then
-                    sigHeight = sigHeight + sigLeft - sigPictureDrawStartPositiony(intSelectedPictureCount(i))
-                    sigLeft = sigPictureDrawStartPositiony(intSelectedPictureCount(i))
+                If sigTop > sigPictureDrawStartPositiony(intSelectedPictureCount(i)) Then
+                    sigHeight = sigHeight + sigTop - sigPictureDrawStartPositiony(intSelectedPictureCount(i))
+                    sigTop = sigPictureDrawStartPositiony(intSelectedPictureCount(i))
                 End If
                 ' Width and height grow to reach each item's right and bottom edge, measured from
-                ' the current sigTop and sigLeft.
-                If sigPictureDrawStartPositionX(intSelectedPictureCount(i)) + sigDrawPictureSizeWidth(intSelectedPictureCount(i)) - sigTop > sigWidth Then
-                    sigWidth = sigPictureDrawStartPositionX(intSelectedPictureCount(i)) + sigDrawPictureSizeWidth(intSelectedPictureCount(i)) - sigTop
+                ' the current sigLeft and sigTop.
+                If sigPictureDrawStartPositionX(intSelectedPictureCount(i)) + sigDrawPictureSizeWidth(intSelectedPictureCount(i)) - sigLeft > sigWidth Then
+                    sigWidth = sigPictureDrawStartPositionX(intSelectedPictureCount(i)) + sigDrawPictureSizeWidth(intSelectedPictureCount(i)) - sigLeft
                 End If
-                If sigPictureDrawStartPositiony(intSelectedPictureCount(i)) + sigDrawPictureSizeHeight(intSelectedPictureCount(i)) - sigLeft > sigHeight Then
-                    sigHeight = sigPictureDrawStartPositiony(intSelectedPictureCount(i)) + sigDrawPictureSizeHeight(intSelectedPictureCount(i)) - sigLeft
+                If sigPictureDrawStartPositiony(intSelectedPictureCount(i)) + sigDrawPictureSizeHeight(intSelectedPictureCount(i)) - sigTop > sigHeight Then
+                    sigHeight = sigPictureDrawStartPositiony(intSelectedPictureCount(i)) + sigDrawPictureSizeHeight(intSelectedPictureCount(i)) - sigTop
                 End If
             Next
 
             MainForm.tsslSelectSize.Visible = True
             ' Values are shown in millimetres rounded to two places, so 12.3456 shows as 12.35.
-            MainForm.tsslSelectSize.Text = "X:" & Math.Round(sigTop, 2).ToString + " Y:" + Math.Round(sigLeft, 2).ToString + " 宽:" + Math.Round(sigWidth, 2).ToString + "毫米 高：" + Math.Round(sigHeight, 2).ToString + "毫米"
+            MainForm.tsslSelectSize.Text = "X:" & Math.Round(sigLeft, 2).ToString + " Y:" + Math.Round(sigTop, 2).ToString + " 宽:" + Math.Round(sigWidth, 2).ToString + "毫米 高：" + Math.Round(sigHeight, 2).ToString + "毫米"
 
         Else
             MainForm.tsslSelectSize.Visible = False
