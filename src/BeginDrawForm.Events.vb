@@ -39,20 +39,20 @@ Partial Public Class BeginDrawForm
                                 ' A new Thread is needed for each send because a started thread
                                 ' cannot be restarted.
                                 SendPictureData = New Threading.Thread(AddressOf SendOffLinePictureData)
-                                Dim imgStartDrawHC As New Bitmap(My.Resources.StopDraw)
-                                tsbSendOffLineData.Image = imgStartDrawHC
+                                Dim imgSendOffLineData As New Bitmap(My.Resources.StopDraw)
+                                tsbSendOffLineData.Image = imgSendOffLineData
                                 ' The draw mode reaches SendOffLinePictureData as the thread's
                                 ' start argument.
                                 SendPictureData.Start(enumDrawMode.Grbl)
                             Case enumDrawMode.Gray
                                 SendPictureData = New Threading.Thread(AddressOf SendOffLinePictureData)
-                                Dim imgStartDrawHC As New Bitmap(My.Resources.StopDraw)
-                                tsbSendOffLineData.Image = imgStartDrawHC
+                                Dim imgSendOffLineData As New Bitmap(My.Resources.StopDraw)
+                                tsbSendOffLineData.Image = imgSendOffLineData
                                 SendPictureData.Start(enumDrawMode.Gray)
                             Case enumDrawMode.Black
                                 SendPictureData = New Threading.Thread(AddressOf SendOffLinePictureData)
-                                Dim imgStartDrawHC As New Bitmap(My.Resources.StopDraw)
-                                tsbSendOffLineData.Image = imgStartDrawHC
+                                Dim imgSendOffLineData As New Bitmap(My.Resources.StopDraw)
+                                tsbSendOffLineData.Image = imgSendOffLineData
                                 SendPictureData.Start(enumDrawMode.Black)
                         End Select
                     End If
@@ -67,18 +67,18 @@ Partial Public Class BeginDrawForm
                         Select Case intDrawMode
                             Case enumDrawMode.Grbl
                                 SendPictureData = New Threading.Thread(AddressOf SendOffLinePictureData)
-                                Dim imgStartDrawHC As New Bitmap(My.Resources.StopDraw)
-                                tsbSendOffLineData.Image = imgStartDrawHC
+                                Dim imgSendOffLineData As New Bitmap(My.Resources.StopDraw)
+                                tsbSendOffLineData.Image = imgSendOffLineData
                                 SendPictureData.Start(enumDrawMode.Grbl)
                             Case enumDrawMode.Gray
                                 SendPictureData = New Threading.Thread(AddressOf SendOffLinePictureData)
-                                Dim imgStartDrawHC As New Bitmap(My.Resources.StopDraw)
-                                tsbSendOffLineData.Image = imgStartDrawHC
+                                Dim imgSendOffLineData As New Bitmap(My.Resources.StopDraw)
+                                tsbSendOffLineData.Image = imgSendOffLineData
                                 SendPictureData.Start(enumDrawMode.Gray)
                             Case enumDrawMode.Black
                                 SendPictureData = New Threading.Thread(AddressOf SendOffLinePictureData)
-                                Dim imgStartDrawHC As New Bitmap(My.Resources.StopDraw)
-                                tsbSendOffLineData.Image = imgStartDrawHC
+                                Dim imgSendOffLineData As New Bitmap(My.Resources.StopDraw)
+                                tsbSendOffLineData.Image = imgSendOffLineData
                                 SendPictureData.Start(enumDrawMode.Black)
                         End Select
                     End If
@@ -87,8 +87,8 @@ Partial Public Class BeginDrawForm
                 intDrawPictureStatue = DrawPictureStatue.StopDraw
                 RefreshButton()
                 ' The download icon marks send mode; starting a send swaps it for the stop icon.
-                Dim imgStartDrawHC As New Bitmap(My.Resources.download)
-                tsbSendOffLineData.Image = imgStartDrawHC
+                Dim imgSendOffLineData As New Bitmap(My.Resources.download)
+                tsbSendOffLineData.Image = imgSendOffLineData
             Case DrawPictureStatue.Paulse
             Case DrawPictureStatue.StartDraw
         End Select
