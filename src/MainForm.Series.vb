@@ -187,15 +187,15 @@ Partial Public Class MainForm
         ' numeric order.
         Select Case x
             Case 20
-                SettingThread = New Thread(New ParameterizedThreadStart(AddressOf SendSeriesSettingSpeedX1))
+                SettingThread = New Thread(New ParameterizedThreadStart(AddressOf SendDPIInThread))
                 SettingThread.Start("E04,1")
                 SettingThread.Join()
             Case 16
-                SettingThread = New Thread(New ParameterizedThreadStart(AddressOf SendSeriesSettingSpeedX2))
+                SettingThread = New Thread(New ParameterizedThreadStart(AddressOf SendDPIInThread))
                 SettingThread.Start("E04,0")
                 SettingThread.Join()
             Case 10
-                SettingThread = New Thread(New ParameterizedThreadStart(AddressOf SendSeriesSettingSpeedX3))
+                SettingThread = New Thread(New ParameterizedThreadStart(AddressOf SendDPIInThread))
                 SettingThread.Start("E04,2")
                 SettingThread.Join()
         End Select
@@ -459,13 +459,7 @@ Partial Public Class MainForm
     Private Function ConnectCard(ByVal data As String) As Boolean
         Return SendData(data)
     End Function
-    Private Sub SendSeriesSettingSpeedX1(ByVal data As Object)
-        SendData(data)
-    End Sub
-    Private Sub SendSeriesSettingSpeedX2(ByVal data As Object)
-        SendData(data)
-    End Sub
-    Private Sub SendSeriesSettingSpeedX3(ByVal data As Object)
+    Private Sub SendDPIInThread(ByVal data As Object)
         SendData(data)
     End Sub
 End Class
