@@ -182,12 +182,11 @@ Partial Public Class ActiveForm
                             End If
                         End If
 
-                        ' intSingleCharacterWidth holds the measured height of 好 and
-                        ' intSingleCharacterHeight its width. The rest of the straight-text code
-                        ' uses intSingleCharacterWidth as the reference line height: for empty
-                        ' lines, for line spacing and for the underline and strike positions.
-                        Dim intSingleCharacterHeight As Integer = gpaintActive.MeasureString("好", fontTextFont(intFor)).Width
-                        Dim intSingleCharacterWidth As Integer = gpaintActive.MeasureString("好", fontTextFont(intFor)).Height
+                        ' The rest of the straight-text code uses the measured height of 好 as the
+                        ' reference line height: for empty lines, for line spacing and for the
+                        ' underline and strike positions.
+                        Dim intSingleCharacterWidth As Integer = gpaintActive.MeasureString("好", fontTextFont(intFor)).Width
+                        Dim intSingleCharacterHeight As Integer = gpaintActive.MeasureString("好", fontTextFont(intFor)).Height
                         gdrawPicture.Dispose()
 
                         For intFor1 = 0 To bitmapLineTotalCharacter(intRealLine).Length - 1
@@ -213,19 +212,19 @@ Partial Public Class ActiveForm
                             If strLineCharacter(intFor1) <> "" Then
                                 intTotalHeight = bitmapLineTotalCharacter(intFor1)(0).Height + intTotalHeight
                             Else
-                                intTotalHeight = intSingleCharacterWidth + intTotalHeight
+                                intTotalHeight = intSingleCharacterHeight + intTotalHeight
                             End If
                         Next
                         ' There are intFillLineCount + 1 lines and intFillLineCount gaps. Each gap
                         ' is intTextDis percent of the 好 height, not of the line's own height.
                         ' Example: three 24-px lines, intTextDis 25 and a 好 height of 24 give (72
                         ' + 2 × 0.25 × 24) × 1 = 84 with sigTextHeightPro 1.
-                        intTotalHeight = (intTotalHeight + intFillLineCount * intTextDis(intFor) / 100 * intSingleCharacterWidth) * sigTextHeightPro(intFor)
+                        intTotalHeight = (intTotalHeight + intFillLineCount * intTextDis(intFor) / 100 * intSingleCharacterHeight) * sigTextHeightPro(intFor)
 
-                        Dim penUnderlineBlack As New Pen(Brushes.Black, intSingleCharacterWidth / 23)
-                        Dim penStrikeBlack As New Pen(Brushes.Black, intSingleCharacterWidth / 25)
-                        Dim penUnderlineWhite As New Pen(Brushes.White, intSingleCharacterWidth / 23)
-                        Dim penStrikeWhite As New Pen(Brushes.White, intSingleCharacterWidth / 25)
+                        Dim penUnderlineBlack As New Pen(Brushes.Black, intSingleCharacterHeight / 23)
+                        Dim penStrikeBlack As New Pen(Brushes.Black, intSingleCharacterHeight / 25)
+                        Dim penUnderlineWhite As New Pen(Brushes.White, intSingleCharacterHeight / 23)
+                        Dim penStrikeWhite As New Pen(Brushes.White, intSingleCharacterHeight / 25)
                         gdrawPicture = Graphics.FromImage(bitmapActivePicture(intFor))
                         ' Case 0 starts every line at the left edge, case 1 ends it at the right
                         ' edge and case 2 centres it. Any other value leaves bitmapActivePicture
@@ -269,23 +268,23 @@ Partial Public Class ActiveForm
                                                         ' a 1.84-px pen. The offsets are scaled by
                                                         ' sigTextHeightPro, as the glyphs are. White is used on inverted text
                                                         ' so the line shows on the black cells.
-                                                        gdrawPicture.DrawLine(penUnderlineBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5))
+                                                        gdrawPicture.DrawLine(penUnderlineBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5))
                                                     Else
-                                                        gdrawPicture.DrawLine(penUnderlineWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5))
+                                                        gdrawPicture.DrawLine(penUnderlineWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5))
                                                     End If
                                                 Case 2
                                                     If bolTextOpposite(intFor) = False Then
-                                                        gdrawPicture.DrawLine(penStrikeBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2))
-                                                        gdrawPicture.DrawLine(penUnderlineBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5))
+                                                        gdrawPicture.DrawLine(penStrikeBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2))
+                                                        gdrawPicture.DrawLine(penUnderlineBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5))
                                                     Else
-                                                        gdrawPicture.DrawLine(penStrikeWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2))
-                                                        gdrawPicture.DrawLine(penUnderlineWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5))
+                                                        gdrawPicture.DrawLine(penStrikeWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2))
+                                                        gdrawPicture.DrawLine(penUnderlineWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5))
                                                     End If
                                                 Case 3
                                                     If bolTextOpposite(intFor) = False Then
-                                                        gdrawPicture.DrawLine(penStrikeBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2))
+                                                        gdrawPicture.DrawLine(penStrikeBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2))
                                                     Else
-                                                        gdrawPicture.DrawLine(penStrikeWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2))
+                                                        gdrawPicture.DrawLine(penStrikeWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2))
                                                     End If
                                             End Select
                                         Next
@@ -294,12 +293,12 @@ Partial Public Class ActiveForm
                                         ' percent of the 好 height, both scaled by
                                         ' sigTextHeightPro. This is the same rule that sized
                                         ' intTotalHeight.
-                                        intLastHeightLocation = intLastHeightLocation + bitmapLineTotalCharacter(intFor1)(0).Height * sigTextHeightPro(intFor) + (intTextDis(intFor) / 100) * intSingleCharacterWidth * sigTextHeightPro(intFor)
+                                        intLastHeightLocation = intLastHeightLocation + bitmapLineTotalCharacter(intFor1)(0).Height * sigTextHeightPro(intFor) + (intTextDis(intFor) / 100) * intSingleCharacterHeight * sigTextHeightPro(intFor)
                                         intLastWidthLocation = 0
                                     Else
                                         ' An empty line takes the 好 height, matching the height
                                         ' sum above.
-                                        intLastHeightLocation = intLastHeightLocation + intSingleCharacterWidth * sigTextHeightPro(intFor) + (intTextDis(intFor) / 100) * intSingleCharacterWidth * sigTextHeightPro(intFor)
+                                        intLastHeightLocation = intLastHeightLocation + intSingleCharacterHeight * sigTextHeightPro(intFor) + (intTextDis(intFor) / 100) * intSingleCharacterHeight * sigTextHeightPro(intFor)
                                         intLastWidthLocation = 0
                                     End If
                                 Next
@@ -337,34 +336,34 @@ Partial Public Class ActiveForm
                                             Select Case intFontStyle(intFor)
                                                 Case 1
                                                     If bolTextOpposite(intFor) = False Then
-                                                        gdrawPicture.DrawLine(penUnderlineBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5))
+                                                        gdrawPicture.DrawLine(penUnderlineBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5))
                                                     Else
-                                                        gdrawPicture.DrawLine(penUnderlineWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5))
+                                                        gdrawPicture.DrawLine(penUnderlineWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5))
                                                     End If
                                                 Case 2
                                                     If bolTextOpposite(intFor) = False Then
-                                                        gdrawPicture.DrawLine(penStrikeBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2))
-                                                        gdrawPicture.DrawLine(penUnderlineBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5))
+                                                        gdrawPicture.DrawLine(penStrikeBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2))
+                                                        gdrawPicture.DrawLine(penUnderlineBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5))
                                                     Else
-                                                        gdrawPicture.DrawLine(penStrikeWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2))
-                                                        gdrawPicture.DrawLine(penUnderlineWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5))
+                                                        gdrawPicture.DrawLine(penStrikeWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2))
+                                                        gdrawPicture.DrawLine(penUnderlineWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5))
                                                     End If
                                                 Case 3
                                                     If bolTextOpposite(intFor) = False Then
-                                                        gdrawPicture.DrawLine(penStrikeBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2))
+                                                        gdrawPicture.DrawLine(penStrikeBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2))
                                                     Else
-                                                        gdrawPicture.DrawLine(penStrikeWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2))
+                                                        gdrawPicture.DrawLine(penStrikeWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2))
                                                     End If
                                             End Select
                                         Next
-                                        intLastHeightLocation = intLastHeightLocation + bitmapLineTotalCharacter(intFor1)(0).Height * sigTextHeightPro(intFor) + (intTextDis(intFor) / 100) * intSingleCharacterWidth * sigTextHeightPro(intFor)
+                                        intLastHeightLocation = intLastHeightLocation + bitmapLineTotalCharacter(intFor1)(0).Height * sigTextHeightPro(intFor) + (intTextDis(intFor) / 100) * intSingleCharacterHeight * sigTextHeightPro(intFor)
                                         intLastWidthLocation = 0
                                         ' intChangeLine holds one line's width and must start from
                                         ' zero for each line, or the next line would be shifted by
                                         ' this one's width as well.
                                         intChangeLine = 0
                                     Else
-                                        intLastHeightLocation = intLastHeightLocation + intSingleCharacterWidth * sigTextHeightPro(intFor) + (intTextDis(intFor) / 100) * intSingleCharacterWidth * sigTextHeightPro(intFor)
+                                        intLastHeightLocation = intLastHeightLocation + intSingleCharacterHeight * sigTextHeightPro(intFor) + (intTextDis(intFor) / 100) * intSingleCharacterHeight * sigTextHeightPro(intFor)
                                     End If
                                 Next
                             Case 2
@@ -397,33 +396,33 @@ Partial Public Class ActiveForm
                                             Select Case intFontStyle(intFor)
                                                 Case 1
                                                     If bolTextOpposite(intFor) = False Then
-                                                        gdrawPicture.DrawLine(penUnderlineBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5))
+                                                        gdrawPicture.DrawLine(penUnderlineBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5))
                                                     Else
-                                                        gdrawPicture.DrawLine(penUnderlineWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5))
+                                                        gdrawPicture.DrawLine(penUnderlineWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5))
                                                     End If
                                                 Case 2
                                                     If bolTextOpposite(intFor) = False Then
-                                                        gdrawPicture.DrawLine(penStrikeBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2))
-                                                        gdrawPicture.DrawLine(penUnderlineBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5))
+                                                        gdrawPicture.DrawLine(penStrikeBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2))
+                                                        gdrawPicture.DrawLine(penUnderlineBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5))
                                                     Else
-                                                        gdrawPicture.DrawLine(penStrikeWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2))
-                                                        gdrawPicture.DrawLine(penUnderlineWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) * 4 / 5))
+                                                        gdrawPicture.DrawLine(penStrikeWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2))
+                                                        gdrawPicture.DrawLine(penUnderlineWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5))
                                                     End If
                                                 Case 3
                                                     If bolTextOpposite(intFor) = False Then
-                                                        gdrawPicture.DrawLine(penStrikeBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2))
+                                                        gdrawPicture.DrawLine(penStrikeBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2))
                                                     Else
-                                                        gdrawPicture.DrawLine(penStrikeWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterWidth * sigTextHeightPro(intFor) / 2))
+                                                        gdrawPicture.DrawLine(penStrikeWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2))
                                                     End If
                                             End Select
                                         Next
-                                        intLastHeightLocation = intLastHeightLocation + bitmapLineTotalCharacter(intFor1)(0).Height * sigTextHeightPro(intFor) + (intTextDis(intFor) / 100) * intSingleCharacterWidth * sigTextHeightPro(intFor)
+                                        intLastHeightLocation = intLastHeightLocation + bitmapLineTotalCharacter(intFor1)(0).Height * sigTextHeightPro(intFor) + (intTextDis(intFor) / 100) * intSingleCharacterHeight * sigTextHeightPro(intFor)
                                         intLastWidthLocation = 0
                                         ' intLineWidth holds one line's width and is cleared so
                                         ' the next line is measured on its own.
                                         intLineWidth = 0
                                     Else
-                                        intLastHeightLocation = intLastHeightLocation + intSingleCharacterWidth * sigTextHeightPro(intFor) + (intTextDis(intFor) / 100) * intSingleCharacterWidth * sigTextHeightPro(intFor)
+                                        intLastHeightLocation = intLastHeightLocation + intSingleCharacterHeight * sigTextHeightPro(intFor) + (intTextDis(intFor) / 100) * intSingleCharacterHeight * sigTextHeightPro(intFor)
                                     End If
                                 Next
                         End Select
