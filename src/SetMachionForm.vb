@@ -261,10 +261,10 @@ Public Class SetMachionForm
             Dim crc As UInt16 = Get_CRC16(Countdat, Countdat.Length)
             ' BitConverter gives the CRC in machine byte order, which is low byte first on
             ' Windows.
-            Dim daa As Byte() = BitConverter.GetBytes(crc)
+            Dim CheckByte As Byte() = BitConverter.GetBytes(crc)
 
-            Buffer(Buffer.Length - 4) = daa(0)
-            Buffer(Buffer.Length - 3) = daa(1)
+            Buffer(Buffer.Length - 4) = CheckByte(0)
+            Buffer(Buffer.Length - 3) = CheckByte(1)
             Buffer(Buffer.Length - 2) = 13
             Buffer(Buffer.Length - 1) = 10
 
@@ -362,10 +362,10 @@ Public Class SetMachionForm
             Countdat(i + 1) = Buffer(i + 3)
         Next
         Dim crc As UInt16 = Get_CRC16(Countdat, Countdat.Length)
-        Dim daa As Byte() = BitConverter.GetBytes(crc)
+        Dim CheckByte As Byte() = BitConverter.GetBytes(crc)
 
-        Buffer(Buffer.Length - 4) = daa(0)
-        Buffer(Buffer.Length - 3) = daa(1)
+        Buffer(Buffer.Length - 4) = CheckByte(0)
+        Buffer(Buffer.Length - 3) = CheckByte(1)
         Buffer(Buffer.Length - 2) = 13
         Buffer(Buffer.Length - 1) = 10
 
