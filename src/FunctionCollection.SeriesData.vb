@@ -63,40 +63,40 @@ Partial Module FunctionCollection
         Dim CheckByte() As Byte
         Dim wDoubleByte As UInt16
         Dim bytData(3) As Byte
-        Dim AA() As Byte
+        Dim bytCountAndData() As Byte
 
         '发送字节数
         bytData = BitConverter.GetBytes(intCount)
 
         '真正发送的数据，包括字节，文件大小，数据
-        ReDim AA(Data.Length + 3)
+        ReDim bytCountAndData(Data.Length + 3)
 
         ' The count is reversed so it goes out most significant byte first on a little-endian
         ' host. For example, 300 is sent as 00 00 01 2C, the opposite order to the CRC.
-        AA(0) = bytData(3)
-        AA(1) = bytData(2)
-        AA(2) = bytData(1)
-        AA(3) = bytData(0)
+        bytCountAndData(0) = bytData(3)
+        bytCountAndData(1) = bytData(2)
+        bytCountAndData(2) = bytData(1)
+        bytCountAndData(3) = bytData(0)
 
         ' intCount is written as given and is never compared with Data.Length.
         For k = 0 To Data.Length - 1
-            AA(k + 4) = Data(k)
+            bytCountAndData(k + 4) = Data(k)
         Next
 
         Dim intLength As Integer = 6
-        ' The frame has AA.Length + 7 bytes: CR LF, "B", AA, two CRC bytes, CR LF. For example, 61
-        ' data bytes give AA of 65 bytes and a 72-byte frame.
-        ReDim DrawSendByte(AA.Length + intLength)
-        ReDim DrawSendData(AA.Length)
+        ' The frame has bytCountAndData.Length + 7 bytes: CR LF, "B", bytCountAndData, two CRC bytes, CR LF. For example, 61
+        ' data bytes give bytCountAndData of 65 bytes and a 72-byte frame.
+        ReDim DrawSendByte(bytCountAndData.Length + intLength)
+        ReDim DrawSendData(bytCountAndData.Length)
 
         DrawSendByte(0) = &HD   '17的十六进制偏移量0
         DrawSendByte(1) = &HA   '18的十六进制偏移量1
         DrawSendByte(2) = &H42  '"B"
         DrawSendData(0) = &H42  '"B"
 
-        For i = 0 To AA.Length - 1
+        For i = 0 To bytCountAndData.Length - 1
             '数据帧中不同的数据
-            DrawSendByte(i + 3) = AA(i) 'Data数组中存放每行的数据，比如每行数据为61个字节，该数组一共存放了intLineCount行
+            DrawSendByte(i + 3) = bytCountAndData(i) 'Data数组中存放每行的数据，比如每行数据为61个字节，该数组一共存放了intLineCount行
             DrawSendData(i + 1) = DrawSendByte(i + 3)
         Next
 
