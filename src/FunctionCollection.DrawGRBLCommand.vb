@@ -25,8 +25,8 @@ Partial Module FunctionCollection
         End If
         ' This Graphics object is released at the end of the Select. Every branch must fall
         ' through to that Dispose rather than leave early.
-        Dim grxxx As Graphics
-        grxxx = Graphics.FromImage(bitmapWholeBlackActivePicture)
+        Dim g As Graphics
+        g = Graphics.FromImage(bitmapWholeBlackActivePicture)
         x.X = x.X * Xscale
         x.Y = x.Y * yscale
         x.I = x.I * Xscale
@@ -39,14 +39,14 @@ Partial Module FunctionCollection
             ' Every y on the bitmap is Height minus the machine y, because screen rows grow
             ' downward. Example: Height 500 and y 120 draw at row 380.
             Case "G0"
-                grxxx.DrawLine(Pens.OrangeRed, currentX, bitmapWholeBlackActivePicture.Height - currentY, x.X, bitmapWholeBlackActivePicture.Height - x.Y)
+                g.DrawLine(Pens.OrangeRed, currentX, bitmapWholeBlackActivePicture.Height - currentY, x.X, bitmapWholeBlackActivePicture.Height - x.Y)
                 currentX = x.X
                 currentY = x.Y
             ' A feed move only leaves a mark while the laser is on. With the laser off it still
             ' advances the pen position.
             Case "G1"
                 If laserOn = True Then
-                    grxxx.DrawLine(Pens.OrangeRed, currentX, bitmapWholeBlackActivePicture.Height - currentY, x.X, bitmapWholeBlackActivePicture.Height - x.Y)
+                    g.DrawLine(Pens.OrangeRed, currentX, bitmapWholeBlackActivePicture.Height - currentY, x.X, bitmapWholeBlackActivePicture.Height - x.Y)
                 End If
                 currentX = x.X
                 currentY = x.Y
@@ -75,24 +75,24 @@ Partial Module FunctionCollection
                         ' machine angle. Example: I = -3, J = -3 puts the start at 45 degrees,
                         ' giving 315.02. The sweep is start machine angle minus end machine angle,
                         ' which is positive going clockwise.
-                        grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(x.I / x.J) / 3.14 * 180 + 270), CSng((Math.Atan(x.J / x.I) - Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I))) / 3.14 * 180))
+                        g.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(x.I / x.J) / 3.14 * 180 + 270), CSng((Math.Atan(x.J / x.I) - Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I))) / 3.14 * 180))
                     ElseIf x.X < currentX + x.I And x.Y >= currentY + x.J Then
-                        grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(x.I / x.J) / 3.14 * 180 + 270), CSng(CSng((Math.Atan(x.J / x.I) + Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I))) / 3.14 * 180) + 180))
+                        g.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(x.I / x.J) / 3.14 * 180 + 270), CSng(CSng((Math.Atan(x.J / x.I) + Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I))) / 3.14 * 180) + 180))
                     ElseIf x.X > currentX + x.I And x.Y < currentY + x.J Then
-                        grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(x.I / x.J) / 3.14 * 180 + 270), CSng((Math.Atan(x.J / x.I) + Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I))) / 3.14 * 180))
+                        g.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(x.I / x.J) / 3.14 * 180 + 270), CSng((Math.Atan(x.J / x.I) + Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I))) / 3.14 * 180))
                     ElseIf x.X < currentX + x.I And x.Y < currentY + x.J Then
-                        grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(x.I / x.J) / 3.14 * 180 + 270), CSng(CSng((Math.Atan(x.J / x.I) + Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J))) / 3.14 * 180) + 90))
+                        g.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(x.I / x.J) / 3.14 * 180 + 270), CSng(CSng((Math.Atan(x.J / x.I) + Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J))) / 3.14 * 180) + 90))
                     End If
                 ElseIf x.I >= 0 And x.J < 0 Then
                     If x.I = 0 Then
                         If x.X >= currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(270), CSng(Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180))
+                            g.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(270), CSng(Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180))
                         ElseIf x.X < currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), 270, CSng(Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180) + 270)
+                            g.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), 270, CSng(Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180) + 270)
                         ElseIf x.X > currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), 270, CSng(Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180) + 90)
+                            g.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), 270, CSng(Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180) + 90)
                         ElseIf x.X < currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), 270, CSng(Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180) + 180)
+                            g.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), 270, CSng(Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180) + 180)
                         End If
                     Else
                         ' With I > 0 and J < 0 the start lies up and to the left of the centre.
@@ -100,13 +100,13 @@ Partial Module FunctionCollection
                         ' to the sweep count the whole quarters passed on the way to the end
                         ' point.
                         If x.X >= currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(-x.J / x.I) / 3.14 * 180 + 180), CSng((Math.Atan(-x.I / x.J) + Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J))) / 3.14 * 180))
+                            g.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(-x.J / x.I) / 3.14 * 180 + 180), CSng((Math.Atan(-x.I / x.J) + Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J))) / 3.14 * 180))
                         ElseIf x.X < currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(-x.J / x.I) / 3.14 * 180 + 180), CSng((Math.Atan(-x.I / x.J) - Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J))) / 3.14 * 180))
+                            g.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(-x.J / x.I) / 3.14 * 180 + 180), CSng((Math.Atan(-x.I / x.J) - Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J))) / 3.14 * 180))
                         ElseIf x.X > currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(-x.J / x.I) / 3.14 * 180 + 180), CSng(CSng((Math.Atan(-x.I / x.J) + Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I))) / 3.14 * 180) + 90))
+                            g.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(-x.J / x.I) / 3.14 * 180 + 180), CSng(CSng((Math.Atan(-x.I / x.J) + Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I))) / 3.14 * 180) + 90))
                         ElseIf x.X < currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(-x.J / x.I) / 3.14 * 180 + 180), CSng(CSng((Math.Atan(-x.I / x.J) + Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J))) / 3.14 * 180) + 180))
+                            g.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(-x.J / x.I) / 3.14 * 180 + 180), CSng(CSng((Math.Atan(-x.I / x.J) + Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J))) / 3.14 * 180) + 180))
                         End If
                     End If
                 ElseIf x.I < 0 And x.J >= 0 Then
@@ -115,23 +115,23 @@ Partial Module FunctionCollection
                     ' only on where the end point lies.
                     If x.J = 0 Then
                         If x.X >= currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), 0, CSng(Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180) + 270)
+                            g.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), 0, CSng(Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180) + 270)
                         ElseIf x.X < currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), 0, CSng(Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180) + 180)
+                            g.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), 0, CSng(Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180) + 180)
                         ElseIf x.X > currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(0), CSng(Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180))
+                            g.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(0), CSng(Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180))
                         ElseIf x.X < currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), 0, CSng(Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180) + 90)
+                            g.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), 0, CSng(Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180) + 90)
                         End If
                     Else
                         If x.X >= currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(-x.J / x.I) / 3.14 * 180), CSng(CSng((Math.Atan(-x.I / x.J) + Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J))) / 3.14 * 180) + 180))
+                            g.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(-x.J / x.I) / 3.14 * 180), CSng(CSng((Math.Atan(-x.I / x.J) + Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J))) / 3.14 * 180) + 180))
                         ElseIf x.X < currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(-x.J / x.I) / 3.14 * 180), CSng(CSng((Math.Atan(-x.I / x.J) + Math.Atan((-x.Y + currentY - x.J) / (-x.X + currentX + x.I))) / 3.14 * 180) + 90))
+                            g.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(-x.J / x.I) / 3.14 * 180), CSng(CSng((Math.Atan(-x.I / x.J) + Math.Atan((-x.Y + currentY - x.J) / (-x.X + currentX + x.I))) / 3.14 * 180) + 90))
                         ElseIf x.X > currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(-x.J / x.I) / 3.14 * 180), CSng((Math.Atan(-x.I / x.J) - Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J))) / 3.14 * 180))
+                            g.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(-x.J / x.I) / 3.14 * 180), CSng((Math.Atan(-x.I / x.J) - Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J))) / 3.14 * 180))
                         ElseIf x.X < currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(-x.J / x.I) / 3.14 * 180), CSng((Math.Atan(-x.I / x.J) + Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J))) / 3.14 * 180))
+                            g.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(-x.J / x.I) / 3.14 * 180), CSng((Math.Atan(-x.I / x.J) + Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J))) / 3.14 * 180))
                         End If
                     End If
                 ElseIf x.I >= 0 And x.J >= 0 Then
@@ -141,33 +141,33 @@ Partial Module FunctionCollection
                     ' zero that changes the angle's meaning.
                     If x.I = 0 Then
                         If x.X >= currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), 90, CSng(Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180) + 180)
+                            g.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), 90, CSng(Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180) + 180)
                         ElseIf x.X < currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), 90, CSng(Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180) + 90)
+                            g.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), 90, CSng(Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180) + 90)
                         ElseIf x.X > currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), 90, CSng(Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180) + 270)
+                            g.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), 90, CSng(Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180) + 270)
                         ElseIf x.X < currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(90), CSng(Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180))
+                            g.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(90), CSng(Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180))
                         End If
                     ElseIf x.J = 0 Then
                         If x.X >= currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), 180, CSng(Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180) + 90)
+                            g.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), 180, CSng(Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180) + 90)
                         ElseIf x.X < currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(180), CSng(Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180))
+                            g.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(180), CSng(Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180))
                         ElseIf x.X > currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), 180, CSng(Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180) + 180)
+                            g.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), 180, CSng(Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180) + 180)
                         ElseIf x.X < currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), 180, CSng(Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180) + 270)
+                            g.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), 180, CSng(Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180) + 270)
                         End If
                     Else
                         If x.X >= currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(x.I / x.J) / 3.14 * 180 + 90), CSng(CSng((Math.Atan(x.J / x.I) + Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J))) / 3.14 * 180) + 90))
+                            g.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(x.I / x.J) / 3.14 * 180 + 90), CSng(CSng((Math.Atan(x.J / x.I) + Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J))) / 3.14 * 180) + 90))
                         ElseIf x.X < currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(x.I / x.J) / 3.14 * 180 + 90), CSng((Math.Atan(x.J / x.I) + Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I))) / 3.14 * 180))
+                            g.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(x.I / x.J) / 3.14 * 180 + 90), CSng((Math.Atan(x.J / x.I) + Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I))) / 3.14 * 180))
                         ElseIf x.X > currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(x.I / x.J) / 3.14 * 180 + 90), CSng(CSng((Math.Atan(x.J / x.I) + Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I))) / 3.14 * 180) + 180))
+                            g.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(x.I / x.J) / 3.14 * 180 + 90), CSng(CSng((Math.Atan(x.J / x.I) + Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I))) / 3.14 * 180) + 180))
                         ElseIf x.X < currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(x.I / x.J) / 3.14 * 180 + 90), CSng((Math.Atan(x.J / x.I) - Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I))) / 3.14 * 180))
+                            g.DrawArc(Pens.Brown, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan(x.I / x.J) / 3.14 * 180 + 90), CSng((Math.Atan(x.J / x.I) - Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I))) / 3.14 * 180))
                         End If
                     End If
                 End If
@@ -190,13 +190,13 @@ Partial Module FunctionCollection
                         ' 360 minus the end's machine angle. The sweep is end machine angle minus
                         ' start machine angle, positive for a counter-clockwise move in machine
                         ' terms.
-                        grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180 + 270), CSng((Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I)) - Math.Atan(x.J / x.I)) / 3.14 * 180))
+                        g.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180 + 270), CSng((Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I)) - Math.Atan(x.J / x.I)) / 3.14 * 180))
                     ElseIf x.X < currentX + x.I And x.Y >= currentY + x.J Then
-                        grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180 + 180), CSng((Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J)) + Math.Atan(x.I / x.J)) / 3.14 * 180))
+                        g.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180 + 180), CSng((Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J)) + Math.Atan(x.I / x.J)) / 3.14 * 180))
                     ElseIf x.X > currentX + x.I And x.Y < currentY + x.J Then
-                        grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180), CSng(CSng((Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J)) + Math.Atan(x.I / x.J)) / 3.14 * 180) + 180))
+                        g.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180), CSng(CSng((Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J)) + Math.Atan(x.I / x.J)) / 3.14 * 180) + 180))
                     ElseIf x.X < currentX + x.I And x.Y < currentY + x.J Then
-                        grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180 + 90), CSng(CSng((Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I)) + Math.Atan(x.I / x.J)) / 3.14 * 180) + 90))
+                        g.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180 + 90), CSng(CSng((Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I)) + Math.Atan(x.I / x.J)) / 3.14 * 180) + 90))
                     End If
                 ElseIf x.I >= 0 And x.J < 0 Then
                     ' With I = 0 the start lies straight above the centre, at machine angle 270
@@ -204,23 +204,23 @@ Partial Module FunctionCollection
                     ' 180, 90 and 0 offsets rather than an Atan of the offsets.
                     If x.I = 0 Then
                         If x.X >= currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180 + 270), CSng(CSng(Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I)) / 3.14 * 180) + 270))
+                            g.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180 + 270), CSng(CSng(Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I)) / 3.14 * 180) + 270))
                         ElseIf x.X < currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180 + 180), CSng(Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J)) / 3.14 * 180))
+                            g.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180 + 180), CSng(Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J)) / 3.14 * 180))
                         ElseIf x.X > currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180), CSng(CSng(Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180) + 180))
+                            g.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180), CSng(CSng(Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180) + 180))
                         ElseIf x.X < currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180 + 90), CSng(CSng(Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I)) / 3.14 * 180) + 90))
+                            g.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180 + 90), CSng(CSng(Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I)) / 3.14 * 180) + 90))
                         End If
                     Else
                         If x.X >= currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180 + 270), CSng(CSng((Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I)) + Math.Atan(-x.J / x.I)) / 3.14 * 180) + 180))
+                            g.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180 + 270), CSng(CSng((Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I)) + Math.Atan(-x.J / x.I)) / 3.14 * 180) + 180))
                         ElseIf x.X < currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180 + 180), CSng((Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J)) - Math.Atan(-x.I / x.J)) / 3.14 * 180))
+                            g.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180 + 180), CSng((Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J)) - Math.Atan(-x.I / x.J)) / 3.14 * 180))
                         ElseIf x.X > currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180), CSng(CSng((Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J)) + Math.Atan(-x.J / x.I)) / 3.14 * 180) + 90))
+                            g.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180), CSng(CSng((Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J)) + Math.Atan(-x.J / x.I)) / 3.14 * 180) + 90))
                         ElseIf x.X < currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180 + 90), CSng((Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I)) + Math.Atan(-x.J / x.I)) / 3.14 * 180))
+                            g.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180 + 90), CSng((Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I)) + Math.Atan(-x.J / x.I)) / 3.14 * 180))
                         End If
                     End If
                 ElseIf x.I < 0 And x.J >= 0 Then
@@ -228,23 +228,23 @@ Partial Module FunctionCollection
                     ' The sweep is just the end's angle plus whole quarters, with no start term.
                     If x.J = 0 Then
                         If x.X >= currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180 + 270), CSng(Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I)) / 3.14 * 180))
+                            g.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180 + 270), CSng(Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I)) / 3.14 * 180))
                         ElseIf x.X < currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180 + 180), CSng(CSng(Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J)) / 3.14 * 180) + 90))
+                            g.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180 + 180), CSng(CSng(Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J)) / 3.14 * 180) + 90))
                         ElseIf x.X > currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180), CSng(CSng(Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180) + 270))
+                            g.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180), CSng(CSng(Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180) + 270))
                         ElseIf x.X < currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180 + 90), CSng(CSng(Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I)) / 3.14 * 180) + 180))
+                            g.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180 + 90), CSng(CSng(Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I)) / 3.14 * 180) + 180))
                         End If
                     Else
                         If x.X >= currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180 + 270), CSng((Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I)) + Math.Atan(-x.J / x.I)) / 3.14 * 180))
+                            g.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180 + 270), CSng((Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I)) + Math.Atan(-x.J / x.I)) / 3.14 * 180))
                         ElseIf x.X < currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180 + 180), CSng(CSng((Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J)) + Math.Atan(-x.J / x.I)) / 3.14 * 180) + 90))
+                            g.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180 + 180), CSng(CSng((Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J)) + Math.Atan(-x.J / x.I)) / 3.14 * 180) + 90))
                         ElseIf x.X > currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180), CSng((Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J)) - Math.Atan(-x.I / x.J)) / 3.14 * 180))
+                            g.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180), CSng((Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J)) - Math.Atan(-x.I / x.J)) / 3.14 * 180))
                         ElseIf x.X < currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180 + 90), CSng(CSng((Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I)) + Math.Atan(-x.J / x.I)) / 3.14 * 180) + 180))
+                            g.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180 + 90), CSng(CSng((Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I)) + Math.Atan(-x.J / x.I)) / 3.14 * 180) + 180))
                         End If
                     End If
                 ElseIf x.I >= 0 And x.J >= 0 Then
@@ -253,33 +253,33 @@ Partial Module FunctionCollection
                     ' never sees a zero offset.
                     If x.I = 0 Then
                         If x.X >= currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180 + 270), CSng(CSng(Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I)) / 3.14 * 180) + 90))
+                            g.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180 + 270), CSng(CSng(Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I)) / 3.14 * 180) + 90))
                         ElseIf x.X < currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180 + 180), CSng(CSng(Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J)) / 3.14 * 180) + 180))
+                            g.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180 + 180), CSng(CSng(Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J)) / 3.14 * 180) + 180))
                         ElseIf x.X > currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180), CSng(Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180))
+                            g.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180), CSng(Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180))
                         ElseIf x.X < currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180 + 90), CSng(CSng(Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I)) / 3.14 * 180) + 270))
+                            g.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180 + 90), CSng(CSng(Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I)) / 3.14 * 180) + 270))
                         End If
                     ElseIf x.J = 0 Then
                         If x.X >= currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180 + 270), CSng(CSng(Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I)) / 3.14 * 180) + 180))
+                            g.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180 + 270), CSng(CSng(Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I)) / 3.14 * 180) + 180))
                         ElseIf x.X < currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180 + 180), CSng(CSng(Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J)) / 3.14 * 180) + 270))
+                            g.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180 + 180), CSng(CSng(Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J)) / 3.14 * 180) + 270))
                         ElseIf x.X > currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180), CSng(CSng(Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180) + 90))
+                            g.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180), CSng(CSng(Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180) + 90))
                         ElseIf x.X < currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180 + 90), CSng(Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I)) / 3.14 * 180))
+                            g.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180 + 90), CSng(Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I)) / 3.14 * 180))
                         End If
                     Else
                         If x.X >= currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180 + 270), CSng(CSng((Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I)) + Math.Atan(x.I / x.J)) / 3.14 * 180) + 90))
+                            g.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.X - currentX - x.I) / (x.Y - currentY - x.J)) / 3.14 * 180 + 270), CSng(CSng((Math.Atan((x.Y - currentY - x.J) / (x.X - currentX - x.I)) + Math.Atan(x.I / x.J)) / 3.14 * 180) + 90))
                         ElseIf x.X < currentX + x.I And x.Y >= currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180 + 180), CSng(CSng((Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J)) + Math.Atan(x.I / x.J)) / 3.14 * 180) + 180))
+                            g.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((x.Y - currentY - x.J) / (-x.X + currentX + x.I)) / 3.14 * 180 + 180), CSng(CSng((Math.Atan((-x.X + currentX + x.I) / (x.Y - currentY - x.J)) + Math.Atan(x.I / x.J)) / 3.14 * 180) + 180))
                         ElseIf x.X > currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180), CSng((Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J)) + Math.Atan(x.I / x.J)) / 3.14 * 180))
+                            g.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.Y + currentY + x.J) / (x.X - currentX - x.I)) / 3.14 * 180), CSng((Math.Atan((x.X - currentX - x.I) / (-x.Y + currentY + x.J)) + Math.Atan(x.I / x.J)) / 3.14 * 180))
                         ElseIf x.X < currentX + x.I And x.Y < currentY + x.J Then
-                            grxxx.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180 + 90), CSng((Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I)) - Math.Atan(x.J / x.I)) / 3.14 * 180))
+                            g.DrawArc(Pens.Black, New Rectangle(currentX + x.I - radius, bitmapWholeBlackActivePicture.Height - (currentY + x.J + radius), 2 * radius, 2 * radius), CSng(Math.Atan((-x.X + currentX + x.I) / (-x.Y + currentY + x.J)) / 3.14 * 180 + 90), CSng((Math.Atan((-x.Y + currentY + x.J) / (-x.X + currentX + x.I)) - Math.Atan(x.J / x.I)) / 3.14 * 180))
                         End If
                     End If
                 End If
@@ -300,7 +300,7 @@ Partial Module FunctionCollection
         End Select
         ' Releases the Graphics used for this command. Drawing on the bitmap after this point
         ' needs a new Graphics from Graphics.FromImage.
-        grxxx.Dispose()
+        g.Dispose()
     End Function
 
 End Module
