@@ -832,9 +832,9 @@ Partial Public Class BeginDrawForm
                 Dim Y1 As Single = 0
                 Dim X1 As Single = 0
                 Dim Count As Integer = 0
-                ' blnFlag is True between M03 and M05. It starts False, so G1 moves before the
+                ' blnLaserOn is True between M03 and M05. It starts False, so G1 moves before the
                 ' first M03 are not drawn.
-                Dim blnFlag As Boolean
+                Dim blnLaserOn As Boolean
                 ' One pass per line of Data.strGRBL. An empty array sends nothing and goes on
                 ' to the finish commands.
                 For lngCount = 0 To Data.strGRBL.Length - 1
@@ -1003,9 +1003,9 @@ Partial Public Class BeginDrawForm
                             X0 = Data.strGRBLCommand(lngCount).X
                             Y0 = Data.strGRBLCommand(lngCount).Y
                         ElseIf LTrim(Trim(Data.strGRBLCommand(lngCount).strCommand)) = "G1" Then
-                            ' G1 moves are drawn only while blnFlag is set, but the current
+                            ' G1 moves are drawn only while blnLaserOn is set, but the current
                             ' point moves either way.
-                            If blnFlag = True Then
+                            If blnLaserOn = True Then
                                 grp.DrawLine(Pens.OrangeRed, X0, pboxPreview.Height - Y0, Data.strGRBLCommand(lngCount).X, pboxPreview.Height - Data.strGRBLCommand(lngCount).Y)
                             End If
                             X0 = Data.strGRBLCommand(lngCount).X
@@ -1286,9 +1286,9 @@ Partial Public Class BeginDrawForm
                         ElseIf LTrim(Trim(Data.strGRBLCommand(lngCount).strCommand)) = "M03" Then
                             ' M03 turns on drawing of later G1 moves, and M05 turns it off.
                             ' Neither affects rapid moves or arcs.
-                            blnFlag = True
+                            blnLaserOn = True
                         ElseIf LTrim(Trim(Data.strGRBLCommand(lngCount).strCommand)) = "M05" Then
-                            blnFlag = False
+                            blnLaserOn = False
                         End If
 
                         strX = ""
