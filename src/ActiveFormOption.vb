@@ -26,11 +26,11 @@ Public Class ActiveFormOption
         ' A value other than 20, 16 or 10 leaves cboxDPI with no selection, and OK then keeps
         ' intAccurance as it is.
         Select Case Data.intAccurance
-            Case 20
+            Case Data.DPIHIGH
                 cboxDPI.SelectedItem = cboxDPI.Items(0)
-            Case 16
+            Case Data.DPIMIDDLE
                 cboxDPI.SelectedItem = cboxDPI.Items(1)
-            Case 10
+            Case Data.DPILOW
                 cboxDPI.SelectedItem = cboxDPI.Items(2)
         End Select
 
@@ -57,11 +57,11 @@ Public Class ActiveFormOption
         End If
         Select Case cboxDPI.SelectedItem
             Case cboxDPI.Items(0)
-                Data.intAccurance = 20
+                Data.intAccurance = Data.DPIHIGH
             Case cboxDPI.Items(1)
-                Data.intAccurance = 16
+                Data.intAccurance = Data.DPIMIDDLE
             Case cboxDPI.Items(2)
-                Data.intAccurance = 10
+                Data.intAccurance = Data.DPILOW
         End Select
         Data.strFileName = tboxAFBN.Text
         Data.intShowAccurance = Data.intShowAccurance * Data.intAccurance / Data.intAccurance

@@ -161,9 +161,9 @@ Partial Public Class BeginDrawForm
     ' 同 MainForm.SendDPI：20 为 E04,1，16 为 E04,0，10 为 E04,2
     Public Function SendDPI(ByVal x As Integer) As Boolean
         Select Case x
-            Case 20 : Return SendCommand("E04,1")
-            Case 16 : Return SendCommand("E04,0")
-            Case 10 : Return SendCommand("E04,2")
+            Case DPIHIGH : Return SendCommand("E04,1")
+            Case DPIMIDDLE : Return SendCommand("E04,0")
+            Case DPILOW : Return SendCommand("E04,2")
         End Select
     End Function
     ' 停止：机器的停止命令 E03（同 MachionControlForm）

@@ -114,16 +114,14 @@ Partial Public Class BeginDrawForm
                         End If
                     End If
                 End If
-                ' The case labels reduce to intAccurance values 20, 10 and 16, and each sends
-                ' that same value. For example, intAccurance 16 gives case 6 and SendDPI(16).
                 ' Any other intAccurance sends no DPI command at all.
-                Select Case Data.intAccurance - 10
-                    Case 20 - 10
-                        SendDPI(10 + 10)
-                    Case 10 - 10
-                        SendDPI(0 + 10)
-                    Case 16 - 10
-                        SendDPI(6 + 10)
+                Select Case Data.intAccurance
+                    Case DPIHIGH
+                        SendDPI(DPIHIGH)
+                    Case DPILOW
+                        SendDPI(DPILOW)
+                    Case DPIMIDDLE
+                        SendDPI(DPIMIDDLE)
                 End Select
 
 
@@ -503,13 +501,13 @@ Partial Public Class BeginDrawForm
                         End If
                     End If
                 End If
-                Select Case Data.intAccurance - 10
-                    Case 20 - 10
-                        SendDPI(10 + 10)
-                    Case 10 - 10
-                        SendDPI(0 + 10)
-                    Case 16 - 10
-                        SendDPI(6 + 10)
+                Select Case Data.intAccurance
+                    Case DPIHIGH
+                        SendDPI(DPIHIGH)
+                    Case DPILOW
+                        SendDPI(DPILOW)
+                    Case DPIMIDDLE
+                        SendDPI(DPIMIDDLE)
                 End Select
 
 

@@ -61,24 +61,24 @@ Partial Public Class MainForm
                     ' Only precisions 20, 10 and 16 are sent. Any other value sends nothing and
                     ' the connection stays up.
                     Select Case intAccurance
-                        Case 20
-                            If Not SendDPI(20) Then
+                        Case Data.DPIHIGH
+                            If Not SendDPI(DPIHIGH) Then
                                 SerialPort1.Close()
                                 MachionControlForm.Close()
                                 bolConnectSeriesSucess = False
                                 RefreshButton()
                                 Exit Sub
                             End If
-                        Case 10
-                            If Not SendDPI(10) Then
+                        Case Data.DPILOW
+                            If Not SendDPI(DPILOW) Then
                                 SerialPort1.Close()
                                 MachionControlForm.Close()
                                 bolConnectSeriesSucess = False
                                 RefreshButton()
                                 Exit Sub
                             End If
-                        Case 16
-                            If Not SendDPI(16) Then
+                        Case Data.DPIMIDDLE
+                            If Not SendDPI(DPIMIDDLE) Then
                                 SerialPort1.Close()
                                 MachionControlForm.Close()
                                 bolConnectSeriesSucess = False
@@ -380,21 +380,21 @@ Partial Public Class MainForm
                 If intLanguage = 0 Then
 
                     Select Case intAccurance
-                        Case 20
+                        Case Data.DPIHIGH
                             tsslDPI.Text = "High"
-                        Case 10
+                        Case Data.DPILOW
                             tsslDPI.Text = "Low"
-                        Case 16
+                        Case Data.DPIMIDDLE
                             tsslDPI.Text = "Medium"
                     End Select
                 Else
 
                     Select Case intAccurance
-                        Case 20
+                        Case Data.DPIHIGH
                             tsslDPI.Text = "高精度"
-                        Case 10
+                        Case Data.DPILOW
                             tsslDPI.Text = "低精度"
-                        Case 16
+                        Case Data.DPIMIDDLE
                             tsslDPI.Text = "中精度"
                     End Select
 
@@ -412,12 +412,12 @@ Partial Public Class MainForm
             If bolConnectSeriesSucess = True Then
 
                 Select Case intAccurance
-                    Case 20
-                        Call SendDPI(20)
-                    Case 10
-                        Call SendDPI(10)
-                    Case 16
-                        Call SendDPI(16)
+                    Case Data.DPIHIGH
+                        Call SendDPI(DPIHIGH)
+                    Case Data.DPILOW
+                        Call SendDPI(DPILOW)
+                    Case Data.DPIMIDDLE
+                        Call SendDPI(DPIMIDDLE)
 
                 End Select
             End If

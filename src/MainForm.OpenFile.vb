@@ -279,20 +279,20 @@ Partial Public Class MainForm
                 ' Only accuracy values 20, 16 and 10 set a label; any other value leaves the
                 ' previous text. intLanguage 0 chooses English and every other value Chinese.
                 Select Case intAccurance
-                    Case 20
+                    Case Data.DPIHIGH
                         tsslDPI.Text = "High"
-                    Case 10
+                    Case Data.DPILOW
                         tsslDPI.Text = "Low"
-                    Case 16
+                    Case Data.DPIMIDDLE
                         tsslDPI.Text = "Medium"
                 End Select
             Else
                 Select Case intAccurance
-                    Case 20
+                    Case Data.DPIHIGH
                         tsslDPI.Text = "高精度"
-                    Case 10
+                    Case Data.DPILOW
                         tsslDPI.Text = "低精度"
-                    Case 16
+                    Case Data.DPIMIDDLE
                         tsslDPI.Text = "中精度"
                 End Select
             End If
@@ -303,12 +303,12 @@ Partial Public Class MainForm
             ' the same three values. Other values send nothing.
             If bolConnectSeriesSucess Then
                 Select Case intAccurance
-                    Case 20
-                        Call SendDPI(20)
-                    Case 10
-                        Call SendDPI(10)
-                    Case 16
-                        Call SendDPI(16)
+                    Case Data.DPIHIGH
+                        Call SendDPI(DPIHIGH)
+                    Case Data.DPILOW
+                        Call SendDPI(DPILOW)
+                    Case Data.DPIMIDDLE
+                        Call SendDPI(DPIMIDDLE)
                 End Select
 
             End If
@@ -561,20 +561,20 @@ Partial Public Class MainForm
             tsslDPI.Visible = True
             If intLanguage = 0 Then
                 Select Case intAccurance
-                    Case 20
+                    Case Data.DPIHIGH
                         tsslDPI.Text = "High"
-                    Case 10
+                    Case Data.DPILOW
                         tsslDPI.Text = "Low"
-                    Case 16
+                    Case Data.DPIMIDDLE
                         tsslDPI.Text = "Medium"
                 End Select
             Else
                 Select Case intAccurance
-                    Case 20
+                    Case Data.DPIHIGH
                         tsslDPI.Text = "高精度"
-                    Case 10
+                    Case Data.DPILOW
                         tsslDPI.Text = "低精度"
-                    Case 16
+                    Case Data.DPIMIDDLE
                         tsslDPI.Text = "中精度"
                 End Select
             End If
@@ -582,12 +582,12 @@ Partial Public Class MainForm
             tsslActiveSize.Text = intActiveFormH.ToString + "*" + intActiveFormW.ToString + "mm"
             If bolConnectSeriesSucess Then
                 Select Case intAccurance
-                    Case 20
-                        Call SendDPI(20)
-                    Case 10
-                        Call SendDPI(10)
-                    Case 16
-                        Call SendDPI(16)
+                    Case Data.DPIHIGH
+                        Call SendDPI(DPIHIGH)
+                    Case Data.DPILOW
+                        Call SendDPI(DPILOW)
+                    Case Data.DPIMIDDLE
+                        Call SendDPI(DPIMIDDLE)
                 End Select
 
             End If
@@ -790,11 +790,11 @@ Partial Public Class MainForm
             tsslDPI.Visible = True
             tsslMouseNowPosition.Visible = True
             Select Case intAccurance
-                Case 20
+                Case Data.DPIHIGH
                     tsslDPI.Text = If(intLanguage = 0, "High", "高精度")
-                Case 16
+                Case Data.DPIMIDDLE
                     tsslDPI.Text = If(intLanguage = 0, "Medium", "中精度")
-                Case 10
+                Case Data.DPILOW
                     tsslDPI.Text = If(intLanguage = 0, "Low", "低精度")
             End Select
             tsslActiveSize.Text = intActiveFormH.ToString & "*" & intActiveFormW.ToString & "mm"

@@ -186,15 +186,15 @@ Partial Public Class MainForm
         ' 20 sends E04,1, 16 sends E04,0 and 10 sends E04,2. The argument does not follow the
         ' numeric order.
         Select Case x
-            Case 20
+            Case DPIHIGH
                 SettingThread = New Thread(New ParameterizedThreadStart(AddressOf SendDPIInThread))
                 SettingThread.Start("E04,1")
                 SettingThread.Join()
-            Case 16
+            Case DPIMIDDLE
                 SettingThread = New Thread(New ParameterizedThreadStart(AddressOf SendDPIInThread))
                 SettingThread.Start("E04,0")
                 SettingThread.Join()
-            Case 10
+            Case DPILOW
                 SettingThread = New Thread(New ParameterizedThreadStart(AddressOf SendDPIInThread))
                 SettingThread.Start("E04,2")
                 SettingThread.Join()
