@@ -30,23 +30,23 @@ Partial Public Class ActiveForm
                     ' match the codes that MouseDown assigns in modes 6, 7 and 8. Any other code
                     ' opens no dialog.
                     Select Case intContainType(intSelectedPictureCount(0))
-                        Case 0
+                        Case ContainType.Picture
                             If PicturePropertyForm.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                                 RefreshActive()
                             End If
-                        Case 1
+                        Case ContainType.Text
                             If TextPropertyForm.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                                 RefreshActive()
                             End If
-                        Case 3
+                        Case ContainType.Rectangle
                             If RecPropertyForm.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                                 RefreshActive()
                             End If
-                        Case 2
+                        Case ContainType.Line
                             If LineProfertyForm.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                                 RefreshActive()
                             End If
-                        Case 4
+                        Case ContainType.Ellipse
                             If EllipesPropertyForm.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                                 RefreshActive()
                             End If
@@ -55,23 +55,23 @@ Partial Public Class ActiveForm
                     ' The selection is kept as it is, and the dialog is chosen by the first
                     ' selected entry, not by intMouseOnObjectNumber.
                     Select Case intContainType(intSelectedPictureCount(0))
-                        Case 0
+                        Case ContainType.Picture
                             If PicturePropertyForm.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                                 RefreshActive()
                             End If
-                        Case 1
+                        Case ContainType.Text
                             If TextPropertyForm.ShowDialog = DialogResult.OK Then
                                 RefreshActive()
                             End If
-                        Case 3
+                        Case ContainType.Rectangle
                             If RecPropertyForm.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                                 RefreshActive()
                             End If
-                        Case 2
+                        Case ContainType.Line
                             If LineProfertyForm.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                                 RefreshActive()
                             End If
-                        Case 4
+                        Case ContainType.Ellipse
                             If EllipesPropertyForm.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                                 RefreshActive()
                             End If
@@ -81,28 +81,28 @@ Partial Public Class ActiveForm
                     ReDim intSelectedPictureCount(0)
                     intSelectedPictureCount(0) = intMouseOnObjectNumber
                     Select Case intContainType(intSelectedPictureCount(0))
-                        Case 0
+                        Case ContainType.Picture
                             If PicturePropertyForm.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                                 RefreshActive()
                             End If
-                        Case 1
+                        Case ContainType.Text
                             If TextPropertyForm.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                                 RefreshActive()
                             End If
-                        Case 3
+                        Case ContainType.Rectangle
                             If RecPropertyForm.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                                 RefreshActive()
                             End If
-                        Case 2
+                        Case ContainType.Line
                             If LineProfertyForm.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                                 RefreshActive()
                             End If
-                        Case 4
+                        Case ContainType.Ellipse
                             If EllipesPropertyForm.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                                 RefreshActive()
                             End If
                     End Select
-                    If intContainType(intSelectedPictureCount(0)) = 1 Then
+                    If intContainType(intSelectedPictureCount(0)) = ContainType.Text Then
                     Else
                     End If
 
@@ -234,7 +234,7 @@ Partial Public Class ActiveForm
                     Call FunctionCollection.RedimPreData(intPictureCount)
                     ' Type 2 opens LineProfertyForm on double-click. Types 3 and 4 below map to
                     ' the rectangle and ellipse dialogs.
-                    intContainType(intPictureCount) = 2
+                    intContainType(intPictureCount) = ContainType.Line
                     bolKeepScale(intPictureCount) = False
                     ' Every new shape starts unscaled, with a line width of 0.1.
                     sigLineWidth(intPictureCount) = 0.1
@@ -254,7 +254,7 @@ Partial Public Class ActiveForm
                     Call FunctionCollection.RedimPreData(intPictureCount)
                     bolKeepScale(intPictureCount) = False
                     sigLineWidth(intPictureCount) = 0.1
-                    intContainType(intPictureCount) = 3
+                    intContainType(intPictureCount) = ContainType.Rectangle
                     Call FunctionCollection.RefreshPictureLocation(FunctionCollection.ShowDistanceToDrawDistance(pointMouseNowPositionToActive.X), FunctionCollection.ShowDistanceToDrawDistance(pointMouseNowPositionToActive.Y), intPictureCount)
                     intSelectedPictureTotal = 1
                     intSelectedPictureCount(0) = intPictureCount
@@ -266,7 +266,7 @@ Partial Public Class ActiveForm
                     Call FunctionCollection.RedimPreData(intPictureCount)
                     bolKeepScale(intPictureCount) = False
                     sigLineWidth(intPictureCount) = 0.1
-                    intContainType(intPictureCount) = 4
+                    intContainType(intPictureCount) = ContainType.Ellipse
                     Call FunctionCollection.RefreshPictureLocation(FunctionCollection.ShowDistanceToDrawDistance(pointMouseNowPositionToActive.X), FunctionCollection.ShowDistanceToDrawDistance(pointMouseNowPositionToActive.Y), intPictureCount)
                     intSelectedPictureTotal = 1
                     intSelectedPictureCount(0) = intPictureCount

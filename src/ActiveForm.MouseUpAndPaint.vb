@@ -32,7 +32,7 @@ Partial Public Class ActiveForm
                         ' is written at index intPictureCount.
                         RedimPreData(Data.intPictureCount)
 
-                        Data.intContainType(intPictureCount) = 0
+                        Data.intContainType(intPictureCount) = ContainType.Picture
                         ' The position comes from the pointer's current position, converted from
                         ' display pixels to drawing units, rather than from e.Location.
                         RefreshPictureLocation(ShowDistanceToDrawDistance(Data.pointMouseNowPositionToActive.X), ShowDistanceToDrawDistance(Data.pointMouseNowPositionToActive.Y), intPictureCount)
@@ -62,7 +62,7 @@ Partial Public Class ActiveForm
                     Case 2  '添加文字
                         RedimPreData(Data.intPictureCount)
 
-                            Data.intContainType(intPictureCount) = 1
+                            Data.intContainType(intPictureCount) = ContainType.Text
                             Data.bitmapActivePicture(intPictureCount) = New Bitmap(500, 500)
                             Dim g As Graphics = Graphics.FromImage(Data.bitmapActivePicture(intPictureCount))
                             RefreshPictureLocation(ShowDistanceToDrawDistance(Data.pointMouseNowPositionToActive.X), ShowDistanceToDrawDistance(Data.pointMouseNowPositionToActive.Y), intPictureCount)
@@ -213,7 +213,7 @@ Partial Public Class ActiveForm
             ' tested on sizePictureSize, while the shift uses the sigDraw values.
             If Data.intSelectedPictureTotal > 0 Then
                 Select Case Data.intContainType(Data.intSelectedPictureCount(0))
-                    Case 3
+                    Case ContainType.Rectangle
 
                         If Data.sizePictureSize(Data.intSelectedPictureCount(0)).Width > 0 And Data.sizePictureSize(Data.intSelectedPictureCount(0)).Height > 0 Then
                         ElseIf Data.sizePictureSize(Data.intSelectedPictureCount(0)).Width < 0 And Data.sizePictureSize(Data.intSelectedPictureCount(0)).Height > 0 Then
@@ -233,7 +233,7 @@ Partial Public Class ActiveForm
                             RefreshPictureSize(-Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)), -Data.sigDrawPictureSizeHeight(Data.intSelectedPictureCount(0)), Data.intSelectedPictureCount(0))
                             RefreshActive()
                         End If
-                    Case 4
+                    Case ContainType.Ellipse
                         If Data.sizePictureSize(Data.intSelectedPictureCount(0)).Width > 0 And Data.sizePictureSize(Data.intSelectedPictureCount(0)).Height > 0 Then
                         ElseIf Data.sizePictureSize(Data.intSelectedPictureCount(0)).Width < 0 And Data.sizePictureSize(Data.intSelectedPictureCount(0)).Height > 0 Then
                             RefreshPictureLocation(Data.sigPictureDrawStartPositionX(Data.intSelectedPictureCount(0)) + Data.sigDrawPictureSizeWidth(Data.intSelectedPictureCount(0)), Data.sigPictureDrawStartPositiony(Data.intSelectedPictureCount(0)), Data.intSelectedPictureCount(0))
@@ -251,7 +251,7 @@ Partial Public Class ActiveForm
                         End If
                     ' Type 2 follows its own rule. When only the width is negative, both axes are
                     ' shifted and negated. When only the height is negative, nothing is changed.
-                    Case 2
+                    Case ContainType.Line
                         If Data.sizePictureSize(Data.intSelectedPictureCount(0)).Width > 0 And Data.sizePictureSize(Data.intSelectedPictureCount(0)).Height > 0 Then
                         ElseIf Data.sizePictureSize(Data.intSelectedPictureCount(0)).Width < 0 And Data.sizePictureSize(Data.intSelectedPictureCount(0)).Height > 0 Then
 
@@ -299,7 +299,7 @@ Partial Public Class ActiveForm
                                 RefreshPictureLocation(Data.sigPictureDrawStartPositionX(intI), Data.sigPictureDrawStartPositiony(intI), intI)
                                 RefreshPictureSize(Data.sigDrawPictureSizeWidth(intI), Data.sigDrawPictureSizeHeight(intI), intI)
 
-                                If Data.intContainType(intI) = 1 Then  '文字增大
+                                If Data.intContainType(intI) = ContainType.Text Then  '文字增大
                                     Dim sigSize As Single
                                     ' The font is scaled by new scale over old scale. In Visual
                                     ' Basic, / is floating-point division, so 30 / 20 gives 1.5,
@@ -335,7 +335,7 @@ Partial Public Class ActiveForm
                             RefreshPictureLocation(Data.sigPictureDrawStartPositionX(intI), Data.sigPictureDrawStartPositiony(intI), intI)
                             RefreshPictureSize(Data.sigDrawPictureSizeWidth(intI), Data.sigDrawPictureSizeHeight(intI), intI)
 
-                            If Data.intContainType(intI) = 1 Then
+                            If Data.intContainType(intI) = ContainType.Text Then
                                 Dim sigSize As Single
                                 ' The ratio assumes the scale just dropped by 10. When the guard
                                 ' above held the scale unchanged, the font is still multiplied by

@@ -18,7 +18,7 @@ Partial Public Class ActiveForm
         Dim PenWidth As Single = 10
         For intFor As Integer = 0 To intPictureCount - 1
             Select Case intContainType(intFor)
-                Case 0
+                Case ContainType.Picture
                     ' The centre is taken before the turn so the swapped box can be placed around
                     ' the same centre. Example: start (100, 50) and size 200 × 80 give centre
                     ' (200, 90), then size 80 × 200 at start (160, -10).
@@ -56,7 +56,7 @@ Partial Public Class ActiveForm
                     End Select
                     gpaintActive.DrawImage(bitmapActivePicture(intFor), New Rectangle(pointPictureStartPosition(intFor), sizePictureSize(intFor)))
 
-                Case 1
+                Case ContainType.Text
                     If (intTextType(intFor) = 0) Then
                         ' Only LF breaks a line. strLineCharacter gets one entry per line, one
                         ' more than the number of LFs. Any CR stays inside its line and gets its
@@ -500,7 +500,7 @@ Partial Public Class ActiveForm
                             bitmapActivePicture(intFor).RotateFlip(RotateFlipType.RotateNoneFlipY)
                     End Select
                     gpaintActive.DrawImage(bitmapActivePicture(intFor), New Rectangle(pointPictureStartPosition(intFor), sizePictureSize(intFor)))
-                Case 2
+                Case ContainType.Line
                     Select Case intTurn(intFor)
                         Case 0
                         Case 1
@@ -536,7 +536,7 @@ Partial Public Class ActiveForm
                         gpaintActive.DrawLine(penLine, pointPictureStartPosition(intFor).X, pointPictureStartPosition(intFor).Y, pointPictureStartPosition(intFor).X + sizePictureSize(intFor).Width, pointPictureStartPosition(intFor).Y + sizePictureSize(intFor).Height)
                     End Using
 
-                Case 3
+                Case ContainType.Rectangle
                     Select Case intTurn(intFor)
                         Case 0
                         Case 1
@@ -572,7 +572,7 @@ Partial Public Class ActiveForm
                     End If
                     penShape.Dispose()
 
-                Case 4
+                Case ContainType.Ellipse
                     Select Case intTurn(intFor)
                         Case 0
                         Case 1
@@ -607,7 +607,7 @@ Partial Public Class ActiveForm
         ' intSelectedPictureTotal how many of them are in use.
         For intFor = 0 To intSelectedPictureTotal - 1
             Select Case intContainType(intSelectedPictureCount(intFor))
-                Case 1
+                Case ContainType.Text
                     ' Pictures and text get a frame around their box plus eight handles. Each
                     ' handle is an 8 × 8 square centred on a corner or an edge midpoint by the -4
                     ' offsets.
@@ -628,7 +628,7 @@ Partial Public Class ActiveForm
                     gpaintActive.DrawRectangle(Pens.Black, New Rectangle(New Point(pointPictureStartPosition(intSelectedPictureCount(intFor)).X + sizePictureSize(intSelectedPictureCount(intFor)).Width / 2 - 4, pointPictureStartPosition(intSelectedPictureCount(intFor)).Y + sizePictureSize(intSelectedPictureCount(intFor)).Height - 4), New Point(8, 8)))
                     gpaintActive.FillRectangle(Brushes.LightBlue, New Rectangle(New Point(pointPictureStartPosition(intSelectedPictureCount(intFor)).X + sizePictureSize(intSelectedPictureCount(intFor)).Width - 4, pointPictureStartPosition(intSelectedPictureCount(intFor)).Y + sizePictureSize(intSelectedPictureCount(intFor)).Height - 4), New Point(8, 8)))
                     gpaintActive.DrawRectangle(Pens.Black, New Rectangle(New Point(pointPictureStartPosition(intSelectedPictureCount(intFor)).X + sizePictureSize(intSelectedPictureCount(intFor)).Width - 4, pointPictureStartPosition(intSelectedPictureCount(intFor)).Y + sizePictureSize(intSelectedPictureCount(intFor)).Height - 4), New Point(8, 8)))
-                Case 0
+                Case ContainType.Picture
                     gpaintActive.DrawRectangle(Pens.Black, New Rectangle(New Point(pointPictureStartPosition(intSelectedPictureCount(intFor)).X, pointPictureStartPosition(intSelectedPictureCount(intFor)).Y), New Point(sizePictureSize(intSelectedPictureCount(intFor)).Width, sizePictureSize(intSelectedPictureCount(intFor)).Height)))
                     gpaintActive.FillRectangle(Brushes.LightBlue, New Rectangle(New Point(pointPictureStartPosition(intSelectedPictureCount(intFor)).X - 4, pointPictureStartPosition(intSelectedPictureCount(intFor)).Y - 4), New Point(8, 8)))
                     gpaintActive.DrawRectangle(Pens.Black, New Rectangle(New Point(pointPictureStartPosition(intSelectedPictureCount(intFor)).X - 4, pointPictureStartPosition(intSelectedPictureCount(intFor)).Y - 4), New Point(8, 8)))
@@ -648,12 +648,12 @@ Partial Public Class ActiveForm
                     gpaintActive.DrawRectangle(Pens.Black, New Rectangle(New Point(pointPictureStartPosition(intSelectedPictureCount(intFor)).X + sizePictureSize(intSelectedPictureCount(intFor)).Width - 4, pointPictureStartPosition(intSelectedPictureCount(intFor)).Y + sizePictureSize(intSelectedPictureCount(intFor)).Height - 4), New Point(8, 8)))
                 ' A line gets only two handles, one on each endpoint: the start and start plus
                 ' size.
-                Case 2
+                Case ContainType.Line
                     gpaintActive.FillRectangle(Brushes.LightBlue, New Rectangle(New Point(pointPictureStartPosition(intSelectedPictureCount(intFor)).X - 4, pointPictureStartPosition(intSelectedPictureCount(intFor)).Y - 4), New Point(8, 8)))
                     gpaintActive.DrawRectangle(Pens.Black, New Rectangle(New Point(pointPictureStartPosition(intSelectedPictureCount(intFor)).X - 4, pointPictureStartPosition(intSelectedPictureCount(intFor)).Y - 4), New Point(8, 8)))
                     gpaintActive.FillRectangle(Brushes.LightBlue, New Rectangle(New Point(pointPictureStartPosition(intSelectedPictureCount(intFor)).X + sizePictureSize(intSelectedPictureCount(intFor)).Width - 4, pointPictureStartPosition(intSelectedPictureCount(intFor)).Y + sizePictureSize(intSelectedPictureCount(intFor)).Height - 4), New Point(8, 8)))
                     gpaintActive.DrawRectangle(Pens.Black, New Rectangle(New Point(pointPictureStartPosition(intSelectedPictureCount(intFor)).X + sizePictureSize(intSelectedPictureCount(intFor)).Width - 4, pointPictureStartPosition(intSelectedPictureCount(intFor)).Y + sizePictureSize(intSelectedPictureCount(intFor)).Height - 4), New Point(8, 8)))
-                Case 4
+                Case ContainType.Ellipse
                     ' The ellipse frame is normalised for negative sizes the same way as the
                     ' rectangle outline above.
                     If sizePictureSize(intSelectedPictureCount(intFor)).Width > 0 And sizePictureSize(intSelectedPictureCount(intFor)).Height > 0 Then
@@ -685,7 +685,7 @@ Partial Public Class ActiveForm
                     gpaintActive.DrawRectangle(Pens.Black, New Rectangle(New Point(pointPictureStartPosition(intSelectedPictureCount(intFor)).X + sizePictureSize(intSelectedPictureCount(intFor)).Width - 4, pointPictureStartPosition(intSelectedPictureCount(intFor)).Y + sizePictureSize(intSelectedPictureCount(intFor)).Height - 4), New Point(8, 8)))
                 ' Rectangles get handles but no frame, since their own outline already marks the
                 ' box.
-                Case 3
+                Case ContainType.Rectangle
                     gpaintActive.FillRectangle(Brushes.LightBlue, New Rectangle(New Point(pointPictureStartPosition(intSelectedPictureCount(intFor)).X - 4, pointPictureStartPosition(intSelectedPictureCount(intFor)).Y - 4), New Point(8, 8)))
                     gpaintActive.DrawRectangle(Pens.Black, New Rectangle(New Point(pointPictureStartPosition(intSelectedPictureCount(intFor)).X - 4, pointPictureStartPosition(intSelectedPictureCount(intFor)).Y - 4), New Point(8, 8)))
                     gpaintActive.FillRectangle(Brushes.LightBlue, New Rectangle(New Point(pointPictureStartPosition(intSelectedPictureCount(intFor)).X + sizePictureSize(intSelectedPictureCount(intFor)).Width / 2 - 4, pointPictureStartPosition(intSelectedPictureCount(intFor)).Y - 4), New Point(8, 8)))

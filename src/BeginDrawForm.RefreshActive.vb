@@ -19,7 +19,7 @@ Partial Public Class BeginDrawForm
         ' Elements are drawn in index order, so later ones paint over earlier ones.
         For l As Integer = 0 To intPictureCount - 1
             Select Case intContainType(l)
-                Case 0 '画的是图片
+                Case ContainType.Picture '画的是图片
                     ' x and y are the element's centre in drawing units, taken before any turn
                     ' changes the size.
                     x = sigPictureDrawStartPositionX(l) + sigDrawPictureSizeWidth(l) / 2
@@ -60,7 +60,7 @@ Partial Public Class BeginDrawForm
                     ' The bitmap is stretched into the element's stored rectangle, so its own
                     ' pixel size does not have to match that rectangle.
                     DrawPicture.DrawImage(bitmapActivePicture(l), New Rectangle(pointPictureStartPosition(l), sizePictureSize(l)))
-                Case 1 '画的是文字
+                Case ContainType.Text '画的是文字
                     '创建画文字的画布 文字要在另一个画布里画出来才能进行旋转和翻转，最后再画到主画布上
                     If intTextType(l) = 0 Then '如果文字是横向的
                         ' Rows are lines and columns are characters, and both grow only as
@@ -431,7 +431,7 @@ Partial Public Class BeginDrawForm
                             bitmapActivePicture(l).RotateFlip(RotateFlipType.Rotate180FlipX)
                     End Select
                     DrawPicture.DrawImage(bitmapActivePicture(l), New Rectangle(pointPictureStartPosition(l), sizePictureSize(l)))
-                Case 2 '画的是直线
+                Case ContainType.Line '画的是直线
                     Select Case intTurn(l) '确定直线的状态
                         Case 0
                         Case 3
@@ -476,7 +476,7 @@ Partial Public Class BeginDrawForm
                     Dim shapePen As New Pen(Brushes.Black, DrawDistanceToShowDistance(sigLineWidth(l)))
                     DrawPicture.DrawLine(shapePen, pointPictureStartPosition(l).X, pointPictureStartPosition(l).Y, pointPictureStartPosition(l).X + sizePictureSize(l).Width, pointPictureStartPosition(l).Y + sizePictureSize(l).Height)
                     shapePen.Dispose()
-                Case 3 '画的是空心方框
+                Case ContainType.Rectangle '画的是空心方框
                     Select Case intTurn(l) '确定直线的状态
                         Case 0
                         Case 3
@@ -508,7 +508,7 @@ Partial Public Class BeginDrawForm
                         DrawPicture.DrawRectangle(shapePen, pointPictureStartPosition(l).X + sizePictureSize(l).Width + DrawDistanceToShowDistance(sigLineWidth(l) / 2), pointPictureStartPosition(l).Y + sizePictureSize(l).Height + DrawDistanceToShowDistance(sigLineWidth(l) / 2), 0 - sizePictureSize(l).Width - DrawDistanceToShowDistance(sigLineWidth(l)), 0 - sizePictureSize(l).Height - DrawDistanceToShowDistance(sigLineWidth(l)))
                     End If
                     shapePen.Dispose()
-                Case 4 '画的是椭圆
+                Case ContainType.Ellipse '画的是椭圆
                     Select Case intTurn(l) '确定直线的状态
                         Case 0
                         Case 3
@@ -542,7 +542,7 @@ Partial Public Class BeginDrawForm
         ' handles are drawn after every element, so they stay on top.
         For i = 0 To intSelectedPictureTotal - 1
             Select Case intContainType(intSelectedPictureCount(i))       '根据选中的要素库下标画出选择框
-                Case 1
+                Case ContainType.Text
                     ' The frame is followed by eight 8×8 handles centred on the corners and edge
                     ' midpoints. Each is filled first and then outlined, so the black border stays
                     ' visible.
@@ -564,7 +564,7 @@ Partial Public Class BeginDrawForm
                     DrawPicture.DrawRectangle(Pens.Black, New Rectangle(New Point(pointPictureStartPosition(intSelectedPictureCount(i)).X + sizePictureSize(intSelectedPictureCount(i)).Width / 2 - 4, pointPictureStartPosition(intSelectedPictureCount(i)).Y + sizePictureSize(intSelectedPictureCount(i)).Height - 4), New Point(8, 8)))
                     DrawPicture.FillRectangle(Brushes.LightBlue, New Rectangle(New Point(pointPictureStartPosition(intSelectedPictureCount(i)).X + sizePictureSize(intSelectedPictureCount(i)).Width - 4, pointPictureStartPosition(intSelectedPictureCount(i)).Y + sizePictureSize(intSelectedPictureCount(i)).Height - 4), New Point(8, 8)))
                     DrawPicture.DrawRectangle(Pens.Black, New Rectangle(New Point(pointPictureStartPosition(intSelectedPictureCount(i)).X + sizePictureSize(intSelectedPictureCount(i)).Width - 4, pointPictureStartPosition(intSelectedPictureCount(i)).Y + sizePictureSize(intSelectedPictureCount(i)).Height - 4), New Point(8, 8)))
-                Case 0
+                Case ContainType.Picture
                     DrawPicture.DrawRectangle(Pens.Black, New Rectangle(New Point(pointPictureStartPosition(intSelectedPictureCount(i)).X, pointPictureStartPosition(intSelectedPictureCount(i)).Y), New Point(sizePictureSize(intSelectedPictureCount(i)).Width, sizePictureSize(intSelectedPictureCount(i)).Height)))
                     '最后添加8个小方框 
                     DrawPicture.FillRectangle(Brushes.LightBlue, New Rectangle(New Point(pointPictureStartPosition(intSelectedPictureCount(i)).X - 4, pointPictureStartPosition(intSelectedPictureCount(i)).Y - 4), New Point(8, 8)))
@@ -584,12 +584,12 @@ Partial Public Class BeginDrawForm
                     DrawPicture.FillRectangle(Brushes.LightBlue, New Rectangle(New Point(pointPictureStartPosition(intSelectedPictureCount(i)).X + sizePictureSize(intSelectedPictureCount(i)).Width - 4, pointPictureStartPosition(intSelectedPictureCount(i)).Y + sizePictureSize(intSelectedPictureCount(i)).Height - 4), New Point(8, 8)))
                     DrawPicture.DrawRectangle(Pens.Black, New Rectangle(New Point(pointPictureStartPosition(intSelectedPictureCount(i)).X + sizePictureSize(intSelectedPictureCount(i)).Width - 4, pointPictureStartPosition(intSelectedPictureCount(i)).Y + sizePictureSize(intSelectedPictureCount(i)).Height - 4), New Point(8, 8)))
                 ' A line gets only two handles, at its start point and its end point.
-                Case 2
+                Case ContainType.Line
                     DrawPicture.FillRectangle(Brushes.LightBlue, New Rectangle(New Point(pointPictureStartPosition(intSelectedPictureCount(i)).X - 4, pointPictureStartPosition(intSelectedPictureCount(i)).Y - 4), New Point(8, 8)))
                     DrawPicture.DrawRectangle(Pens.Black, New Rectangle(New Point(pointPictureStartPosition(intSelectedPictureCount(i)).X - 4, pointPictureStartPosition(intSelectedPictureCount(i)).Y - 4), New Point(8, 8)))
                     DrawPicture.FillRectangle(Brushes.LightBlue, New Rectangle(New Point(pointPictureStartPosition(intSelectedPictureCount(i)).X + sizePictureSize(intSelectedPictureCount(i)).Width - 4, pointPictureStartPosition(intSelectedPictureCount(i)).Y + sizePictureSize(intSelectedPictureCount(i)).Height - 4), New Point(8, 8)))
                     DrawPicture.DrawRectangle(Pens.Black, New Rectangle(New Point(pointPictureStartPosition(intSelectedPictureCount(i)).X + sizePictureSize(intSelectedPictureCount(i)).Width - 4, pointPictureStartPosition(intSelectedPictureCount(i)).Y + sizePictureSize(intSelectedPictureCount(i)).Height - 4), New Point(8, 8)))
-                Case 4
+                Case ContainType.Ellipse
                     ' The ellipse has no visible box of its own, so a frame is drawn normalised to
                     ' a positive size for each sign case.
                     If sizePictureSize(intSelectedPictureCount(i)).Width > 0 And sizePictureSize(intSelectedPictureCount(i)).Height > 0 Then  '第一象限
@@ -620,7 +620,7 @@ Partial Public Class BeginDrawForm
                     DrawPicture.FillRectangle(Brushes.LightBlue, New Rectangle(New Point(pointPictureStartPosition(intSelectedPictureCount(i)).X + sizePictureSize(intSelectedPictureCount(i)).Width - 4, pointPictureStartPosition(intSelectedPictureCount(i)).Y + sizePictureSize(intSelectedPictureCount(i)).Height - 4), New Point(8, 8)))
                     DrawPicture.DrawRectangle(Pens.Black, New Rectangle(New Point(pointPictureStartPosition(intSelectedPictureCount(i)).X + sizePictureSize(intSelectedPictureCount(i)).Width - 4, pointPictureStartPosition(intSelectedPictureCount(i)).Y + sizePictureSize(intSelectedPictureCount(i)).Height - 4), New Point(8, 8)))
                 ' A rectangle is already its own outline, so only the handles are added.
-                Case 3
+                Case ContainType.Rectangle
                     DrawPicture.FillRectangle(Brushes.LightBlue, New Rectangle(New Point(pointPictureStartPosition(intSelectedPictureCount(i)).X - 4, pointPictureStartPosition(intSelectedPictureCount(i)).Y - 4), New Point(8, 8)))
                     DrawPicture.DrawRectangle(Pens.Black, New Rectangle(New Point(pointPictureStartPosition(intSelectedPictureCount(i)).X - 4, pointPictureStartPosition(intSelectedPictureCount(i)).Y - 4), New Point(8, 8)))
                     DrawPicture.FillRectangle(Brushes.LightBlue, New Rectangle(New Point(pointPictureStartPosition(intSelectedPictureCount(i)).X + sizePictureSize(intSelectedPictureCount(i)).Width / 2 - 4, pointPictureStartPosition(intSelectedPictureCount(i)).Y - 4), New Point(8, 8)))

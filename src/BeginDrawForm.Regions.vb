@@ -141,7 +141,7 @@ Partial Public Class BeginDrawForm
                     ' either axis matches none of the strict sign tests, so the values above
                     ' stand. For example, width 0 with height -5 from y = 100 gives Y1 = 100 and
                     ' Y2 = 95, an inverted box.
-                    Case 1
+                    Case ContainType.Text
                         '整个第一个包含进第二个
                         sngDraw1RegionX2 = CSng(sigPictureDrawStartPositionX(j) + sigDrawPictureSizeWidth(j))
                         sngDraw1RegionY2 = CSng(sigPictureDrawStartPositiony(j) + sigDrawPictureSizeHeight(j))
@@ -184,7 +184,7 @@ Partial Public Class BeginDrawForm
                             sngDraw1RegionY1 = sigPictureDrawStartPositiony(j) + sigDrawPictureSizeHeight(j)
                             sngDraw1RegionY2 = sigPictureDrawStartPositiony(j)
                         End If
-                    Case 0
+                    Case ContainType.Picture
                         '整个第一个包含进第二个
                         sngDraw1RegionX2 = CSng(sigPictureDrawStartPositionX(j) + sigDrawPictureSizeWidth(j))
                         sngDraw1RegionY2 = CSng(sigPictureDrawStartPositiony(j) + sigDrawPictureSizeHeight(j))
@@ -228,7 +228,7 @@ Partial Public Class BeginDrawForm
                     ' line width 3 gives X1 = 57 and X2 = 103 here, then X1 = 60 and X2 = 100.
                     ' With a height of exactly 0 the strict block matches nothing, and the margin
                     ' stays.
-                    Case 4
+                    Case ContainType.Ellipse
                         '第一个的直线把第二个的直线包含进去
                         If sigDrawPictureSizeWidth(j) >= 0 And sigDrawPictureSizeHeight(j) >= 0 Then
                             sngDraw1RegionX2 = CSng(sigPictureDrawStartPositionX(j) + sigDrawPictureSizeWidth(j) + sigLineWidth(j))
@@ -293,7 +293,7 @@ Partial Public Class BeginDrawForm
                     ' x = 100, width -40, line width 3 gives X1 = 57 and X2 = 103. With both
                     ' sizes negative the Y ends are ordered the same way. Case 2 has no sign
                     ' block afterwards.
-                    Case 2
+                    Case ContainType.Line
                         If sigDrawPictureSizeWidth(j) >= 0 And sigDrawPictureSizeHeight(j) >= 0 Then
                             sngDraw1RegionX2 = CSng(sigPictureDrawStartPositionX(j) + sigDrawPictureSizeWidth(j) + sigLineWidth(j))
                             sngDraw1RegionY2 = CSng(sigPictureDrawStartPositiony(j) + sigDrawPictureSizeHeight(j) + sigLineWidth(j))
@@ -336,7 +336,7 @@ Partial Public Class BeginDrawForm
                         End If
                     ' Case 3 runs the same code as Case 4, including the strict sign block that
                     ' drops the margin on a negative axis.
-                    Case 3
+                    Case ContainType.Rectangle
 
                         If sigDrawPictureSizeWidth(j) >= 0 And sigDrawPictureSizeHeight(j) >= 0 Then
                             sngDraw1RegionX2 = CSng(sigPictureDrawStartPositionX(j) + sigDrawPictureSizeWidth(j) + sigLineWidth(j))
@@ -397,7 +397,7 @@ Partial Public Class BeginDrawForm
                 ' variables. A change to any Case above has to be repeated here and in the later
                 ' passes that rebuild boxes, or the overlap test and the drawing will disagree.
                 Select Case intContainType(k)
-                    Case 1
+                    Case ContainType.Text
                         '整个第一个包含进第二个
                         sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(k) + sigDrawPictureSizeWidth(k))
                         sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(k) + sigDrawPictureSizeHeight(k))
@@ -433,7 +433,7 @@ Partial Public Class BeginDrawForm
                             sngDraw2RegionY1 = sigPictureDrawStartPositiony(k) + sigDrawPictureSizeHeight(k)
                             sngDraw2RegionY2 = sigPictureDrawStartPositiony(k)
                         End If
-                    Case 0
+                    Case ContainType.Picture
                         '整个第一个包含进第二个
                         sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(k) + sigDrawPictureSizeWidth(k))
                         sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(k) + sigDrawPictureSizeHeight(k))
@@ -469,7 +469,7 @@ Partial Public Class BeginDrawForm
                             sngDraw2RegionY1 = sigPictureDrawStartPositiony(k) + sigDrawPictureSizeHeight(k)
                             sngDraw2RegionY2 = sigPictureDrawStartPositiony(k)
                         End If
-                    Case 4
+                    Case ContainType.Ellipse
                         '第一个的直线把第二个的直线包含进去
                         If sigDrawPictureSizeWidth(k) >= 0 And sigDrawPictureSizeHeight(k) >= 0 Then
                             sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(k) + sigDrawPictureSizeWidth(k) + sigLineWidth(k))
@@ -523,7 +523,7 @@ Partial Public Class BeginDrawForm
                             sngDraw2RegionY1 = sigPictureDrawStartPositiony(k) + sigDrawPictureSizeHeight(k)
                             sngDraw2RegionY2 = sigPictureDrawStartPositiony(k)
                         End If
-                    Case 2
+                    Case ContainType.Line
                         If sigDrawPictureSizeWidth(k) >= 0 And sigDrawPictureSizeHeight(k) >= 0 Then
                             sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(k) + sigDrawPictureSizeWidth(k) + sigLineWidth(k))
                             sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(k) + sigDrawPictureSizeHeight(k) + sigLineWidth(k))
@@ -562,7 +562,7 @@ Partial Public Class BeginDrawForm
                             sngDraw2RegionY1 = 0
                         End If
 
-                    Case 3
+                    Case ContainType.Rectangle
 
                         If sigDrawPictureSizeWidth(k) >= 0 And sigDrawPictureSizeHeight(k) >= 0 Then
                             sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(k) + sigDrawPictureSizeWidth(k) + sigLineWidth(k))
@@ -746,7 +746,7 @@ break:
                 ' pass.
                 For j = 0 To intPictureCount - 1
                     Select Case intContainType(j)
-                        Case 1
+                        Case ContainType.Text
                             sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(j) + sigDrawPictureSizeWidth(j))
                             sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(j) + sigDrawPictureSizeHeight(j))
                             sngDraw2RegionX1 = CSng(sigPictureDrawStartPositionX(j))
@@ -781,7 +781,7 @@ break:
                                 sngDraw2RegionY1 = sigPictureDrawStartPositiony(j) + sigDrawPictureSizeHeight(j)
                                 sngDraw2RegionY2 = sigPictureDrawStartPositiony(j)
                             End If
-                        Case 0
+                        Case ContainType.Picture
                             '整个第一个包含进第二个
                             sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(j) + sigDrawPictureSizeWidth(j))
                             sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(j) + sigDrawPictureSizeHeight(j))
@@ -817,7 +817,7 @@ break:
                                 sngDraw2RegionY1 = sigPictureDrawStartPositiony(j) + sigDrawPictureSizeHeight(j)
                                 sngDraw2RegionY2 = sigPictureDrawStartPositiony(j)
                             End If
-                        Case 4
+                        Case ContainType.Ellipse
                             '第一个的直线把第二个的直线包含进去
                             If sigDrawPictureSizeWidth(j) >= 0 And sigDrawPictureSizeHeight(j) >= 0 Then
                                 sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(j) + sigDrawPictureSizeWidth(j) + sigLineWidth(j))
@@ -871,7 +871,7 @@ break:
                                 sngDraw2RegionY1 = sigPictureDrawStartPositiony(j) + sigDrawPictureSizeHeight(j)
                                 sngDraw2RegionY2 = sigPictureDrawStartPositiony(j)
                             End If
-                        Case 2
+                        Case ContainType.Line
                             If sigDrawPictureSizeWidth(j) >= 0 And sigDrawPictureSizeHeight(j) >= 0 Then
                                 sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(j) + sigDrawPictureSizeWidth(j) + sigLineWidth(j))
                                 sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(j) + sigDrawPictureSizeHeight(j) + sigLineWidth(j))
@@ -910,7 +910,7 @@ break:
                                 sngDraw2RegionY1 = 0
                             End If
 
-                        Case 3
+                        Case ContainType.Rectangle
 
                             If sigDrawPictureSizeWidth(j) >= 0 And sigDrawPictureSizeHeight(j) >= 0 Then
                                 sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(j) + sigDrawPictureSizeWidth(j) + sigLineWidth(j))
@@ -1003,7 +1003,7 @@ break:
                         ' intFirst(j, k) is the picture index. Its box uses the rules of the
                         ' overlap pass.
                         Select Case intContainType(intFirst(j, k))
-                            Case 1
+                            Case ContainType.Text
                                 sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(intFirst(j, k)) + sigDrawPictureSizeWidth(intFirst(j, k)))
                                 sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(intFirst(j, k)) + sigDrawPictureSizeHeight(intFirst(j, k)))
                                 sngDraw2RegionX1 = CSng(sigPictureDrawStartPositionX(intFirst(j, k)))
@@ -1038,7 +1038,7 @@ break:
                                     sngDraw2RegionY1 = sigPictureDrawStartPositiony(intFirst(j, k)) + sigDrawPictureSizeHeight(intFirst(j, k))
                                     sngDraw2RegionY2 = sigPictureDrawStartPositiony(intFirst(j, k))
                                 End If
-                            Case 0
+                            Case ContainType.Picture
                                 '整个第一个包含进第二个
                                 sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(intFirst(j, k)) + sigDrawPictureSizeWidth(intFirst(j, k)))
                                 sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(intFirst(j, k)) + sigDrawPictureSizeHeight(intFirst(j, k)))
@@ -1074,7 +1074,7 @@ break:
                                     sngDraw2RegionY1 = sigPictureDrawStartPositiony(intFirst(j, k)) + sigDrawPictureSizeHeight(intFirst(j, k))
                                     sngDraw2RegionY2 = sigPictureDrawStartPositiony(intFirst(j, k))
                                 End If
-                            Case 4
+                            Case ContainType.Ellipse
                                 '第一个的直线把第二个的直线包含进去
                                 If sigDrawPictureSizeWidth(intFirst(j, k)) >= 0 And sigDrawPictureSizeHeight(intFirst(j, k)) >= 0 Then
                                     sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(intFirst(j, k)) + sigDrawPictureSizeWidth(intFirst(j, k)) + sigLineWidth(intFirst(j, k)))
@@ -1132,7 +1132,7 @@ break:
                             ' X2 = 103, as the overlap and draw passes also do. The branch with a
                             ' nonnegative width and a negative height still uses the doubled
                             ' vertical margin.
-                            Case 2
+                            Case ContainType.Line
                                 If sigDrawPictureSizeWidth(intFirst(j, k)) >= 0 And sigDrawPictureSizeHeight(intFirst(j, k)) >= 0 Then
                                     sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(intFirst(j, k)) + sigDrawPictureSizeWidth(intFirst(j, k)) + sigLineWidth(intFirst(j, k)))
                                     sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(intFirst(j, k)) + sigDrawPictureSizeHeight(intFirst(j, k)) + sigLineWidth(intFirst(j, k)))
@@ -1171,7 +1171,7 @@ break:
                                     sngDraw2RegionY1 = 0
                                 End If
 
-                            Case 3
+                            Case ContainType.Rectangle
 
                                 If sigDrawPictureSizeWidth(intFirst(j, k)) >= 0 And sigDrawPictureSizeHeight(intFirst(j, k)) >= 0 Then
                                     sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(intFirst(j, k)) + sigDrawPictureSizeWidth(intFirst(j, k)) + sigLineWidth(intFirst(j, k)))
@@ -1258,7 +1258,7 @@ break:
                 ' This uses the same per-picture box rules and loop bound as the mode 0 draw loop.
                 For j = 0 To intPictureCount - 1
                     Select Case intContainType(j)
-                        Case 1
+                        Case ContainType.Text
                             sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(j) + sigDrawPictureSizeWidth(j))
                             sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(j) + sigDrawPictureSizeHeight(j))
                             sngDraw2RegionX1 = CSng(sigPictureDrawStartPositionX(j))
@@ -1293,7 +1293,7 @@ break:
                                 sngDraw2RegionY1 = sigPictureDrawStartPositiony(j) + sigDrawPictureSizeHeight(j)
                                 sngDraw2RegionY2 = sigPictureDrawStartPositiony(j)
                             End If
-                        Case 0
+                        Case ContainType.Picture
                             '整个第一个包含进第二个
                             sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(j) + sigDrawPictureSizeWidth(j))
                             sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(j) + sigDrawPictureSizeHeight(j))
@@ -1329,7 +1329,7 @@ break:
                                 sngDraw2RegionY1 = sigPictureDrawStartPositiony(j) + sigDrawPictureSizeHeight(j)
                                 sngDraw2RegionY2 = sigPictureDrawStartPositiony(j)
                             End If
-                        Case 4
+                        Case ContainType.Ellipse
                             '第一个的直线把第二个的直线包含进去
                             If sigDrawPictureSizeWidth(j) >= 0 And sigDrawPictureSizeHeight(j) >= 0 Then
                                 sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(j) + sigDrawPictureSizeWidth(j) + sigLineWidth(j))
@@ -1383,7 +1383,7 @@ break:
                                 sngDraw2RegionY1 = sigPictureDrawStartPositiony(j) + sigDrawPictureSizeHeight(j)
                                 sngDraw2RegionY2 = sigPictureDrawStartPositiony(j)
                             End If
-                        Case 2
+                        Case ContainType.Line
                             If sigDrawPictureSizeWidth(j) >= 0 And sigDrawPictureSizeHeight(j) >= 0 Then
                                 sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(j) + sigDrawPictureSizeWidth(j) + sigLineWidth(j))
                                 sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(j) + sigDrawPictureSizeHeight(j) + sigLineWidth(j))
@@ -1422,7 +1422,7 @@ break:
                                 sngDraw2RegionY1 = 0
                             End If
 
-                        Case 3
+                        Case ContainType.Rectangle
 
                             If sigDrawPictureSizeWidth(j) >= 0 And sigDrawPictureSizeHeight(j) >= 0 Then
                                 sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(j) + sigDrawPictureSizeWidth(j) + sigLineWidth(j))
@@ -1501,7 +1501,7 @@ break:
                     intEndPointY(j) = 0
                     For k = 0 To intCount(j)
                         Select Case intContainType(intFirst(j, k))
-                            Case 1
+                            Case ContainType.Text
                                 sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(intFirst(j, k)) + sigDrawPictureSizeWidth(intFirst(j, k)))
                                 sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(intFirst(j, k)) + sigDrawPictureSizeHeight(intFirst(j, k)))
                                 sngDraw2RegionX1 = CSng(sigPictureDrawStartPositionX(intFirst(j, k)))
@@ -1536,7 +1536,7 @@ break:
                                     sngDraw2RegionY1 = sigPictureDrawStartPositiony(intFirst(j, k)) + sigDrawPictureSizeHeight(intFirst(j, k))
                                     sngDraw2RegionY2 = sigPictureDrawStartPositiony(intFirst(j, k))
                                 End If
-                            Case 0
+                            Case ContainType.Picture
                                 '整个第一个包含进第二个
                                 sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(intFirst(j, k)) + sigDrawPictureSizeWidth(intFirst(j, k)))
                                 sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(intFirst(j, k)) + sigDrawPictureSizeHeight(intFirst(j, k)))
@@ -1572,7 +1572,7 @@ break:
                                     sngDraw2RegionY1 = sigPictureDrawStartPositiony(intFirst(j, k)) + sigDrawPictureSizeHeight(intFirst(j, k))
                                     sngDraw2RegionY2 = sigPictureDrawStartPositiony(intFirst(j, k))
                                 End If
-                            Case 4
+                            Case ContainType.Ellipse
                                 '第一个的直线把第二个的直线包含进去
                                 If sigDrawPictureSizeWidth(intFirst(j, k)) >= 0 And sigDrawPictureSizeHeight(intFirst(j, k)) >= 0 Then
                                     sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(intFirst(j, k)) + sigDrawPictureSizeWidth(intFirst(j, k)) + sigLineWidth(intFirst(j, k)))
@@ -1627,7 +1627,7 @@ break:
                                 End If
                             ' Case 2 here matches the mode 0 bounds pass: the ends are ordered for
                             ' a negative width.
-                            Case 2
+                            Case ContainType.Line
                                 If sigDrawPictureSizeWidth(intFirst(j, k)) >= 0 And sigDrawPictureSizeHeight(intFirst(j, k)) >= 0 Then
                                     sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(intFirst(j, k)) + sigDrawPictureSizeWidth(intFirst(j, k)) + sigLineWidth(intFirst(j, k)))
                                     sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(intFirst(j, k)) + sigDrawPictureSizeHeight(intFirst(j, k)) + sigLineWidth(intFirst(j, k)))
@@ -1666,7 +1666,7 @@ break:
                                     sngDraw2RegionY1 = 0
                                 End If
 
-                            Case 3
+                            Case ContainType.Rectangle
 
                                 If sigDrawPictureSizeWidth(intFirst(j, k)) >= 0 And sigDrawPictureSizeHeight(intFirst(j, k)) >= 0 Then
                                     sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(intFirst(j, k)) + sigDrawPictureSizeWidth(intFirst(j, k)) + sigLineWidth(intFirst(j, k)))

@@ -72,7 +72,7 @@ Partial Public Class BeginDrawForm
                     ' outside the loop, so a type other than 0 to 4 matches no case. The previous
                     ' item's corners (0 for the first item) then go into the union again.
                     Select Case intContainType(k)
-                        Case 1
+                        Case ContainType.Text
                             ' The far corner is clamped to intActiveFormW and intActiveFormH. The
                             ' near corner is set to 0 only when the start itself is negative.
                             x1 = sigPictureDrawStartPositionX(k) + sigDrawPictureSizeWidth(k)
@@ -102,7 +102,7 @@ Partial Public Class BeginDrawForm
                                 y1 = sigPictureDrawStartPositiony(k)
                             End If
                         ' Same bounds rule as type 1.
-                        Case 0
+                        Case ContainType.Picture
                             x1 = sigPictureDrawStartPositionX(k) + sigDrawPictureSizeWidth(k)
                             y1 = sigPictureDrawStartPositiony(k) + sigDrawPictureSizeHeight(k)
                             x2 = sigPictureDrawStartPositionX(k)
@@ -124,7 +124,7 @@ Partial Public Class BeginDrawForm
                                 y2 = sigPictureDrawStartPositiony(k) + sigDrawPictureSizeHeight(k)
                                 y1 = sigPictureDrawStartPositiony(k)
                             End If
-                        Case 4
+                        Case ContainType.Ellipse
                             ' This type is padded by sigLineWidth on every side. For example, X
                             ' 10, width 50 and line width 2 give x2 = 8 and x1 = 62. Here a zero
                             ' size counts as positive (>=), unlike the strict tests further down.
@@ -173,7 +173,7 @@ Partial Public Class BeginDrawForm
                             End If
                         ' Padded like type 4, but with no sign-based rebuild afterwards. The
                         ' padded and clamped corners are kept for negative sizes too.
-                        Case 2
+                        Case ContainType.Line
                             If sigDrawPictureSizeWidth(k) >= 0 And sigDrawPictureSizeHeight(k) >= 0 Then
                                 x1 = sigPictureDrawStartPositionX(k) + sigDrawPictureSizeWidth(k) + sigLineWidth(k)
                                 y1 = sigPictureDrawStartPositiony(k) + sigDrawPictureSizeHeight(k) + sigLineWidth(k)
@@ -201,7 +201,7 @@ Partial Public Class BeginDrawForm
                             If y2 < 0 Then y2 = 0
                         ' Same bounds rule as type 4: padding first, then clamping, then the
                         ' sign-based rebuild.
-                        Case 3
+                        Case ContainType.Rectangle
                             If sigDrawPictureSizeWidth(k) >= 0 And sigDrawPictureSizeHeight(k) >= 0 Then
                                 x1 = sigPictureDrawStartPositionX(k) + sigDrawPictureSizeWidth(k) + sigLineWidth(k)
                                 y1 = sigPictureDrawStartPositiony(k) + sigDrawPictureSizeHeight(k) + sigLineWidth(k)
@@ -257,7 +257,7 @@ Partial Public Class BeginDrawForm
                 intEndPointYNoneApart = 0
                 For k = 0 To intPictureCount - 1
                     Select Case intContainType(k)
-                        Case 1
+                        Case ContainType.Text
                             x1 = sigPictureDrawStartPositionX(k) + sigDrawPictureSizeWidth(k)
                             y1 = sigPictureDrawStartPositiony(k) + sigDrawPictureSizeHeight(k)
                             x2 = sigPictureDrawStartPositionX(k)
@@ -279,7 +279,7 @@ Partial Public Class BeginDrawForm
                                 y2 = sigPictureDrawStartPositiony(k) + sigDrawPictureSizeHeight(k)
                                 y1 = sigPictureDrawStartPositiony(k)
                             End If
-                        Case 0
+                        Case ContainType.Picture
                             x1 = sigPictureDrawStartPositionX(k) + sigDrawPictureSizeWidth(k)
                             y1 = sigPictureDrawStartPositiony(k) + sigDrawPictureSizeHeight(k)
                             x2 = sigPictureDrawStartPositionX(k)
@@ -302,7 +302,7 @@ Partial Public Class BeginDrawForm
                                 y2 = sigPictureDrawStartPositiony(k) + sigDrawPictureSizeHeight(k)
                                 y1 = sigPictureDrawStartPositiony(k)
                             End If
-                        Case 4
+                        Case ContainType.Ellipse
 
                             If sigDrawPictureSizeWidth(k) >= 0 And sigDrawPictureSizeHeight(k) >= 0 Then
                                 x1 = sigPictureDrawStartPositionX(k) + sigDrawPictureSizeWidth(k) + sigLineWidth(k)
@@ -342,7 +342,7 @@ Partial Public Class BeginDrawForm
                                 y2 = sigPictureDrawStartPositiony(k) + sigDrawPictureSizeHeight(k)
                                 y1 = sigPictureDrawStartPositiony(k)
                             End If
-                        Case 2
+                        Case ContainType.Line
                             If sigDrawPictureSizeWidth(k) >= 0 And sigDrawPictureSizeHeight(k) >= 0 Then
                                 x1 = sigPictureDrawStartPositionX(k) + sigDrawPictureSizeWidth(k) + sigLineWidth(k)
                                 y1 = sigPictureDrawStartPositiony(k) + sigDrawPictureSizeHeight(k) + sigLineWidth(k)
@@ -368,7 +368,7 @@ Partial Public Class BeginDrawForm
                             If y1 > intActiveFormH Then y1 = intActiveFormH
                             If x2 < 0 Then x2 = 0
                             If y2 < 0 Then y2 = 0
-                        Case 3
+                        Case ContainType.Rectangle
                             If sigDrawPictureSizeWidth(k) >= 0 And sigDrawPictureSizeHeight(k) >= 0 Then
                                 x1 = sigPictureDrawStartPositionX(k) + sigDrawPictureSizeWidth(k) + sigLineWidth(k)
                                 y1 = sigPictureDrawStartPositiony(k) + sigDrawPictureSizeHeight(k) + sigLineWidth(k)

@@ -332,7 +332,7 @@ Partial Module FunctionCollection
                             ' to intActiveFormW and intActiveFormH. Cases 0 and 1 follow the same
                             ' rules, as do cases 3 and 4, and the exm box below repeats them.
                             Select Case intContainType(tree)
-                                Case 1
+                                Case ContainType.Text
                                     sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(tree) + sigDrawPictureSizeWidth(tree)
                                     sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(tree) + sigDrawPictureSizeHeight(tree)
                                     sigMouseDownPictureDrawStartPositionX1 = sigPictureDrawStartPositionX(tree)
@@ -372,7 +372,7 @@ Partial Module FunctionCollection
                                             End If
                                         End If
                                     End If
-                                Case 0
+                                Case ContainType.Picture
                                     sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(tree) + sigDrawPictureSizeWidth(tree)
                                     sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(tree) + sigDrawPictureSizeHeight(tree)
                                     sigMouseDownPictureDrawStartPositionX1 = sigPictureDrawStartPositionX(tree)
@@ -412,7 +412,7 @@ Partial Module FunctionCollection
                                 ' the corners by sign. Example: x = 10, width = −20 and line width
                                 ' 2 give X1 = −12, clamped to 0, and PX1 = 12. With a positive
                                 ' height, the trailing block then rebuilds X as −10 to 10.
-                                Case 4
+                                Case ContainType.Ellipse
                                     If sigDrawPictureSizeWidth(tree) >= 0 And sigDrawPictureSizeHeight(tree) >= 0 Then
                                         sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(tree) + sigDrawPictureSizeWidth(tree) + sigLineWidth(tree)
                                         sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(tree) + sigDrawPictureSizeHeight(tree) + sigLineWidth(tree)
@@ -479,7 +479,7 @@ Partial Module FunctionCollection
                                 ' here is final. With a non-negative width and a negative height,
                                 ' the vertical padding is twice sigLineWidth. Example: y = 100,
                                 ' height = −40 and line width 3 give y1 = 54 and PY1 = 106.
-                                Case 2
+                                Case ContainType.Line
                                     If sigDrawPictureSizeWidth(tree) >= 0 And sigDrawPictureSizeHeight(tree) >= 0 Then
                                         sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(tree) + sigDrawPictureSizeWidth(tree) + sigLineWidth(tree)
                                         sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(tree) + sigDrawPictureSizeHeight(tree) + sigLineWidth(tree)
@@ -519,7 +519,7 @@ Partial Module FunctionCollection
                                     If sigMouseDownPictureDrawStartPositiony1 < 0 Then
                                         sigMouseDownPictureDrawStartPositiony1 = 0
                                     End If
-                                Case 3
+                                Case ContainType.Rectangle
                                     If sigDrawPictureSizeWidth(tree) >= 0 And sigDrawPictureSizeHeight(tree) >= 0 Then
                                         sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(tree) + sigDrawPictureSizeWidth(tree) + sigLineWidth(tree)
                                         sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(tree) + sigDrawPictureSizeHeight(tree) + sigLineWidth(tree)
@@ -580,7 +580,7 @@ Partial Module FunctionCollection
                                     End If
                             End Select
                             Select Case intContainType(exm)
-                                Case 1
+                                Case ContainType.Text
                                     sigMouseDownPictureDrawStartPositionPX = sigPictureDrawStartPositionX(exm) + sigDrawPictureSizeWidth(exm)
                                     sigMouseDownPictureDrawStartPositionPY = sigPictureDrawStartPositiony(exm) + sigDrawPictureSizeHeight(exm)
                                     sigMouseDownPictureDrawStartPositionX = sigPictureDrawStartPositionX(exm)
@@ -616,7 +616,7 @@ Partial Module FunctionCollection
                                             End If
                                         End If
                                     End If
-                                Case 0
+                                Case ContainType.Picture
                                     sigMouseDownPictureDrawStartPositionPX = sigPictureDrawStartPositionX(exm) + sigDrawPictureSizeWidth(exm)
                                     sigMouseDownPictureDrawStartPositionPY = sigPictureDrawStartPositiony(exm) + sigDrawPictureSizeHeight(exm)
                                     sigMouseDownPictureDrawStartPositionX = sigPictureDrawStartPositionX(exm)
@@ -652,7 +652,7 @@ Partial Module FunctionCollection
                                             End If
                                         End If
                                     End If
-                                Case 4
+                                Case ContainType.Ellipse
                                     If sigDrawPictureSizeWidth(exm) >= 0 And sigDrawPictureSizeHeight(exm) >= 0 Then
                                         sigMouseDownPictureDrawStartPositionPX = sigPictureDrawStartPositionX(exm) + sigDrawPictureSizeWidth(exm) + sigLineWidth(exm)
                                         sigMouseDownPictureDrawStartPositionPY = sigPictureDrawStartPositiony(exm) + sigDrawPictureSizeHeight(exm) + sigLineWidth(exm)
@@ -711,7 +711,7 @@ Partial Module FunctionCollection
                                             End If
                                         End If
                                     End If
-                                Case 2
+                                Case ContainType.Line
                                     If sigDrawPictureSizeWidth(exm) >= 0 And sigDrawPictureSizeHeight(exm) >= 0 Then
                                         sigMouseDownPictureDrawStartPositionPX = sigPictureDrawStartPositionX(exm) + sigDrawPictureSizeWidth(exm) + sigLineWidth(exm)
                                         sigMouseDownPictureDrawStartPositionPY = sigPictureDrawStartPositiony(exm) + sigDrawPictureSizeHeight(exm) + sigLineWidth(exm)
@@ -751,7 +751,7 @@ Partial Module FunctionCollection
                                     If sigMouseDownPictureDrawStartPositiony < 0 Then
                                         sigMouseDownPictureDrawStartPositiony = 0
                                     End If
-                                Case 3
+                                Case ContainType.Rectangle
                                     If sigDrawPictureSizeWidth(exm) >= 0 And sigDrawPictureSizeHeight(exm) >= 0 Then
                                         sigMouseDownPictureDrawStartPositionPX = sigPictureDrawStartPositionX(exm) + sigDrawPictureSizeWidth(exm) + sigLineWidth(exm)
                                         sigMouseDownPictureDrawStartPositionPY = sigPictureDrawStartPositiony(exm) + sigDrawPictureSizeHeight(exm) + sigLineWidth(exm)
@@ -925,7 +925,7 @@ a1:
                                 Dim sigMouseDownPictureDrawStartPositiony1 As Single
                                 Dim sigMouseDownPictureDrawStartPositionPY1 As Single
                                 Select Case intContainType(pictureActiveCount)
-                                    Case 1
+                                    Case ContainType.Text
                                         sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(pictureActiveCount) + sigDrawPictureSizeWidth(pictureActiveCount)
                                         sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(pictureActiveCount) + sigDrawPictureSizeHeight(pictureActiveCount)
                                         sigMouseDownPictureDrawStartPositionX1 = sigPictureDrawStartPositionX(pictureActiveCount)
@@ -961,7 +961,7 @@ a1:
                                                 End If
                                             End If
                                         End If
-                                    Case 0
+                                    Case ContainType.Picture
                                         sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(pictureActiveCount) + sigDrawPictureSizeWidth(pictureActiveCount)
                                         sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(pictureActiveCount) + sigDrawPictureSizeHeight(pictureActiveCount)
                                         sigMouseDownPictureDrawStartPositionX1 = sigPictureDrawStartPositionX(pictureActiveCount)
@@ -997,7 +997,7 @@ a1:
                                                 End If
                                             End If
                                         End If
-                                    Case 4
+                                    Case ContainType.Ellipse
                                         If sigDrawPictureSizeWidth(pictureActiveCount) >= 0 And sigDrawPictureSizeHeight(pictureActiveCount) >= 0 Then
                                             sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(pictureActiveCount) + sigDrawPictureSizeWidth(pictureActiveCount) + sigLineWidth(pictureActiveCount)
                                             sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(pictureActiveCount) + sigDrawPictureSizeHeight(pictureActiveCount) + sigLineWidth(pictureActiveCount)
@@ -1056,7 +1056,7 @@ a1:
                                                 End If
                                             End If
                                         End If
-                                    Case 2
+                                    Case ContainType.Line
                                         If sigDrawPictureSizeWidth(pictureActiveCount) >= 0 And sigDrawPictureSizeHeight(pictureActiveCount) >= 0 Then
                                             sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(pictureActiveCount) + sigDrawPictureSizeWidth(pictureActiveCount) + sigLineWidth(pictureActiveCount)
                                             sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(pictureActiveCount) + sigDrawPictureSizeHeight(pictureActiveCount) + sigLineWidth(pictureActiveCount)
@@ -1096,7 +1096,7 @@ a1:
                                         If sigMouseDownPictureDrawStartPositiony1 < 0 Then
                                             sigMouseDownPictureDrawStartPositiony1 = 0
                                         End If
-                                    Case 3
+                                    Case ContainType.Rectangle
                                         If sigDrawPictureSizeWidth(pictureActiveCount) >= 0 And sigDrawPictureSizeHeight(pictureActiveCount) >= 0 Then
                                             sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(pictureActiveCount) + sigDrawPictureSizeWidth(pictureActiveCount) + sigLineWidth(pictureActiveCount)
                                             sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(pictureActiveCount) + sigDrawPictureSizeHeight(pictureActiveCount) + sigLineWidth(pictureActiveCount)
@@ -1186,7 +1186,7 @@ a1:
                                     Dim sigMouseDownPictureDrawStartPositiony1 As Single
                                     Dim sigMouseDownPictureDrawStartPositionPY1 As Single
                                     Select Case intContainType(intFirst(i, j))
-                                        Case 1
+                                        Case ContainType.Text
                                             sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(intFirst(i, j)) + sigDrawPictureSizeWidth(intFirst(i, j))
                                             sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(intFirst(i, j)) + sigDrawPictureSizeHeight(intFirst(i, j))
                                             sigMouseDownPictureDrawStartPositionX1 = sigPictureDrawStartPositionX(intFirst(i, j))
@@ -1222,7 +1222,7 @@ a1:
                                                     End If
                                                 End If
                                             End If
-                                        Case 0
+                                        Case ContainType.Picture
                                             sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(intFirst(i, j)) + sigDrawPictureSizeWidth(intFirst(i, j))
                                             sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(intFirst(i, j)) + sigDrawPictureSizeHeight(intFirst(i, j))
                                             sigMouseDownPictureDrawStartPositionX1 = sigPictureDrawStartPositionX(intFirst(i, j))
@@ -1258,7 +1258,7 @@ a1:
                                                     End If
                                                 End If
                                             End If
-                                        Case 4
+                                        Case ContainType.Ellipse
                                             If sigDrawPictureSizeWidth(intFirst(i, j)) >= 0 And sigDrawPictureSizeHeight(intFirst(i, j)) >= 0 Then
                                                 sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(intFirst(i, j)) + sigDrawPictureSizeWidth(intFirst(i, j)) + sigLineWidth(intFirst(i, j))
                                                 sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(intFirst(i, j)) + sigDrawPictureSizeHeight(intFirst(i, j)) + sigLineWidth(intFirst(i, j))
@@ -1317,7 +1317,7 @@ a1:
                                                     End If
                                                 End If
                                             End If
-                                        Case 2
+                                        Case ContainType.Line
                                             If sigDrawPictureSizeWidth(intFirst(i, j)) >= 0 And sigDrawPictureSizeHeight(intFirst(i, j)) >= 0 Then
                                                 sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(intFirst(i, j)) + sigDrawPictureSizeWidth(intFirst(i, j)) + sigLineWidth(intFirst(i, j))
                                                 sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(intFirst(i, j)) + sigDrawPictureSizeHeight(intFirst(i, j)) + sigLineWidth(intFirst(i, j))
@@ -1357,7 +1357,7 @@ a1:
                                             If sigMouseDownPictureDrawStartPositiony1 < 0 Then
                                                 sigMouseDownPictureDrawStartPositiony1 = 0
                                             End If
-                                        Case 3
+                                        Case ContainType.Rectangle
                                             If sigDrawPictureSizeWidth(intFirst(i, j)) >= 0 And sigDrawPictureSizeHeight(intFirst(i, j)) >= 0 Then
                                                 sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(intFirst(i, j)) + sigDrawPictureSizeWidth(intFirst(i, j)) + sigLineWidth(intFirst(i, j))
                                                 sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(intFirst(i, j)) + sigDrawPictureSizeHeight(intFirst(i, j)) + sigLineWidth(intFirst(i, j))
@@ -1443,7 +1443,7 @@ a1:
                                 Dim sigMouseDownPictureDrawStartPositiony1 As Single
                                 Dim sigMouseDownPictureDrawStartPositionPY1 As Single
                                 Select Case intContainType(pictureActiveCount)
-                                    Case 1
+                                    Case ContainType.Text
                                         sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(pictureActiveCount) + sigDrawPictureSizeWidth(pictureActiveCount)
                                         sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(pictureActiveCount) + sigDrawPictureSizeHeight(pictureActiveCount)
                                         sigMouseDownPictureDrawStartPositionX1 = sigPictureDrawStartPositionX(pictureActiveCount)
@@ -1479,7 +1479,7 @@ a1:
                                                 End If
                                             End If
                                         End If
-                                    Case 0
+                                    Case ContainType.Picture
                                         sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(pictureActiveCount) + sigDrawPictureSizeWidth(pictureActiveCount)
                                         sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(pictureActiveCount) + sigDrawPictureSizeHeight(pictureActiveCount)
                                         sigMouseDownPictureDrawStartPositionX1 = sigPictureDrawStartPositionX(pictureActiveCount)
@@ -1515,7 +1515,7 @@ a1:
                                                 End If
                                             End If
                                         End If
-                                    Case 4
+                                    Case ContainType.Ellipse
                                         If sigDrawPictureSizeWidth(pictureActiveCount) >= 0 And sigDrawPictureSizeHeight(pictureActiveCount) >= 0 Then
                                             sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(pictureActiveCount) + sigDrawPictureSizeWidth(pictureActiveCount) + sigLineWidth(pictureActiveCount)
                                             sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(pictureActiveCount) + sigDrawPictureSizeHeight(pictureActiveCount) + sigLineWidth(pictureActiveCount)
@@ -1574,7 +1574,7 @@ a1:
                                                 End If
                                             End If
                                         End If
-                                    Case 2
+                                    Case ContainType.Line
                                         If sigDrawPictureSizeWidth(pictureActiveCount) >= 0 And sigDrawPictureSizeHeight(pictureActiveCount) >= 0 Then
                                             sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(pictureActiveCount) + sigDrawPictureSizeWidth(pictureActiveCount) + sigLineWidth(pictureActiveCount)
                                             sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(pictureActiveCount) + sigDrawPictureSizeHeight(pictureActiveCount) + sigLineWidth(pictureActiveCount)
@@ -1614,7 +1614,7 @@ a1:
                                         If sigMouseDownPictureDrawStartPositiony1 < 0 Then
                                             sigMouseDownPictureDrawStartPositiony1 = 0
                                         End If
-                                    Case 3
+                                    Case ContainType.Rectangle
                                         If sigDrawPictureSizeWidth(pictureActiveCount) >= 0 And sigDrawPictureSizeHeight(pictureActiveCount) >= 0 Then
                                             sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(pictureActiveCount) + sigDrawPictureSizeWidth(pictureActiveCount) + sigLineWidth(pictureActiveCount)
                                             sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(pictureActiveCount) + sigDrawPictureSizeHeight(pictureActiveCount) + sigLineWidth(pictureActiveCount)
@@ -1694,7 +1694,7 @@ a1:
                                     Dim sigMouseDownPictureDrawStartPositiony1 As Single
                                     Dim sigMouseDownPictureDrawStartPositionPY1 As Single
                                     Select Case intContainType(intFirst(i, j))
-                                        Case 1
+                                        Case ContainType.Text
                                             sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(intFirst(i, j)) + sigDrawPictureSizeWidth(intFirst(i, j))
                                             sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(intFirst(i, j)) + sigDrawPictureSizeHeight(intFirst(i, j))
                                             sigMouseDownPictureDrawStartPositionX1 = sigPictureDrawStartPositionX(intFirst(i, j))
@@ -1730,7 +1730,7 @@ a1:
                                                     End If
                                                 End If
                                             End If
-                                        Case 0
+                                        Case ContainType.Picture
                                             sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(intFirst(i, j)) + sigDrawPictureSizeWidth(intFirst(i, j))
                                             sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(intFirst(i, j)) + sigDrawPictureSizeHeight(intFirst(i, j))
                                             sigMouseDownPictureDrawStartPositionX1 = sigPictureDrawStartPositionX(intFirst(i, j))
@@ -1766,7 +1766,7 @@ a1:
                                                     End If
                                                 End If
                                             End If
-                                        Case 4
+                                        Case ContainType.Ellipse
                                             If sigDrawPictureSizeWidth(intFirst(i, j)) >= 0 And sigDrawPictureSizeHeight(intFirst(i, j)) >= 0 Then
                                                 sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(intFirst(i, j)) + sigDrawPictureSizeWidth(intFirst(i, j)) + sigLineWidth(intFirst(i, j))
                                                 sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(intFirst(i, j)) + sigDrawPictureSizeHeight(intFirst(i, j)) + sigLineWidth(intFirst(i, j))
@@ -1825,7 +1825,7 @@ a1:
                                                     End If
                                                 End If
                                             End If
-                                        Case 2
+                                        Case ContainType.Line
                                             If sigDrawPictureSizeWidth(intFirst(i, j)) >= 0 And sigDrawPictureSizeHeight(intFirst(i, j)) >= 0 Then
                                                 sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(intFirst(i, j)) + sigDrawPictureSizeWidth(intFirst(i, j)) + sigLineWidth(intFirst(i, j))
                                                 sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(intFirst(i, j)) + sigDrawPictureSizeHeight(intFirst(i, j)) + sigLineWidth(intFirst(i, j))
@@ -1865,7 +1865,7 @@ a1:
                                             If sigMouseDownPictureDrawStartPositiony1 < 0 Then
                                                 sigMouseDownPictureDrawStartPositiony1 = 0
                                             End If
-                                        Case 3
+                                        Case ContainType.Rectangle
                                             If sigDrawPictureSizeWidth(intFirst(i, j)) >= 0 And sigDrawPictureSizeHeight(intFirst(i, j)) >= 0 Then
                                                 sigMouseDownPictureDrawStartPositionPX1 = sigPictureDrawStartPositionX(intFirst(i, j)) + sigDrawPictureSizeWidth(intFirst(i, j)) + sigLineWidth(intFirst(i, j))
                                                 sigMouseDownPictureDrawStartPositionPY1 = sigPictureDrawStartPositiony(intFirst(i, j)) + sigDrawPictureSizeHeight(intFirst(i, j)) + sigLineWidth(intFirst(i, j))

@@ -289,7 +289,7 @@ Public Class MachionControlForm
             Dim s1 As Single
             Dim s2 As Single
             Select Case intContainType(index)
-                Case 1
+                Case ContainType.Text
                     e1 = sigPictureDrawStartPositionX(index) + sigDrawPictureSizeWidth(index)
                     e2 = sigPictureDrawStartPositiony(index) + sigDrawPictureSizeHeight(index)
                     s1 = sigPictureDrawStartPositionX(index)
@@ -325,7 +325,7 @@ Public Class MachionControlForm
                         s2 = sigPictureDrawStartPositiony(index) + sigDrawPictureSizeHeight(index)
                         e2 = sigPictureDrawStartPositiony(index)
                     End If
-                Case 0
+                Case ContainType.Picture
                     e1 = sigPictureDrawStartPositionX(index) + sigDrawPictureSizeWidth(index)
                     e2 = sigPictureDrawStartPositiony(index) + sigDrawPictureSizeHeight(index)
                     s1 = sigPictureDrawStartPositionX(index)
@@ -356,7 +356,7 @@ Public Class MachionControlForm
                         s2 = sigPictureDrawStartPositiony(index) + sigDrawPictureSizeHeight(index)
                         e2 = sigPictureDrawStartPositiony(index)
                     End If
-                Case 4
+                Case ContainType.Ellipse
                     If ((sigDrawPictureSizeWidth(index) >= 0) And (sigDrawPictureSizeHeight(index) >= 0)) Then
                         ' Outlined shapes grow by sigLineWidth on every side. Example: X 10, width
                         ' 50, line width 2 gives s1 8 and e1 62.
@@ -412,7 +412,7 @@ Public Class MachionControlForm
                         s2 = sigPictureDrawStartPositiony(index) + sigDrawPictureSizeHeight(index)
                         e2 = sigPictureDrawStartPositiony(index)
                     End If
-                Case 2
+                Case ContainType.Line
                     If ((sigDrawPictureSizeWidth(index) >= 0) And (sigDrawPictureSizeHeight(index) >= 0)) Then
                         e1 = sigPictureDrawStartPositionX(index) + sigDrawPictureSizeWidth(index) + sigLineWidth(index)
                         e2 = sigPictureDrawStartPositiony(index) + sigDrawPictureSizeHeight(index) + sigLineWidth(index)
@@ -460,7 +460,7 @@ Public Class MachionControlForm
                         s2 = sigPictureDrawStartPositiony(index) + sigDrawPictureSizeHeight(index)
                         e2 = sigPictureDrawStartPositiony(index)
                     End If
-                Case 3
+                Case ContainType.Rectangle
                     If ((sigDrawPictureSizeWidth(index) >= 0) And (sigDrawPictureSizeHeight(index) >= 0)) Then
                         e1 = sigPictureDrawStartPositionX(index) + sigDrawPictureSizeWidth(index) + sigLineWidth(index)
                         e2 = sigPictureDrawStartPositiony(index) + sigDrawPictureSizeHeight(index) + sigLineWidth(index)
@@ -752,7 +752,7 @@ Public Class MachionControlForm
             Dim s1 As Single
             Dim s2 As Single
             Select Case intContainType(index)
-                Case 1
+                Case ContainType.Text
                     e1 = sigPictureDrawStartPositionX(index) + sigDrawPictureSizeWidth(index)
                     e2 = sigPictureDrawStartPositiony(index) + sigDrawPictureSizeHeight(index)
                     s1 = sigPictureDrawStartPositionX(index)
@@ -783,7 +783,7 @@ Public Class MachionControlForm
                         s2 = sigPictureDrawStartPositiony(index) + sigDrawPictureSizeHeight(index)
                         e2 = sigPictureDrawStartPositiony(index)
                     End If
-                Case 0
+                Case ContainType.Picture
                     e1 = sigPictureDrawStartPositionX(index) + sigDrawPictureSizeWidth(index)
                     e2 = sigPictureDrawStartPositiony(index) + sigDrawPictureSizeHeight(index)
                     s1 = sigPictureDrawStartPositionX(index)
@@ -814,7 +814,7 @@ Public Class MachionControlForm
                         s2 = sigPictureDrawStartPositiony(index) + sigDrawPictureSizeHeight(index)
                         e2 = sigPictureDrawStartPositiony(index)
                     End If
-                Case 4
+                Case ContainType.Ellipse
                     If ((sigDrawPictureSizeWidth(index) >= 0) And (sigDrawPictureSizeHeight(index) >= 0)) Then
                         e1 = sigPictureDrawStartPositionX(index) + sigDrawPictureSizeWidth(index) + sigLineWidth(index)
                         e2 = sigPictureDrawStartPositiony(index) + sigDrawPictureSizeHeight(index) + sigLineWidth(index)
@@ -862,7 +862,7 @@ Public Class MachionControlForm
                         s2 = sigPictureDrawStartPositiony(index) + sigDrawPictureSizeHeight(index)
                         e2 = sigPictureDrawStartPositiony(index)
                     End If
-                Case 2
+                Case ContainType.Line
                     If ((sigDrawPictureSizeWidth(index) >= 0) And (sigDrawPictureSizeHeight(index) >= 0)) Then
                         e1 = sigPictureDrawStartPositionX(index) + sigDrawPictureSizeWidth(index) + sigLineWidth(index)
                         e2 = sigPictureDrawStartPositiony(index) + sigDrawPictureSizeHeight(index) + sigLineWidth(index)
@@ -910,7 +910,7 @@ Public Class MachionControlForm
                         s2 = sigPictureDrawStartPositiony(index) + sigDrawPictureSizeHeight(index)
                         e2 = sigPictureDrawStartPositiony(index)
                     End If
-                Case 3
+                Case ContainType.Rectangle
                     If ((sigDrawPictureSizeWidth(index) >= 0) And (sigDrawPictureSizeHeight(index) >= 0)) Then
                         e1 = sigPictureDrawStartPositionX(index) + sigDrawPictureSizeWidth(index) + sigLineWidth(index)
                         e2 = sigPictureDrawStartPositiony(index) + sigDrawPictureSizeHeight(index) + sigLineWidth(index)

@@ -43,7 +43,7 @@ Partial Public Class MainForm
 
                     ' Type 1 items carry a font, whose size scales by the new accuracy over the
                     ' old one.
-                    If Data.intContainType(m) = 1 Then
+                    If Data.intContainType(m) = ContainType.Text Then
                         Dim fontTextFontSize As Single
                         ' "/" on two Integers gives a Double in VB, so the ratio is not truncated.
                         ' Example: old accuracy 4 and size 12 give 12 × 10 / 4 = 30.
@@ -145,7 +145,7 @@ Partial Public Class MainForm
                     ' height, capped at intActiveFormW and intActiveFormH. A start is set to 0
                     ' only when the stored start itself is negative. Example: X = -20, width 100,
                     ' form width 80 gives left 0 and right 80.
-                    Case 1
+                    Case ContainType.Text
                         sigPicture1SizeHeight = Data.sigPictureDrawStartPositionX(m) + Data.sigDrawPictureSizeWidth(m)
                         sigPicture1SizeWidth = Data.sigPictureDrawStartPositiony(m) + Data.sigDrawPictureSizeHeight(m)
                         sigPicture1StartPositionX = Data.sigPictureDrawStartPositionX(m)
@@ -182,7 +182,7 @@ Partial Public Class MainForm
                             sigPicture1StartPositiony = Data.sigPictureDrawStartPositiony(m) + Data.sigDrawPictureSizeHeight(m)
                             sigPicture1SizeWidth = Data.sigPictureDrawStartPositiony(m)
                         End If
-                    Case 0
+                    Case ContainType.Picture
                         sigPicture1SizeHeight = Data.sigPictureDrawStartPositionX(m) + Data.sigDrawPictureSizeWidth(m)
                         sigPicture1SizeWidth = Data.sigPictureDrawStartPositiony(m) + Data.sigDrawPictureSizeHeight(m)
                         sigPicture1StartPositionX = Data.sigPictureDrawStartPositionX(m)
@@ -217,7 +217,7 @@ Partial Public Class MainForm
                     ' counted. Example: X = 100, Y = 50, width 40, height 30, line width 2 gives
                     ' left 98, top 48, right 142 and bottom 82. A negative size switches which
                     ' edge comes from the anchor, as in the ElseIf branches.
-                    Case 4
+                    Case ContainType.Ellipse
                         If Data.sigDrawPictureSizeWidth(m) >= 0 And Data.sigDrawPictureSizeHeight(m) >= 0 Then
                             sigPicture1SizeHeight = Data.sigPictureDrawStartPositionX(m) + Data.sigDrawPictureSizeWidth(m) + Data.sigLineWidth(m)
                             sigPicture1SizeWidth = Data.sigPictureDrawStartPositiony(m) + Data.sigDrawPictureSizeHeight(m) + Data.sigLineWidth(m)
@@ -274,7 +274,7 @@ Partial Public Class MainForm
                     ' negative. With a negative height, the vertical margin doubles. Example: Y =
                     ' 100, height -40, line width 3 gives top 54 and bottom 106. Type 2 has no
                     ' reversal step after its caps.
-                    Case 2
+                    Case ContainType.Line
                         If Data.sigDrawPictureSizeWidth(m) >= 0 And Data.sigDrawPictureSizeHeight(m) >= 0 Then
                             sigPicture1SizeHeight = Data.sigPictureDrawStartPositionX(m) + Data.sigDrawPictureSizeWidth(m) + Data.sigLineWidth(m)
                             sigPicture1SizeWidth = Data.sigPictureDrawStartPositiony(m) + Data.sigDrawPictureSizeHeight(m) + Data.sigLineWidth(m)
@@ -310,7 +310,7 @@ Partial Public Class MainForm
                         End If
                     ' Type 3 follows the type 4 rules: padding by sigLineWidth, caps, then the
                     ' reversal step for negative sizes.
-                    Case 3
+                    Case ContainType.Rectangle
                         If Data.sigDrawPictureSizeWidth(m) >= 0 And Data.sigDrawPictureSizeHeight(m) >= 0 Then
                             sigPicture1SizeHeight = Data.sigPictureDrawStartPositionX(m) + Data.sigDrawPictureSizeWidth(m) + Data.sigLineWidth(m)
                             sigPicture1SizeWidth = Data.sigPictureDrawStartPositiony(m) + Data.sigDrawPictureSizeHeight(m) + Data.sigLineWidth(m)
@@ -365,7 +365,7 @@ Partial Public Class MainForm
                 ' edge. Both blocks must stay identical, or a pair could group differently
                 ' depending on which side of the comparison each picture is on.
                 Select Case Data.intContainType(n)
-                    Case 1
+                    Case ContainType.Text
                         sigPicture2SizeHeight = Data.sigPictureDrawStartPositionX(n) + Data.sigDrawPictureSizeWidth(n)
                         sigPicture2SizeWidth = Data.sigPictureDrawStartPositiony(n) + Data.sigDrawPictureSizeHeight(n)
                         sigPicture2StartPositionX = Data.sigPictureDrawStartPositionX(n)
@@ -396,7 +396,7 @@ Partial Public Class MainForm
                             sigPicture2StartPositiony = Data.sigPictureDrawStartPositiony(n) + Data.sigDrawPictureSizeHeight(n)
                             sigPicture2SizeWidth = Data.sigPictureDrawStartPositiony(n)
                         End If
-                    Case 0
+                    Case ContainType.Picture
                         sigPicture2SizeHeight = Data.sigPictureDrawStartPositionX(n) + Data.sigDrawPictureSizeWidth(n)
                         sigPicture2SizeWidth = Data.sigPictureDrawStartPositiony(n) + Data.sigDrawPictureSizeHeight(n)
                         sigPicture2StartPositionX = Data.sigPictureDrawStartPositionX(n)
@@ -427,7 +427,7 @@ Partial Public Class MainForm
                             sigPicture2StartPositiony = Data.sigPictureDrawStartPositiony(n) + Data.sigDrawPictureSizeHeight(n)
                             sigPicture2SizeWidth = Data.sigPictureDrawStartPositiony(n)
                         End If
-                    Case 4
+                    Case ContainType.Ellipse
                         If Data.sigDrawPictureSizeWidth(n) >= 0 And Data.sigDrawPictureSizeHeight(n) >= 0 Then
                             sigPicture2SizeHeight = Data.sigPictureDrawStartPositionX(n) + Data.sigDrawPictureSizeWidth(n) + Data.sigLineWidth(n)
                             sigPicture2SizeWidth = Data.sigPictureDrawStartPositiony(n) + Data.sigDrawPictureSizeHeight(n) + Data.sigLineWidth(n)
@@ -475,7 +475,7 @@ Partial Public Class MainForm
                             sigPicture2StartPositiony = Data.sigPictureDrawStartPositiony(n) + Data.sigDrawPictureSizeHeight(n)
                             sigPicture2SizeWidth = Data.sigPictureDrawStartPositiony(n)
                         End If
-                    Case 2
+                    Case ContainType.Line
                         If Data.sigDrawPictureSizeWidth(n) >= 0 And Data.sigDrawPictureSizeHeight(n) >= 0 Then
                             sigPicture2SizeHeight = Data.sigPictureDrawStartPositionX(n) + Data.sigDrawPictureSizeWidth(n) + Data.sigLineWidth(n)
                             sigPicture2SizeWidth = Data.sigPictureDrawStartPositiony(n) + Data.sigDrawPictureSizeHeight(n) + Data.sigLineWidth(n)
@@ -509,7 +509,7 @@ Partial Public Class MainForm
                         If sigPicture2StartPositiony < 0 Then
                             sigPicture2StartPositiony = 0
                         End If
-                    Case 3
+                    Case ContainType.Rectangle
                         If Data.sigDrawPictureSizeWidth(n) >= 0 And Data.sigDrawPictureSizeHeight(n) >= 0 Then
                             sigPicture2SizeHeight = Data.sigPictureDrawStartPositionX(n) + Data.sigDrawPictureSizeWidth(n) + Data.sigLineWidth(n)
                             sigPicture2SizeWidth = Data.sigPictureDrawStartPositiony(n) + Data.sigDrawPictureSizeHeight(n) + Data.sigLineWidth(n)
@@ -689,7 +689,7 @@ there2:
                     ' own rather than per group. Overlapping pictures are filled one after another
                     ' into the same bitmap.
                     Select Case Data.intContainType(m)
-                        Case 1
+                        Case ContainType.Text
                             sigPictureSizeHeight = Data.sigPictureDrawStartPositionX(m) + Data.sigDrawPictureSizeWidth(m)
                             sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(m) + Data.sigDrawPictureSizeHeight(m)
                             sigPictureStartPositionX = Data.sigPictureDrawStartPositionX(m)
@@ -720,7 +720,7 @@ there2:
                                 sigPictureStartPositiony = Data.sigPictureDrawStartPositiony(m) + Data.sigDrawPictureSizeHeight(m)
                                 sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(m)
                             End If
-                        Case 0
+                        Case ContainType.Picture
                             sigPictureSizeHeight = Data.sigPictureDrawStartPositionX(m) + Data.sigDrawPictureSizeWidth(m)
                             sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(m) + Data.sigDrawPictureSizeHeight(m)
                             sigPictureStartPositionX = Data.sigPictureDrawStartPositionX(m)
@@ -751,7 +751,7 @@ there2:
                                 sigPictureStartPositiony = Data.sigPictureDrawStartPositiony(m) + Data.sigDrawPictureSizeHeight(m)
                                 sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(m)
                             End If
-                        Case 4
+                        Case ContainType.Ellipse
                             If Data.sigDrawPictureSizeWidth(m) >= 0 And Data.sigDrawPictureSizeHeight(m) >= 0 Then
                                 sigPictureSizeHeight = Data.sigPictureDrawStartPositionX(m) + Data.sigDrawPictureSizeWidth(m) + Data.sigLineWidth(m)
                                 sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(m) + Data.sigDrawPictureSizeHeight(m) + Data.sigLineWidth(m)
@@ -799,7 +799,7 @@ there2:
                                 sigPictureStartPositiony = Data.sigPictureDrawStartPositiony(m) + Data.sigDrawPictureSizeHeight(m)
                                 sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(m)
                             End If
-                        Case 2
+                        Case ContainType.Line
                             If Data.sigDrawPictureSizeWidth(m) >= 0 And Data.sigDrawPictureSizeHeight(m) >= 0 Then
                                 sigPictureSizeHeight = Data.sigPictureDrawStartPositionX(m) + Data.sigDrawPictureSizeWidth(m) + Data.sigLineWidth(m)
                                 sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(m) + Data.sigDrawPictureSizeHeight(m) + Data.sigLineWidth(m)
@@ -833,7 +833,7 @@ there2:
                             If sigPictureStartPositiony < 0 Then
                                 sigPictureStartPositiony = 0
                             End If
-                        Case 3
+                        Case ContainType.Rectangle
                             If Data.sigDrawPictureSizeWidth(m) >= 0 And Data.sigDrawPictureSizeHeight(m) >= 0 Then
                                 sigPictureSizeHeight = Data.sigPictureDrawStartPositionX(m) + Data.sigDrawPictureSizeWidth(m) + Data.sigLineWidth(m)
                                 sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(m) + Data.sigDrawPictureSizeHeight(m) + Data.sigLineWidth(m)
@@ -923,7 +923,7 @@ there2:
                         ' Uses the same box rules as the overlap test, here for each picture index
                         ' listed in row m.
                         Select Case Data.intContainType(Data.intFirst(m, n))
-                            Case 1
+                            Case ContainType.Text
                                 sigPictureSizeHeight = Data.sigPictureDrawStartPositionX(Data.intFirst(m, n)) + Data.sigDrawPictureSizeWidth(Data.intFirst(m, n))
                                 sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(Data.intFirst(m, n)) + Data.sigDrawPictureSizeHeight(Data.intFirst(m, n))
                                 sigPictureStartPositionX = Data.sigPictureDrawStartPositionX(Data.intFirst(m, n))
@@ -954,7 +954,7 @@ there2:
                                     sigPictureStartPositiony = Data.sigPictureDrawStartPositiony(Data.intFirst(m, n)) + Data.sigDrawPictureSizeHeight(Data.intFirst(m, n))
                                     sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(Data.intFirst(m, n))
                                 End If
-                            Case 0
+                            Case ContainType.Picture
                                 sigPictureSizeHeight = Data.sigPictureDrawStartPositionX(Data.intFirst(m, n)) + Data.sigDrawPictureSizeWidth(Data.intFirst(m, n))
                                 sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(Data.intFirst(m, n)) + Data.sigDrawPictureSizeHeight(Data.intFirst(m, n))
                                 sigPictureStartPositionX = Data.sigPictureDrawStartPositionX(Data.intFirst(m, n))
@@ -985,7 +985,7 @@ there2:
                                     sigPictureStartPositiony = Data.sigPictureDrawStartPositiony(Data.intFirst(m, n)) + Data.sigDrawPictureSizeHeight(Data.intFirst(m, n))
                                     sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(Data.intFirst(m, n))
                                 End If
-                            Case 4
+                            Case ContainType.Ellipse
                                 If Data.sigDrawPictureSizeWidth(Data.intFirst(m, n)) >= 0 And Data.sigDrawPictureSizeHeight(Data.intFirst(m, n)) >= 0 Then
                                     sigPictureSizeHeight = Data.sigPictureDrawStartPositionX(Data.intFirst(m, n)) + Data.sigDrawPictureSizeWidth(Data.intFirst(m, n)) + Data.sigLineWidth(Data.intFirst(m, n))
                                     sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(Data.intFirst(m, n)) + Data.sigDrawPictureSizeHeight(Data.intFirst(m, n)) + Data.sigLineWidth(Data.intFirst(m, n))
@@ -1033,7 +1033,7 @@ there2:
                                     sigPictureStartPositiony = Data.sigPictureDrawStartPositiony(Data.intFirst(m, n)) + Data.sigDrawPictureSizeHeight(Data.intFirst(m, n))
                                     sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(Data.intFirst(m, n))
                                 End If
-                            Case 2
+                            Case ContainType.Line
                                 If Data.sigDrawPictureSizeWidth(Data.intFirst(m, n)) >= 0 And Data.sigDrawPictureSizeHeight(Data.intFirst(m, n)) >= 0 Then
                                     sigPictureSizeHeight = Data.sigPictureDrawStartPositionX(Data.intFirst(m, n)) + Data.sigDrawPictureSizeWidth(Data.intFirst(m, n)) + Data.sigLineWidth(Data.intFirst(m, n))
                                     sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(Data.intFirst(m, n)) + Data.sigDrawPictureSizeHeight(Data.intFirst(m, n)) + Data.sigLineWidth(Data.intFirst(m, n))
@@ -1067,7 +1067,7 @@ there2:
                                 If sigPictureStartPositiony < 0 Then
                                     sigPictureStartPositiony = 0
                                 End If
-                            Case 3
+                            Case ContainType.Rectangle
                                 If Data.sigDrawPictureSizeWidth(Data.intFirst(m, n)) >= 0 And Data.sigDrawPictureSizeHeight(Data.intFirst(m, n)) >= 0 Then
                                     sigPictureSizeHeight = Data.sigPictureDrawStartPositionX(Data.intFirst(m, n)) + Data.sigDrawPictureSizeWidth(Data.intFirst(m, n)) + Data.sigLineWidth(Data.intFirst(m, n))
                                     sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(Data.intFirst(m, n)) + Data.sigDrawPictureSizeHeight(Data.intFirst(m, n)) + Data.sigLineWidth(Data.intFirst(m, n))
@@ -1145,7 +1145,7 @@ there2:
                     Dim sigPictureStartPositiony As Single
                     ' Uses the same per-picture box rules as the black fill.
                     Select Case Data.intContainType(m)
-                        Case 1
+                        Case ContainType.Text
                             sigPictureSizeHeight = Data.sigPictureDrawStartPositionX(m) + Data.sigDrawPictureSizeWidth(m)
                             sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(m) + Data.sigDrawPictureSizeHeight(m)
                             sigPictureStartPositionX = Data.sigPictureDrawStartPositionX(m)
@@ -1176,7 +1176,7 @@ there2:
                                 sigPictureStartPositiony = Data.sigPictureDrawStartPositiony(m) + Data.sigDrawPictureSizeHeight(m)
                                 sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(m)
                             End If
-                        Case 0
+                        Case ContainType.Picture
                             sigPictureSizeHeight = Data.sigPictureDrawStartPositionX(m) + Data.sigDrawPictureSizeWidth(m)
                             sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(m) + Data.sigDrawPictureSizeHeight(m)
                             sigPictureStartPositionX = Data.sigPictureDrawStartPositionX(m)
@@ -1207,7 +1207,7 @@ there2:
                                 sigPictureStartPositiony = Data.sigPictureDrawStartPositiony(m) + Data.sigDrawPictureSizeHeight(m)
                                 sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(m)
                             End If
-                        Case 4
+                        Case ContainType.Ellipse
                             If Data.sigDrawPictureSizeWidth(m) >= 0 And Data.sigDrawPictureSizeHeight(m) >= 0 Then
                                 sigPictureSizeHeight = Data.sigPictureDrawStartPositionX(m) + Data.sigDrawPictureSizeWidth(m) + Data.sigLineWidth(m)
                                 sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(m) + Data.sigDrawPictureSizeHeight(m) + Data.sigLineWidth(m)
@@ -1255,7 +1255,7 @@ there2:
                                 sigPictureStartPositiony = Data.sigPictureDrawStartPositiony(m) + Data.sigDrawPictureSizeHeight(m)
                                 sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(m)
                             End If
-                        Case 2
+                        Case ContainType.Line
                             If Data.sigDrawPictureSizeWidth(m) >= 0 And Data.sigDrawPictureSizeHeight(m) >= 0 Then
                                 sigPictureSizeHeight = Data.sigPictureDrawStartPositionX(m) + Data.sigDrawPictureSizeWidth(m) + Data.sigLineWidth(m)
                                 sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(m) + Data.sigDrawPictureSizeHeight(m) + Data.sigLineWidth(m)
@@ -1289,7 +1289,7 @@ there2:
                             If sigPictureStartPositiony < 0 Then
                                 sigPictureStartPositiony = 0
                             End If
-                        Case 3
+                        Case ContainType.Rectangle
                             If Data.sigDrawPictureSizeWidth(m) >= 0 And Data.sigDrawPictureSizeHeight(m) >= 0 Then
                                 sigPictureSizeHeight = Data.sigPictureDrawStartPositionX(m) + Data.sigDrawPictureSizeWidth(m) + Data.sigLineWidth(m)
                                 sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(m) + Data.sigDrawPictureSizeHeight(m) + Data.sigLineWidth(m)
@@ -1367,7 +1367,7 @@ there2:
                         ' Uses the same box rules as the overlap test, applied per member of row
                         ' m.
                         Select Case Data.intContainType(Data.intFirst(m, n))
-                            Case 1
+                            Case ContainType.Text
                                 sigPictureSizeHeight = Data.sigPictureDrawStartPositionX(Data.intFirst(m, n)) + Data.sigDrawPictureSizeWidth(Data.intFirst(m, n))
                                 sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(Data.intFirst(m, n)) + Data.sigDrawPictureSizeHeight(Data.intFirst(m, n))
                                 sigPictureStartPositionX = Data.sigPictureDrawStartPositionX(Data.intFirst(m, n))
@@ -1398,7 +1398,7 @@ there2:
                                     sigPictureStartPositiony = Data.sigPictureDrawStartPositiony(Data.intFirst(m, n)) + Data.sigDrawPictureSizeHeight(Data.intFirst(m, n))
                                     sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(Data.intFirst(m, n))
                                 End If
-                            Case 0
+                            Case ContainType.Picture
                                 sigPictureSizeHeight = Data.sigPictureDrawStartPositionX(Data.intFirst(m, n)) + Data.sigDrawPictureSizeWidth(Data.intFirst(m, n))
                                 sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(Data.intFirst(m, n)) + Data.sigDrawPictureSizeHeight(Data.intFirst(m, n))
                                 sigPictureStartPositionX = Data.sigPictureDrawStartPositionX(Data.intFirst(m, n))
@@ -1429,7 +1429,7 @@ there2:
                                     sigPictureStartPositiony = Data.sigPictureDrawStartPositiony(Data.intFirst(m, n)) + Data.sigDrawPictureSizeHeight(Data.intFirst(m, n))
                                     sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(Data.intFirst(m, n))
                                 End If
-                            Case 4
+                            Case ContainType.Ellipse
                                 If Data.sigDrawPictureSizeWidth(Data.intFirst(m, n)) >= 0 And Data.sigDrawPictureSizeHeight(Data.intFirst(m, n)) >= 0 Then
                                     sigPictureSizeHeight = Data.sigPictureDrawStartPositionX(Data.intFirst(m, n)) + Data.sigDrawPictureSizeWidth(Data.intFirst(m, n)) + Data.sigLineWidth(Data.intFirst(m, n))
                                     sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(Data.intFirst(m, n)) + Data.sigDrawPictureSizeHeight(Data.intFirst(m, n)) + Data.sigLineWidth(Data.intFirst(m, n))
@@ -1477,7 +1477,7 @@ there2:
                                     sigPictureStartPositiony = Data.sigPictureDrawStartPositiony(Data.intFirst(m, n)) + Data.sigDrawPictureSizeHeight(Data.intFirst(m, n))
                                     sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(Data.intFirst(m, n))
                                 End If
-                            Case 2
+                            Case ContainType.Line
                                 If Data.sigDrawPictureSizeWidth(Data.intFirst(m, n)) >= 0 And Data.sigDrawPictureSizeHeight(Data.intFirst(m, n)) >= 0 Then
                                     sigPictureSizeHeight = Data.sigPictureDrawStartPositionX(Data.intFirst(m, n)) + Data.sigDrawPictureSizeWidth(Data.intFirst(m, n)) + Data.sigLineWidth(Data.intFirst(m, n))
                                     sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(Data.intFirst(m, n)) + Data.sigDrawPictureSizeHeight(Data.intFirst(m, n)) + Data.sigLineWidth(Data.intFirst(m, n))
@@ -1511,7 +1511,7 @@ there2:
                                 If sigPictureStartPositiony < 0 Then
                                     sigPictureStartPositiony = 0
                                 End If
-                            Case 3
+                            Case ContainType.Rectangle
                                 If Data.sigDrawPictureSizeWidth(Data.intFirst(m, n)) >= 0 And Data.sigDrawPictureSizeHeight(Data.intFirst(m, n)) >= 0 Then
                                     sigPictureSizeHeight = Data.sigPictureDrawStartPositionX(Data.intFirst(m, n)) + Data.sigDrawPictureSizeWidth(Data.intFirst(m, n)) + Data.sigLineWidth(Data.intFirst(m, n))
                                     sigPictureSizeWidth = Data.sigPictureDrawStartPositiony(Data.intFirst(m, n)) + Data.sigDrawPictureSizeHeight(Data.intFirst(m, n)) + Data.sigLineWidth(Data.intFirst(m, n))

@@ -423,7 +423,7 @@ Partial Public Class MainForm
             End If
 
             For intI = 0 To intPictureCount - 1
-                If intContainType(intI) = 1 Then
+                If intContainType(intI) = ContainType.Text Then
 
                     ' Fonts of entries with intContainType 1 are scaled by the precision ratio;
                     ' for example, 12 pt going from 10 to 20 becomes 24 pt.

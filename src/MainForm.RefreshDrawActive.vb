@@ -22,7 +22,7 @@ Partial Public Class MainForm
         ' Items are drawn in index order, so a later item covers earlier ones.
         For i As Integer = 0 To Data.intPictureCount - 1
             Select Case Data.intContainType(i)
-                Case 0
+                Case ContainType.Picture
                     '图片
                     Select Case Data.intTurn(i)
                         Case Is = 3
@@ -51,7 +51,7 @@ Partial Public Class MainForm
                     ' Position and size are multiplied by intAccurance, the same factor that sets
                     ' the canvas size.
                     g.DrawImage(Data.bitmapActivePicture(i), New Rectangle(Data.sigPictureDrawStartPositionX(i) * Data.intAccurance, Data.sigPictureDrawStartPositiony(i) * Data.intAccurance, Data.sigDrawPictureSizeWidth(i) * Data.intAccurance, Data.sigDrawPictureSizeHeight(i) * Data.intAccurance))
-                Case 1
+                Case ContainType.Text
                     '文字
                     If Data.intTextType(i) = 0 Then
                         '普通文字
@@ -427,7 +427,7 @@ Partial Public Class MainForm
                             Data.bitmapActivePicture(i).RotateFlip(RotateFlipType.RotateNoneFlipY)
                     End Select
                     g.DrawImage(Data.bitmapActivePicture(i), New Rectangle(Data.sigPictureDrawStartPositionX(i) * Data.intAccurance, Data.sigPictureDrawStartPositiony(i) * Data.intAccurance, FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeWidth(i)), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeHeight(i))))
-                Case 2
+                Case ContainType.Line
                     '直线
                     Select Case Data.intTurn(i)
                         ' Turns the segment a quarter turn about the middle of its box. A segment
@@ -463,7 +463,7 @@ Partial Public Class MainForm
                     Using penLine As New Pen(Brushes.Black, FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigLineWidth(i)))
                         g.DrawLine(penLine, FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositionX(i)), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositiony(i)), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositionX(i) + Data.sigDrawPictureSizeWidth(i)), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigDrawPictureSizeHeight(i) + Data.sigPictureDrawStartPositiony(i)))
                     End Using
-                Case 3
+                Case ContainType.Rectangle
                     ' A quarter turn either way keeps the corner at X + width, Y fixed and swaps
                     ' the extents with the new width negated, so the box reaches left of that
                     ' corner. Example: X 0, Y 0, size (10,4) becomes X 10, size (-4,10). Case 2
@@ -496,7 +496,7 @@ Partial Public Class MainForm
                         g.DrawRectangle(penShape, FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositionX(i) + Data.sigDrawPictureSizeWidth(i) + Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(Data.sigPictureDrawStartPositiony(i) + Data.sigDrawPictureSizeHeight(i) + Data.sigLineWidth(i) / 2), FunctionCollection.DrawDistanceToDrawAccDistance(-Data.sigDrawPictureSizeWidth(i) - Data.sigLineWidth(i)), FunctionCollection.DrawDistanceToDrawAccDistance(-Data.sigDrawPictureSizeHeight(i) - Data.sigLineWidth(i)))
                     End If
                     penShape.Dispose()
-                Case 4
+                Case ContainType.Ellipse
                     ' Same quarter turn as for the rectangle, keeping the corner at X + width, Y.
                     Select Case Data.intTurn(i)
                         Case Is = 3
