@@ -354,7 +354,7 @@ Partial Public Class ActiveForm
         ' skipped for the two firmware builds named here and in draw mode 2. If StartFramLocation
         ' returns False, the option is unchecked.
         If MachionControlForm.rbtnFramLocation.Checked = True And Data.ReadData.strFirmwareVision <> "V1.1.2.201812_release" And Data.ReadData.strFirmwareVision <> "V1.1.3.201812_release" Then
-            If Data.intDrawMode <> 2 Then
+            If Data.intDrawMode <> enumDrawMode.Grbl Then
                 If MachionControlForm.StartFramLocation = True Then
                 Else
                     MachionControlForm.rbtnFramLocation.Checked = False

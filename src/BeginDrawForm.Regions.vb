@@ -734,7 +734,7 @@ break:
         ' FunctionCollection.Gray, and mode 2 does neither here. Only modes 0 and 1 rebuild the
         ' group bounds afterwards.
         Select Case intDrawMode
-            Case 0
+            Case enumDrawMode.Black
                 ' Bitmap is a reference type, so this assignment makes
                 ' bitmapWholeBlackActivePicture point at the same canvas object as
                 ' bitmapWholeDrawPicture, not a copy. While both fields point at it, drawing
@@ -1249,7 +1249,7 @@ break:
                 Next
             ' Mode 1 repeats mode 0 step for step but draws into bitmapWholeGrayActivePicture
             ' through FunctionCollection.Gray. The two blocks have to be changed together.
-            Case 1
+            Case enumDrawMode.Gray
 
                 ' As in mode 0, bitmapWholeGrayActivePicture now points at the canvas object
                 ' itself, not a copy.
@@ -1745,7 +1745,7 @@ break:
                 Next
 
             ' Mode 2 neither draws nor rebuilds the group bounds in this handler.
-            Case 2
+            Case enumDrawMode.Grbl
 
         End Select
 
@@ -1760,7 +1760,7 @@ break:
         ' the width test below subtracts 20 from Me.Width.
         pboxPreview.Location = New Point(10, ToolStrip1.Height * 2 + 10)
         Select Case intDrawMode
-            Case 0
+            Case enumDrawMode.Black
                 ' The tbarBlack slider and its two labels are shown in mode 0 and hidden in modes
                 ' 1 and 2.
                 tbarBlack.Visible = True
@@ -1789,7 +1789,7 @@ break:
                 End If
 
             ' This fits bitmapWholeDrawPicture the same way as mode 0.
-            Case 1
+            Case enumDrawMode.Gray
                 tbarBlack.Visible = False
                 labBlack.Visible = False
                 Label1.Visible = False
@@ -1807,7 +1807,7 @@ break:
                 End If
 
             ' Mode 2 fits bitmapWholeBlackActivePicture instead of bitmapWholeDrawPicture.
-            Case 2
+            Case enumDrawMode.Grbl
                 tbarBlack.Visible = False
                 labBlack.Visible = False
                 Label1.Visible = False

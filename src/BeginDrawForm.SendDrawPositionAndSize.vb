@@ -9,7 +9,7 @@ Partial Public Class BeginDrawForm
         Dim BeginSend As Thread
         '保证计算的得到的终点Y坐标小于图片的实际宽度
         Select Case intDrawMode
-            Case 0
+            Case enumDrawMode.Black
                 ' A scaled end point equal to the image height or width lies one pixel outside the
                 ' image. It is pulled back to the last pixel, e.g. height 1000 gives 999 /
                 ' intAccurance.
@@ -17,7 +17,7 @@ Partial Public Class BeginDrawForm
                 If CInt(intEndPointX(i) * intAccurance) = bitmapWholeBlackActivePicture.Width Then intEndPointX(i) = (bitmapWholeBlackActivePicture.Width - 1) / intAccurance
                 If CInt(intEndPointY(i) * intAccurance) = bitmapWholeBlackPicture.Height Then intEndPointY(i) = (bitmapWholeBlackPicture.Height - 1) / intAccurance
                 If CInt(intEndPointX(i) * intAccurance) = bitmapWholeBlackPicture.Width Then intEndPointX(i) = (bitmapWholeBlackPicture.Width - 1) / intAccurance
-            Case 1
+            Case enumDrawMode.Gray
                 If CInt(intEndPointY(i) * intAccurance) = bitmapWholeGrayActivePicture.Height Then intEndPointY(i) = (bitmapWholeGrayActivePicture.Height - 1) / intAccurance
                 If CInt(intEndPointX(i) * intAccurance) = bitmapWholeGrayActivePicture.Width Then intEndPointX(i) = (bitmapWholeGrayActivePicture.Width - 1) / intAccurance
                 If CInt(intEndPointY(i) * intAccurance) = bitmapWholeGrayPicture.Height Then intEndPointY(i) = (bitmapWholeGrayPicture.Height - 1) / intAccurance

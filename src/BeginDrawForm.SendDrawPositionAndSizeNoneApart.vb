@@ -62,7 +62,7 @@ Partial Public Class BeginDrawForm
             ' The start is seeded with the far corner of the work area and the end with 0, so the
             ' first item replaces both. With no items they stay that way, and the width sent comes
             ' out as 1 - intActiveFormW * intAccurance (the height likewise).
-            Case 0
+            Case enumDrawMode.Black
                 intStartPointXNoneApart = intActiveFormW
                 intStartPointYNoneApart = intActiveFormH
                 intEndPointXNoneApart = 0
@@ -250,7 +250,7 @@ Partial Public Class BeginDrawForm
                 Next
             ' Types 0, 1, 3 and 4 are bounded exactly as in mode 0. Only the bitmaps checked below
             ' differ.
-            Case 1
+            Case enumDrawMode.Gray
                 intStartPointXNoneApart = intActiveFormW
                 intStartPointYNoneApart = intActiveFormH
                 intEndPointXNoneApart = 0
@@ -415,7 +415,7 @@ Partial Public Class BeginDrawForm
                 Next
             ' Mode 2, and any mode not listed, leaves the four box values untouched, so whatever
             ' they held before is what gets sent.
-            Case 2
+            Case enumDrawMode.Grbl
         End Select
         '打印时的最下角标记点
         Select Case intDrawMode
@@ -424,7 +424,7 @@ Partial Public Class BeginDrawForm
             ' scaled pixel. Only an exact match is caught; a larger value is left alone. The
             ' active bitmap is tested first, so the whole-picture test sees the value already
             ' changed by that test.
-            Case 0
+            Case enumDrawMode.Black
                 If CInt(intEndPointYNoneApart * intAccurance) = bitmapWholeBlackActivePicture.Height Then
                     intEndPointYNoneApart = (bitmapWholeBlackActivePicture.Height - 1) / intAccurance
                 End If
@@ -438,7 +438,7 @@ Partial Public Class BeginDrawForm
                     intEndPointXNoneApart = (bitmapWholeBlackPicture.Width - 1) / intAccurance
                 End If
             ' Mode 1 does the same against the gray bitmaps.
-            Case 1
+            Case enumDrawMode.Gray
                 If CInt(intEndPointYNoneApart * intAccurance) = bitmapWholeGrayActivePicture.Height Then
                     intEndPointYNoneApart = (bitmapWholeGrayActivePicture.Height - 1) / intAccurance
                 End If

@@ -35,7 +35,7 @@ Partial Public Class BeginDrawForm
         ' Any Mode other than 0, 1 or 2 sends no data and goes straight to the finish commands
         ' after End Select.
         Select Case Mode
-            Case 0
+            Case enumDrawMode.Black
                 ' Drawing through CreateGraphics is not kept by pboxPreview. A repaint of the
                 ' control clears it until the next DrawImage call here.
                 Dim grp As Graphics = pboxPreview.CreateGraphics()
@@ -438,7 +438,7 @@ Partial Public Class BeginDrawForm
             ' Gray mode uses the same setup, region loop, zigzag and packing as mode 0, over a
             ' clone of Data.bitmapWholeGrayActivePicture. Unlike mode 0, it has no StopDraw
             ' check after each row pair.
-            Case 1
+            Case enumDrawMode.Gray
                 Dim grp As Graphics = pboxPreview.CreateGraphics()
 
                 If SendStartSendData() = False Then
@@ -751,7 +751,7 @@ Partial Public Class BeginDrawForm
             ' G-code mode. The result of SendStartSendData is not checked here, unlike modes 0
             ' and 1, and no DPI is sent. grp is not created until after the setup sends, so
             ' these failure paths have nothing to dispose.
-            Case 2
+            Case enumDrawMode.Grbl
                 RefreshPreview()
                 SendStartSendData()
 

@@ -38,7 +38,7 @@ Partial Module FunctionCollection
                 Dim W As Integer
                 W = 128
                 H = 128
-                If intDrawMode = 2 Then
+                If intDrawMode = enumDrawMode.Grbl Then
                     If bitmapWholeBlackActivePicture.Width > bitmapWholeBlackActivePicture.Height Then
                         ' For a wide source, the width maps to 128 and the height scales by the
                         ' same factor. Assigning to Integer rounds the results. Example: 500×300
@@ -167,12 +167,12 @@ Partial Module FunctionCollection
                         G.Dispose()
                         bitmapWhole.Dispose()
                         Select Case intDrawMode
-                            Case 0
+                            Case enumDrawMode.Black
                                 ' Black and Gray take the height before the width, the same order
                                 ' as the region calls further down. Here they run over the whole
                                 ' 128×128 preview, margins included.
                                 bitmapTemp = Black(bitmapTemp, 0, 0, bitmapTemp.Height, bitmapTemp.Width)
-                            Case 1
+                            Case enumDrawMode.Gray
                                 bitmapTemp = Gray(bitmapTemp, 0, 0, bitmapTemp.Height, bitmapTemp.Width)
                         End Select
                         Dim i As Integer
@@ -222,9 +222,9 @@ Partial Module FunctionCollection
                         G.Dispose()
                         bitmapWhole.Dispose()
                         Select Case intDrawMode
-                            Case 0
+                            Case enumDrawMode.Black
                                 bitmapTemp = Black(bitmapTemp, 0, 0, bitmapTemp.Height, bitmapTemp.Width)
-                            Case 1
+                            Case enumDrawMode.Gray
                                 bitmapTemp = Gray(bitmapTemp, 0, 0, bitmapTemp.Height, bitmapTemp.Width)
                         End Select
                         Dim i As Integer
@@ -915,7 +915,7 @@ ok:
 a1:
                     End While
                     Select Case intDrawMode
-                        Case 0
+                        Case enumDrawMode.Black
                             ' This assignment shares the bitmap object rather than copying it.
                             ' Black is then applied object by object over each box.
                             bitmapWholeBlackActivePicture = bitmapWholeDrawPicture
@@ -1435,7 +1435,7 @@ a1:
                             Next
                         ' These are the same steps as mode 0, with Gray applied to
                         ' bitmapWholeGrayActivePicture instead of Black.
-                        Case 1
+                        Case enumDrawMode.Gray
                             bitmapWholeGrayActivePicture = bitmapWholeDrawPicture
                             For pictureActiveCount = 0 To intPictureCount - 1
                                 Dim sigMouseDownPictureDrawStartPositionX1 As Single
@@ -1941,7 +1941,7 @@ a1:
                             Next
                         ' Mode 2 builds no regions. Its command stream comes from strGRBL further
                         ' down.
-                        Case 2
+                        Case enumDrawMode.Grbl
                     End Select
                     BeginDrawForm.tsbStartDraw.Enabled = True
                 End If
@@ -1956,7 +1956,7 @@ a1:
                 Dim bytLine As Long
                 bytLine = 1
                 Select Case intDrawMode
-                    Case 0
+                    Case enumDrawMode.Black
                         bw.Write(SendSeriesData("S100"))
                         bw.Write(SendSeriesData("F7000"))
                         ' E06,1 is written for every firmware string except the one named here.
@@ -2123,7 +2123,7 @@ a1:
                         bw.Write(SendSeriesData("E24"))
                     ' Mode 1 writes the same header and region stream as mode 0, read from
                     ' bitmapWholeGrayActivePicture.
-                    Case 1
+                    Case enumDrawMode.Gray
                         bw.Write(SendSeriesData("S100"))
                         bw.Write(SendSeriesData("F7000"))
                         If Not ReadData.strFirmwareVision = "V1.1.1.20180822_release" Then
@@ -2251,7 +2251,7 @@ a1:
                         Next
                         bw.Write(SendSeriesData("E22"))
                         bw.Write(SendSeriesData("E24"))
-                    Case 2
+                    Case enumDrawMode.Grbl
                         bw.Write(SendSeriesData("S100"))
                         bw.Write(SendSeriesData("F7000"))
                         If Not ReadData.strFirmwareVision = "V1.1.1.20180822_release" Then
@@ -2299,7 +2299,7 @@ a1:
                 End Select
                 ' A mode 2 file ends after the G-code stream. Only modes 0 and 1 carry the project
                 ' layout.
-                If intDrawMode = 2 Then
+                If intDrawMode = enumDrawMode.Grbl Then
                 Else
                     ' BinaryWriter writes this tag as a length prefix followed by its UTF-8 bytes.
                     ' The layout from here on has no field names or separators. A reader must read

@@ -240,7 +240,7 @@ Public Class MachionControlForm
 
         If rbtnFramLocation.Checked Then
             ' intDrawMode 2 takes the outline from the GRBL values instead of the picture list.
-            If (intDrawMode = 2) Then
+            If (intDrawMode = enumDrawMode.Grbl) Then
                 If StartGRBLFramLocation() Then
                 Else
                     ' Clearing the option here re-enters this handler, which sends E03 after the

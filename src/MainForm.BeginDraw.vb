@@ -676,7 +676,7 @@ there2:
         ' intDrawMode selects the working bitmap: 0 fills the black one and 1 fills the grey one.
         ' Any other value does no fill.
         Select Case Data.intDrawMode
-            Case 0
+            Case enumDrawMode.Black
                 ' Bitmap is a reference type, so the black bitmap and bitmapWholeDrawPicture now
                 ' name the same 500 by 500 object created above.
                 Data.bitmapWholeBlackActivePicture = Data.bitmapWholeDrawPicture
@@ -1134,7 +1134,7 @@ there2:
                 Next
             ' Grey mode repeats the black-mode steps, filling bitmapWholeGrayActivePicture through
             ' Gray.
-            Case 1
+            Case enumDrawMode.Gray
                 ' As in the black case, this makes the grey bitmap the same object as
                 ' bitmapWholeDrawPicture.
                 Data.bitmapWholeGrayActivePicture = Data.bitmapWholeDrawPicture
@@ -1575,7 +1575,7 @@ there2:
                         End If
                     Next
                 Next
-            Case 2
+            Case enumDrawMode.Grbl
 
         End Select
 

@@ -93,7 +93,7 @@ Partial Public Class MainForm
 
             ' With no active design, saving stays possible only in draw mode 2 while BeginDrawForm
             ' is shown.
-            If Data.intDrawMode = 2 And BeginDrawForm.Visible = True Then
+            If Data.intDrawMode = enumDrawMode.Grbl And BeginDrawForm.Visible = True Then
                 tsmSaveFile.Enabled = True
             Else
                 tsmSaveFile.Enabled = False
@@ -124,7 +124,7 @@ Partial Public Class MainForm
         End If
         ' This block runs after the connection block and overrides it. In draw mode 2, begin-draw
         ' is always off and opening an NC file is on, whatever the connection state.
-        If Data.intDrawMode = 2 Then
+        If Data.intDrawMode = enumDrawMode.Grbl Then
             ' In draw mode 2 the frame location can be re-enabled here even with no active design
             ' or no pictures. This happens only when the BeginDrawForm handle exists and the
             ' firmware string is neither of the two listed.

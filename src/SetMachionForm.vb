@@ -3,11 +3,11 @@ Public Class SetMachionForm
     Private Sub SetMachionForm_Load(sender As Object, e As EventArgs) Handles Me.Load
         ' Draw mode codes: 0 black, 1 gray, 2 GRBL. Other values leave the default gray selection.
         Select Case Data.intDrawMode
-            Case 1
+            Case enumDrawMode.Gray
                 rbtnGray.Checked = True
-            Case 0
+            Case enumDrawMode.Black
                 rbtnBlack.Checked = True
-            Case 2
+            Case enumDrawMode.Grbl
                 rbtnGRBL.Checked = True
         End Select
         ' The stored power must parse to 1..100, the track bar range, or setting Value throws.
@@ -61,11 +61,11 @@ Public Class SetMachionForm
     Private Sub btnOk_Click(sender As Object, e As EventArgs) Handles btnOk.Click
         ' If no mode button is checked, the stored mode is kept.
         If rbtnGray.Checked Then
-            Data.intDrawMode = 1
+            Data.intDrawMode = enumDrawMode.Gray
         ElseIf rbtnBlack.Checked Then
-            Data.intDrawMode = 0
+            Data.intDrawMode = enumDrawMode.Black
         ElseIf rbtnGRBL.Checked Then
-            Data.intDrawMode = 2
+            Data.intDrawMode = enumDrawMode.Grbl
         End If
         Dim intLowLightLevel As Integer
         intLowLightLevel = tbarLowLightLevel.Value
