@@ -46,7 +46,7 @@ Partial Public Class BeginDrawForm
                     ' Each abort path resets the status and the buttons and disposes grp
                     ' before SendPictureData.Abort(). Keep that order: if this code runs on
                     ' that thread, nothing after the abort call runs.
-                    Data.intDrawPictureStatue = 1
+                    Data.intDrawPictureStatue = DrawPictureStatue.StopDraw
                     tsbSendOffLineData.Image = New Bitmap(My.Resources.download)
                     tsbStartDraw.Enabled = True
                     grp.Dispose()
@@ -56,7 +56,7 @@ Partial Public Class BeginDrawForm
                 End If
 
                 If Not SendPower() Then
-                    Data.intDrawPictureStatue = 1
+                    Data.intDrawPictureStatue = DrawPictureStatue.StopDraw
                     tsbSendOffLineData.Image = New Bitmap(My.Resources.download)
                     tsbStartDraw.Enabled = True
                     grp.Dispose()
@@ -66,7 +66,7 @@ Partial Public Class BeginDrawForm
                 End If
 
                 If Not SendSpeed() Then
-                    Data.intDrawPictureStatue = 1
+                    Data.intDrawPictureStatue = DrawPictureStatue.StopDraw
                     tsbSendOffLineData.Image = New Bitmap(My.Resources.download)
                     tsbStartDraw.Enabled = True
                     grp.Dispose()
@@ -85,7 +85,7 @@ Partial Public Class BeginDrawForm
                             ' This failure path resets a wider set of controls itself and
                             ' calls MainForm.RefreshButton instead of RefreshButton.
                             tsbPaulse.Enabled = False
-                            Data.intDrawPictureStatue = 1
+                            Data.intDrawPictureStatue = DrawPictureStatue.StopDraw
                             MainForm.RefreshButton()
                             tsbStartDraw.Image = New Bitmap(My.Resources.StartDraw)
                             tsbStartDraw.Enabled = True
@@ -100,7 +100,7 @@ Partial Public Class BeginDrawForm
                     Else
                         If Not SendRollingRotation("0") Then
                             tsbPaulse.Enabled = False
-                            Data.intDrawPictureStatue = 1
+                            Data.intDrawPictureStatue = DrawPictureStatue.StopDraw
                             MainForm.RefreshButton()
                             tsbStartDraw.Image = New Bitmap(My.Resources.StartDraw)
                             tsbStartDraw.Enabled = True
@@ -142,7 +142,7 @@ Partial Public Class BeginDrawForm
                 For intI As Integer = 0 To Data.intLength - 1
                     If Not SendDrawPositionAndSize(intI) Then
 
-                        Data.intDrawPictureStatue = 1
+                        Data.intDrawPictureStatue = DrawPictureStatue.StopDraw
                         tsbSendOffLineData.Image = New Bitmap(My.Resources.download)
                         tsbStartDraw.Enabled = True
                         grp.Dispose()
@@ -175,8 +175,8 @@ Partial Public Class BeginDrawForm
                             ' The status is checked before every pixel. A stop, which sets
                             ' Data.intDrawPictureStatue to 1, therefore ends the send within
                             ' one pixel instead of at the end of the region.
-                            If Data.intDrawPictureStatue = 1 Then
-                                Data.intDrawPictureStatue = 1
+                            If Data.intDrawPictureStatue = DrawPictureStatue.StopDraw Then
+                                Data.intDrawPictureStatue = DrawPictureStatue.StopDraw
                                 tsbSendOffLineData.Image = New Bitmap(My.Resources.download)
                                 tsbStartDraw.Enabled = True
                                 grp.Dispose()
@@ -224,7 +224,7 @@ Partial Public Class BeginDrawForm
                                     If SendDrawData(intDataPackage, intPackageSerialNumber) Then
                                         intPackageSerialNumber = intPackageSerialNumber + 1
                                     Else
-                                        Data.intDrawPictureStatue = 1
+                                        Data.intDrawPictureStatue = DrawPictureStatue.StopDraw
                                         tsbSendOffLineData.Image = New Bitmap(My.Resources.download)
                                         tsbStartDraw.Enabled = True
                                         grp.Dispose()
@@ -267,7 +267,7 @@ Partial Public Class BeginDrawForm
                             If SendDrawData(intDataPackage, intPackageSerialNumber) Then
                                 intPackageSerialNumber = intPackageSerialNumber + 1
                             Else
-                                Data.intDrawPictureStatue = 1
+                                Data.intDrawPictureStatue = DrawPictureStatue.StopDraw
                                 tsbSendOffLineData.Image = New Bitmap(My.Resources.download)
                                 tsbStartDraw.Enabled = True
                                 grp.Dispose()
@@ -300,8 +300,8 @@ Partial Public Class BeginDrawForm
                         ' the order the head travels back. Packing, painting and flushing work
                         ' the same as in the forward row.
                         For intK As Integer = CInt(Data.intEndPointX(intI) * Data.intAccurance) To CInt(Data.intStartPointX(intI) * Data.intAccurance) Step -1
-                            If Data.intDrawPictureStatue = 1 Then
-                                Data.intDrawPictureStatue = 1
+                            If Data.intDrawPictureStatue = DrawPictureStatue.StopDraw Then
+                                Data.intDrawPictureStatue = DrawPictureStatue.StopDraw
                                 tsbSendOffLineData.Image = New Bitmap(My.Resources.download)
                                 tsbStartDraw.Enabled = True
                                 grp.Dispose()
@@ -329,7 +329,7 @@ Partial Public Class BeginDrawForm
                                     If SendDrawData(intDataPackage, intPackageSerialNumber) Then
                                         intPackageSerialNumber = intPackageSerialNumber + 1
                                     Else
-                                        Data.intDrawPictureStatue = 1
+                                        Data.intDrawPictureStatue = DrawPictureStatue.StopDraw
                                         tsbSendOffLineData.Image = New Bitmap(My.Resources.download)
                                         tsbStartDraw.Enabled = True
                                         grp.Dispose()
@@ -362,7 +362,7 @@ Partial Public Class BeginDrawForm
                             If SendDrawData(intDataPackage, intPackageSerialNumber) Then
                                 intPackageSerialNumber = intPackageSerialNumber + 1
                             Else
-                                Data.intDrawPictureStatue = 1
+                                Data.intDrawPictureStatue = DrawPictureStatue.StopDraw
                                 tsbSendOffLineData.Image = New Bitmap(My.Resources.download)
                                 tsbStartDraw.Enabled = True
                                 grp.Dispose()
@@ -394,7 +394,7 @@ Partial Public Class BeginDrawForm
 
                         ' Catches a stop raised while the speed or power update was being
                         ' sent, once the row pair is complete.
-                        If Data.intDrawPictureStatue = 1 Then
+                        If Data.intDrawPictureStatue = DrawPictureStatue.StopDraw Then
                             tsbStartDraw.Enabled = False
                             StopDraw()
                         End If
@@ -416,7 +416,7 @@ Partial Public Class BeginDrawForm
                         If SendDrawData(intDataPackage, intPackageSerialNumber) Then
                             intPackageSerialNumber = intPackageSerialNumber + 1
                         Else
-                            Data.intDrawPictureStatue = 1
+                            Data.intDrawPictureStatue = DrawPictureStatue.StopDraw
                             tsbSendOffLineData.Image = New Bitmap(My.Resources.download)
                             tsbStartDraw.Enabled = True
                             grp.Dispose()
@@ -442,7 +442,7 @@ Partial Public Class BeginDrawForm
                 Dim grp As Graphics = pboxPreview.CreateGraphics()
 
                 If SendStartSendData() = False Then
-                    Data.intDrawPictureStatue = 1
+                    Data.intDrawPictureStatue = DrawPictureStatue.StopDraw
                     tsbSendOffLineData.Image = New Bitmap(My.Resources.download)
                     tsbStartDraw.Enabled = True
                     grp.Dispose()
@@ -451,7 +451,7 @@ Partial Public Class BeginDrawForm
                     Exit Function
                 End If
                 If Not SendPower() Then
-                    Data.intDrawPictureStatue = 1
+                    Data.intDrawPictureStatue = DrawPictureStatue.StopDraw
                     tsbSendOffLineData.Image = New Bitmap(My.Resources.download)
                     tsbStartDraw.Enabled = True
                     grp.Dispose()
@@ -460,7 +460,7 @@ Partial Public Class BeginDrawForm
                     Exit Function
                 End If
                 If Not SendSpeed() Then
-                    Data.intDrawPictureStatue = 1
+                    Data.intDrawPictureStatue = DrawPictureStatue.StopDraw
                     tsbSendOffLineData.Image = New Bitmap(My.Resources.download)
                     tsbStartDraw.Enabled = True
                     grp.Dispose()
@@ -472,7 +472,7 @@ Partial Public Class BeginDrawForm
                     If cboxRollingRotation.Checked Then
                         If Not SendRollingRotation("1") Then
                             tsbPaulse.Enabled = False
-                            Data.intDrawPictureStatue = 1
+                            Data.intDrawPictureStatue = DrawPictureStatue.StopDraw
                             MainForm.RefreshButton()
                             tsbStartDraw.Image = New Bitmap(My.Resources.StartDraw)
                             tsbStartDraw.Enabled = True
@@ -487,7 +487,7 @@ Partial Public Class BeginDrawForm
                     Else
                         If Not SendRollingRotation("0") Then
                             tsbPaulse.Enabled = False
-                            Data.intDrawPictureStatue = 1
+                            Data.intDrawPictureStatue = DrawPictureStatue.StopDraw
                             MainForm.RefreshButton()
                             tsbStartDraw.Image = New Bitmap(My.Resources.StartDraw)
                             tsbStartDraw.Enabled = True
@@ -521,7 +521,7 @@ Partial Public Class BeginDrawForm
 
                 For intI As Integer = 0 To Data.intLength - 1
                     If Not SendDrawPositionAndSize(intI) Then
-                        Data.intDrawPictureStatue = 1
+                        Data.intDrawPictureStatue = DrawPictureStatue.StopDraw
                         tsbSendOffLineData.Image = New Bitmap(My.Resources.download)
                         tsbStartDraw.Enabled = True
                         grp.Dispose()
@@ -539,8 +539,8 @@ Partial Public Class BeginDrawForm
                     For intJ As Integer = CInt(Data.intStartPointY(intI) * Data.intAccurance) To CInt(Data.intEndPointY(intI) * Data.intAccurance)
                         For intK As Integer = CInt(Data.intStartPointX(intI) * Data.intAccurance) To CInt(Data.intEndPointX(intI) * Data.intAccurance)
 
-                            If Data.intDrawPictureStatue = 1 Then
-                                Data.intDrawPictureStatue = 1
+                            If Data.intDrawPictureStatue = DrawPictureStatue.StopDraw Then
+                                Data.intDrawPictureStatue = DrawPictureStatue.StopDraw
                                 tsbSendOffLineData.Image = New Bitmap(My.Resources.download)
                                 tsbStartDraw.Enabled = True
                                 grp.Dispose()
@@ -569,7 +569,7 @@ Partial Public Class BeginDrawForm
                                     If SendDrawData(intDataPackage, intPackageSerialNumber) Then
                                         intPackageSerialNumber = intPackageSerialNumber + 1
                                     Else
-                                        Data.intDrawPictureStatue = 1
+                                        Data.intDrawPictureStatue = DrawPictureStatue.StopDraw
                                         tsbSendOffLineData.Image = New Bitmap(My.Resources.download)
                                         tsbStartDraw.Enabled = True
                                         grp.Dispose()
@@ -603,7 +603,7 @@ Partial Public Class BeginDrawForm
                             If SendDrawData(intDataPackage, intPackageSerialNumber) Then
                                 intPackageSerialNumber = intPackageSerialNumber + 1
                             Else
-                                Data.intDrawPictureStatue = 1
+                                Data.intDrawPictureStatue = DrawPictureStatue.StopDraw
                                 tsbSendOffLineData.Image = New Bitmap(My.Resources.download)
                                 tsbStartDraw.Enabled = True
                                 grp.Dispose()
@@ -629,8 +629,8 @@ Partial Public Class BeginDrawForm
                         intJ = intJ + 1
 
                         For intK As Integer = CInt(Data.intEndPointX(intI) * Data.intAccurance) To CInt(Data.intStartPointX(intI) * Data.intAccurance) Step -1
-                            If Data.intDrawPictureStatue = 1 Then
-                                Data.intDrawPictureStatue = 1
+                            If Data.intDrawPictureStatue = DrawPictureStatue.StopDraw Then
+                                Data.intDrawPictureStatue = DrawPictureStatue.StopDraw
                                 tsbSendOffLineData.Image = New Bitmap(My.Resources.download)
                                 tsbStartDraw.Enabled = True
                                 grp.Dispose()
@@ -658,7 +658,7 @@ Partial Public Class BeginDrawForm
                                     If SendDrawData(intDataPackage, intPackageSerialNumber) Then
                                         intPackageSerialNumber = intPackageSerialNumber + 1
                                     Else
-                                        Data.intDrawPictureStatue = 1
+                                        Data.intDrawPictureStatue = DrawPictureStatue.StopDraw
                                         tsbSendOffLineData.Image = New Bitmap(My.Resources.download)
                                         tsbStartDraw.Enabled = True
                                         grp.Dispose()
@@ -693,7 +693,7 @@ Partial Public Class BeginDrawForm
                             If SendDrawData(intDataPackage, intPackageSerialNumber) Then
                                 intPackageSerialNumber = intPackageSerialNumber + 1
                             Else
-                                Data.intDrawPictureStatue = 1
+                                Data.intDrawPictureStatue = DrawPictureStatue.StopDraw
                                 tsbSendOffLineData.Image = New Bitmap(My.Resources.download)
                                 tsbStartDraw.Enabled = True
                                 grp.Dispose()
@@ -731,7 +731,7 @@ Partial Public Class BeginDrawForm
                         If SendDrawData(intDataPackage, intPackageSerialNumber) Then
                             intPackageSerialNumber = intPackageSerialNumber + 1
                         Else
-                            Data.intDrawPictureStatue = 1
+                            Data.intDrawPictureStatue = DrawPictureStatue.StopDraw
                             tsbSendOffLineData.Image = New Bitmap(My.Resources.download)
                             tsbStartDraw.Enabled = True
                             grp.Dispose()
@@ -756,7 +756,7 @@ Partial Public Class BeginDrawForm
                 SendStartSendData()
 
                 If Not SendPower() Then
-                    Data.intDrawPictureStatue = 1
+                    Data.intDrawPictureStatue = DrawPictureStatue.StopDraw
                     tsbSendOffLineData.Image = New Bitmap(My.Resources.download)
                     tsbStartDraw.Enabled = True
                     RefreshButton()
@@ -765,7 +765,7 @@ Partial Public Class BeginDrawForm
                     Exit Function
                 End If
                 If Not SendSpeed() Then
-                    Data.intDrawPictureStatue = 1
+                    Data.intDrawPictureStatue = DrawPictureStatue.StopDraw
                     tsbSendOffLineData.Image = New Bitmap(My.Resources.download)
                     tsbStartDraw.Enabled = True
                     RefreshButton()
@@ -779,7 +779,7 @@ Partial Public Class BeginDrawForm
 
                         If Not SendRollingRotation("1") Then
                             tsbPaulse.Enabled = False
-                            Data.intDrawPictureStatue = 1
+                            Data.intDrawPictureStatue = DrawPictureStatue.StopDraw
                             MainForm.RefreshButton()
                             tsbStartDraw.Image = New Bitmap(My.Resources.StartDraw)
                             tsbStartDraw.Enabled = True
@@ -793,7 +793,7 @@ Partial Public Class BeginDrawForm
                     Else
                         If Not SendRollingRotation("0") Then
                             tsbPaulse.Enabled = False
-                            Data.intDrawPictureStatue = 1
+                            Data.intDrawPictureStatue = DrawPictureStatue.StopDraw
                             MainForm.RefreshButton()
                             tsbStartDraw.Image = New Bitmap(My.Resources.StartDraw)
                             tsbStartDraw.Enabled = True
@@ -838,8 +838,8 @@ Partial Public Class BeginDrawForm
                 For lngCount = 0 To Data.strGRBL.Length - 1
                     ReDim Preserve Data.strGRBLCommand(lngCount)
                     ' A stop is checked before every line, so the job ends between lines.
-                    If Data.intDrawPictureStatue = 1 Then
-                        Data.intDrawPictureStatue = 1
+                    If Data.intDrawPictureStatue = DrawPictureStatue.StopDraw Then
+                        Data.intDrawPictureStatue = DrawPictureStatue.StopDraw
                         tsbSendOffLineData.Image = New Bitmap(My.Resources.download)
                         tsbStartDraw.Enabled = True
                         MainForm.RefreshButton()
@@ -864,13 +864,13 @@ Partial Public Class BeginDrawForm
 
                     ' Catches a stop raised while the speed or power update above was being
                     ' sent.
-                    If Data.intDrawPictureStatue = 1 Then
+                    If Data.intDrawPictureStatue = DrawPictureStatue.StopDraw Then
                         StopDraw()
                     End If
 
                     ' A pause happens between lines. If this runs on SendPictureData, the
                     ' current line waits unsent until that thread is resumed.
-                    If Data.intDrawPictureStatue = 2 Then
+                    If Data.intDrawPictureStatue = DrawPictureStatue.Paulse Then
                         PaulseDraw()
                         SendPictureData.Suspend()
                     End If
@@ -885,7 +885,7 @@ Partial Public Class BeginDrawForm
                         ' The line goes out exactly as read. The parsing below only feeds the
                         ' preview, so a line the parser cannot handle is still engraved.
                         If Not SendGRBLData(strGRBLCommand) Then
-                            Data.intDrawPictureStatue = 1
+                            Data.intDrawPictureStatue = DrawPictureStatue.StopDraw
                             tsbSendOffLineData.Image = New Bitmap(My.Resources.download)
                             tsbStartDraw.Enabled = True
                             MainForm.RefreshButton()
@@ -1317,7 +1317,7 @@ Partial Public Class BeginDrawForm
 
         ' Status 1 is the same value a stop sets, so after a normal finish every status check
         ' treats the job as ended.
-        Data.intDrawPictureStatue = 1
+        Data.intDrawPictureStatue = DrawPictureStatue.StopDraw
         tsbSendOffLineData.Image = New Bitmap(My.Resources.download)
         tsbRefresh.Enabled = True
         tbarBlack.Enabled = True

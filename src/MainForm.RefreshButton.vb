@@ -144,7 +144,7 @@ Partial Public Class MainForm
             BeginDrawForm.tsbRefresh.Enabled = True
         End If
         ' A draw-picture status of 0 disables both the draw item and the apart checkbox.
-        If Data.intDrawPictureStatue = 0 Then
+        If Data.intDrawPictureStatue = DrawPictureStatue.StartDraw Then
             tsbDraw.Enabled = False
             BeginDrawForm.cboxApart.Enabled = False
         Else
