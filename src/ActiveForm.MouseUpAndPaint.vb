@@ -69,10 +69,10 @@ Partial Public Class ActiveForm
                         ' Language 1 gets the Chinese font at 50 pt and language 0 gets Arial at
                         ' 15 pt. Any other value sets neither font nor text.
                         Select Case Data.intLanguage
-                            Case 1                       '初始化文字内容
+                            Case enumLanguage.Chinese '初始化文字内容
                                 Data.fontTextFont(intPictureCount) = New System.Drawing.Font("宋体", 50)
                                 Data.strTextString(intPictureCount) = "VELBEVEX"
-                            Case 0
+                            Case enumLanguage.English
                                 Data.fontTextFont(intPictureCount) = New System.Drawing.Font("Arial", 15)
                                 Data.strTextString(intPictureCount) = "Easy Engrave"
                         End Select

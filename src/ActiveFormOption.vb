@@ -2,9 +2,9 @@ Public Class ActiveFormOption
 
     Private Sub ActiveFormOption_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Select Case Data.intLanguage
-            Case 1
+            Case enumLanguage.Chinese
                 tboxAFBN.Text = "未标题-1"
-            Case 0
+            Case enumLanguage.English
                 tboxAFBN.Text = "Unname"
         End Select
         ' Selecting the first preset fires cboxAFOP_SelectedIndexChanged, which fills in 38 and

@@ -120,7 +120,7 @@ Partial Module FunctionCollection
             Case strSendWrong
 
                 ' intLanguage 0 selects English, and any other value selects Chinese.
-                If intLanguage = 0 Then
+                If intLanguage = enumLanguage.English Then
                     MassageBoxForm.Label1.Text = strSendWrongEnglish
                 Else
                     MassageBoxForm.Label1.Text = strSendWrong
@@ -128,7 +128,7 @@ Partial Module FunctionCollection
 
             Case strlarge
 
-                If intLanguage = 0 Then
+                If intLanguage = enumLanguage.English Then
                     MassageBoxForm.Label1.Text = strlargeEnglish
                 Else
                     MassageBoxForm.Label1.Text = strlarge
@@ -136,7 +136,7 @@ Partial Module FunctionCollection
 
             Case strStopDraw
 
-                If intLanguage = 0 Then
+                If intLanguage = enumLanguage.English Then
                     MassageBoxForm.Label1.Text = strStopDrawEnglish
                 Else
                     MassageBoxForm.Label1.Text = strStopDraw
@@ -144,7 +144,7 @@ Partial Module FunctionCollection
 
             Case strFile
 
-                If intLanguage = 0 Then
+                If intLanguage = enumLanguage.English Then
                     MassageBoxForm.Label1.Text = strFileEnglish
                 Else
                     MassageBoxForm.Label1.Text = strFile
@@ -152,7 +152,7 @@ Partial Module FunctionCollection
 
             Case strSendOffLineData
 
-                If intLanguage = 0 Then
+                If intLanguage = enumLanguage.English Then
                     MassageBoxForm.Label1.Text = strSendOffLineDataEnglish
                 Else
                     MassageBoxForm.Label1.Text = strSendOffLineData
@@ -160,7 +160,7 @@ Partial Module FunctionCollection
 
             Case strShakeHandWrong
 
-                If intLanguage = 0 Then
+                If intLanguage = enumLanguage.English Then
                     MassageBoxForm.Label1.Text = strShakeHandWrongEnglish
                 Else
                     MassageBoxForm.Label1.Text = strShakeHandWrong
@@ -168,7 +168,7 @@ Partial Module FunctionCollection
 
             Case strUnconnect
 
-                If intLanguage = 0 Then
+                If intLanguage = enumLanguage.English Then
                     MassageBoxForm.Label1.Text = strUnconnectEnglish
                 Else
                     MassageBoxForm.Label1.Text = strUnconnect
@@ -176,7 +176,7 @@ Partial Module FunctionCollection
 
             Case strSendPower
 
-                If intLanguage = 0 Then
+                If intLanguage = enumLanguage.English Then
                     MassageBoxForm.Label1.Text = strSendPowerEnglish
                 Else
                     MassageBoxForm.Label1.Text = strSendPower
@@ -184,7 +184,7 @@ Partial Module FunctionCollection
 
             Case strResetHelp
 
-                If intLanguage = 0 Then
+                If intLanguage = enumLanguage.English Then
                     MassageBoxForm.Label1.Text = strResetHelpEnglish
                 Else
                     MassageBoxForm.Label1.Text = strResetHelp
@@ -192,7 +192,7 @@ Partial Module FunctionCollection
 
             Case strSaveFileSucceed
 
-                If intLanguage = 0 Then
+                If intLanguage = enumLanguage.English Then
                     MassageBoxForm.Label1.Text = strSaveFileSucceedEnglish
                 Else
                     MassageBoxForm.Label1.Text = strSaveFileSucceed
@@ -200,7 +200,7 @@ Partial Module FunctionCollection
 
             Case strApartHelp
 
-                If intLanguage = 0 Then
+                If intLanguage = enumLanguage.English Then
                     MassageBoxForm.Label1.Text = strApartHelpEnglish
                 Else
                     MassageBoxForm.Label1.Text = strApartHelp
@@ -208,7 +208,7 @@ Partial Module FunctionCollection
 
             Case strRotationHelp
 
-                If intLanguage = 0 Then
+                If intLanguage = enumLanguage.English Then
                     MassageBoxForm.Label1.Text = strRotationHelpEnglish
                 Else
                     MassageBoxForm.Label1.Text = strRotationHelp
@@ -216,7 +216,7 @@ Partial Module FunctionCollection
 
             Case strMniature
 
-                If intLanguage = 0 Then
+                If intLanguage = enumLanguage.English Then
                     MassageBoxForm.Label1.Text = strMniatureEnglish
                 Else
                     MassageBoxForm.Label1.Text = strMniature
@@ -224,7 +224,7 @@ Partial Module FunctionCollection
 
 
         End Select
-        If intLanguage = 0 Then
+        If intLanguage = enumLanguage.English Then
             MassageBoxForm.Text = "Note"
             MassageBoxForm.btnOK.Text = "OK"
         Else

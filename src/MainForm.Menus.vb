@@ -24,9 +24,9 @@ Partial Public Class MainForm
                 ' Only 1 (Chinese) and 0 (English) set the text; any other value leaves the label
                 ' unchanged.
                 Select Case intLanguage
-                    Case 1
+                    Case enumLanguage.Chinese
                         tsslCOM.Text = strUnconnect
-                    Case 0
+                    Case enumLanguage.English
                         tsslCOM.Text = strUnconnectEnglish
                 End Select
 
@@ -49,9 +49,9 @@ Partial Public Class MainForm
                     bolConnectSeriesSucess = True
 
                     Select Case intLanguage
-                        Case 1
+                        Case enumLanguage.Chinese
                             tsslCOM.Text = "已连接：" & SerialPort1.PortName
-                        Case 0
+                        Case enumLanguage.English
                             tsslCOM.Text = "Machine is online:" & SerialPort1.PortName
                     End Select
 
@@ -174,9 +174,9 @@ Partial Public Class MainForm
 
         ' The text is the same in both languages; only the caption follows intLanguage.
         Select Case intLanguage
-            Case 1
+            Case enumLanguage.Chinese
                 MessageBox.Show("重启软件语言更改生效。" & vbCrLf & "Restart software will take effect.", "提示")
-            Case 0
+            Case enumLanguage.English
                 MessageBox.Show("重启软件语言更改生效。" & vbCrLf & "Restart software will take effect.", "Note")
         End Select
 
@@ -197,9 +197,9 @@ Partial Public Class MainForm
     Private Sub tsmEnglish_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmEnglish.Click
 
         Select Case intLanguage
-            Case 1
+            Case enumLanguage.Chinese
                 MessageBox.Show("重启软件语言更改生效。" & vbCrLf & "Restart software will take effect.", "提示")
-            Case 0
+            Case enumLanguage.English
                 MessageBox.Show("重启软件语言更改生效。" & vbCrLf & "Restart software will take effect.", "Note")
         End Select
 
@@ -377,7 +377,7 @@ Partial Public Class MainForm
                 tsslActiveSize.Visible = True
                 tsslDPI.Visible = True
                 ' Here any value other than 0 gets the Chinese labels.
-                If intLanguage = 0 Then
+                If intLanguage = enumLanguage.English Then
 
                     Select Case intAccurance
                         Case Data.DPIHIGH

@@ -275,7 +275,7 @@ Partial Public Class MainForm
             Call RefreshButton()
             tsslActiveSize.Visible = True
             tsslDPI.Visible = True
-            If intLanguage = 0 Then
+            If intLanguage = enumLanguage.English Then
                 ' Only accuracy values 20, 16 and 10 set a label; any other value leaves the
                 ' previous text. intLanguage 0 chooses English and every other value Chinese.
                 Select Case intAccurance
@@ -559,7 +559,7 @@ Partial Public Class MainForm
             Call RefreshButton()
             tsslActiveSize.Visible = True
             tsslDPI.Visible = True
-            If intLanguage = 0 Then
+            If intLanguage = enumLanguage.English Then
                 Select Case intAccurance
                     Case Data.DPIHIGH
                         tsslDPI.Text = "High"
@@ -791,11 +791,11 @@ Partial Public Class MainForm
             tsslMouseNowPosition.Visible = True
             Select Case intAccurance
                 Case Data.DPIHIGH
-                    tsslDPI.Text = If(intLanguage = 0, "High", "高精度")
+                    tsslDPI.Text = If(intLanguage = enumLanguage.English, "High", "高精度")
                 Case Data.DPIMIDDLE
-                    tsslDPI.Text = If(intLanguage = 0, "Medium", "中精度")
+                    tsslDPI.Text = If(intLanguage = enumLanguage.English, "Medium", "中精度")
                 Case Data.DPILOW
-                    tsslDPI.Text = If(intLanguage = 0, "Low", "低精度")
+                    tsslDPI.Text = If(intLanguage = enumLanguage.English, "Low", "低精度")
             End Select
             tsslActiveSize.Text = intActiveFormH.ToString & "*" & intActiveFormW.ToString & "mm"
             If bolConnectSeriesSucess Then SendDPI(intAccurance)

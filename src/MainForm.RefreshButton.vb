@@ -104,8 +104,8 @@ Partial Public Class MainForm
             ' Only language values 1 and 0 set a caption. Any other value leaves the previous
             ' caption in place.
             Select Case Data.intLanguage
-                Case 1 : tsmConnectSeries.Text = "断开连接"
-                Case 0 : tsmConnectSeries.Text = "Disconnect"
+                Case enumLanguage.Chinese : tsmConnectSeries.Text = "断开连接"
+                Case enumLanguage.English : tsmConnectSeries.Text = "Disconnect"
             End Select
             tsmMachionControl.Enabled = True
             If Data.intPictureCount > 0 Then
@@ -116,8 +116,8 @@ Partial Public Class MainForm
             tsmSetMachine.Enabled = True
         Else
             Select Case Data.intLanguage
-                Case 1 : tsmConnectSeries.Text = "连接设备"
-                Case 0 : tsmConnectSeries.Text = "Connect"
+                Case enumLanguage.Chinese : tsmConnectSeries.Text = "连接设备"
+                Case enumLanguage.English : tsmConnectSeries.Text = "Connect"
             End Select
             tsmMachionControl.Enabled = False : tsmBeginDraw.Enabled = False
             tsmSetMachine.Enabled = False
