@@ -57,7 +57,7 @@ Partial Public Class ActiveForm
                     gpaintActive.DrawImage(bitmapActivePicture(intFor), New Rectangle(pointPictureStartPosition(intFor), sizePictureSize(intFor)))
 
                 Case ContainType.Text
-                    If (intTextType(intFor) = 0) Then
+                    If (intTextType(intFor) = TextType.Multiline) Then
                         ' Only LF breaks a line. strLineCharacter gets one entry per line, one
                         ' more than the number of LFs. Any CR stays inside its line and gets its
                         ' own bitmap like any other character.
@@ -432,7 +432,7 @@ Partial Public Class ActiveForm
                         penUnderlineWhite.Dispose()
                         penStrikeWhite.Dispose()
                         DisposeCharacterBitmaps(bitmapLineTotalCharacter)
-                    ElseIf intTextType(intFor) = 1 Then
+                    ElseIf intTextType(intFor) = TextType.Circle Then
                         ' Circular text is built by TextOnPath along a circle of radius sigTextR.
                         ' It is always black. bolTextOpposite, intFontStyle, intWordDis and the
                         ' width and height ratios are not applied here.

@@ -62,7 +62,7 @@ Partial Public Class BeginDrawForm
                     DrawPicture.DrawImage(bitmapActivePicture(l), New Rectangle(pointPictureStartPosition(l), sizePictureSize(l)))
                 Case ContainType.Text '画的是文字
                     '创建画文字的画布 文字要在另一个画布里画出来才能进行旋转和翻转，最后再画到主画布上
-                    If intTextType(l) = 0 Then '如果文字是横向的
+                    If intTextType(l) = TextType.Multiline Then '如果文字是横向的
                         ' Rows are lines and columns are characters, and both grow only as
                         ' characters arrive.
                         Dim bitmapTextItem(-1)() As Bitmap
@@ -401,7 +401,7 @@ Partial Public Class BeginDrawForm
                         ' Only the Graphics is released. The text bitmap stays in
                         ' bitmapActivePicture(l) for the rotation and drawing below.
                         bitmapTextPicture.Dispose()
-                    ElseIf intTextType(l) = 1 Then    '如果文字是竖向的
+                    ElseIf intTextType(l) = TextType.Circle Then    '如果文字是竖向的
                     End If '完成了文本的变化
                     '得到了变化的文本图片 bitmapactivepicture(l) 可以象旋转图片 一样的计算文本的起点位置 
                     '然后同样画到画布上

@@ -53,7 +53,7 @@ Partial Public Class MainForm
                     g.DrawImage(Data.bitmapActivePicture(i), New Rectangle(Data.sigPictureDrawStartPositionX(i) * Data.intAccurance, Data.sigPictureDrawStartPositiony(i) * Data.intAccurance, Data.sigDrawPictureSizeWidth(i) * Data.intAccurance, Data.sigDrawPictureSizeHeight(i) * Data.intAccurance))
                 Case ContainType.Text
                     '文字
-                    If Data.intTextType(i) = 0 Then
+                    If Data.intTextType(i) = TextType.Multiline Then
                         '普通文字
                         Dim stringLines2 As Integer = 0
                         Dim fontWidth2 As Integer = 0
@@ -382,7 +382,7 @@ Partial Public Class MainForm
                         penUnderlineWhite.Dispose()
                         penStrikeWhite.Dispose()
                         FunctionCollection.DisposeCharacterBitmaps(textString)
-                    ElseIf Data.intTextType(i) = 1 Then
+                    ElseIf Data.intTextType(i) = TextType.Circle Then
                         Dim np As New TextOnPath
                         Dim textonpath As New GraphicsPath
                         '环绕文字
