@@ -230,7 +230,7 @@ Partial Public Class ActiveForm
                         ' edge and case 2 centres it. Any other value leaves bitmapActivePicture
                         ' and the stored size as they were.
                         Select Case intTextHorizentalType(intFor)
-                            Case 0
+                            Case TextHorizentalType.Left
                                 gdrawPicture.Dispose()
                                 bitmapActivePicture(intFor) = New Bitmap(intTotalWidth, intTotalHeight)
                                 gdrawPicture = Graphics.FromImage(bitmapActivePicture(intFor))
@@ -302,7 +302,7 @@ Partial Public Class ActiveForm
                                         intLastWidthLocation = 0
                                     End If
                                 Next
-                            Case 1
+                            Case TextHorizentalType.Right
                                 gdrawPicture.Dispose()
                                 bitmapActivePicture(intFor) = New Bitmap(intTotalWidth, intTotalHeight)
                                 gdrawPicture = Graphics.FromImage(bitmapActivePicture(intFor))
@@ -366,7 +366,7 @@ Partial Public Class ActiveForm
                                         intLastHeightLocation = intLastHeightLocation + intSingleCharacterHeight * sigTextHeightPro(intFor) + (intTextDis(intFor) / 100) * intSingleCharacterHeight * sigTextHeightPro(intFor)
                                     End If
                                 Next
-                            Case 2
+                            Case TextHorizentalType.Middle
                                 gdrawPicture.Dispose()
                                 bitmapActivePicture(intFor) = New Bitmap(intTotalWidth, intTotalHeight)
                                 gdrawPicture = Graphics.FromImage(bitmapActivePicture(intFor))

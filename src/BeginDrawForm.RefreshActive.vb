@@ -195,7 +195,7 @@ Partial Public Class BeginDrawForm
                         iTextHeight = (iTextHeight + iLineOfFou * intTextDis(l) / 100 * iSongHeight) * sigTextHeightPro(l)    '*高度缩放的倍数
                         bitmapTextPicture = Graphics.FromImage(bitmapActivePicture(l))    '生成一个画布
                         Select Case intTextHorizentalType(l)
-                            Case 0      '选中了左对齐 像素点从左上脚开始算 创建画布
+                            Case TextHorizentalType.Left '选中了左对齐 像素点从左上脚开始算 创建画布
                                 '得这样写，写的太麻烦了
                                 bitmapTextPicture.Dispose()
                                 bitmapActivePicture(l) = New Bitmap(iSongRight, iTextHeight) '创建一个与文字大小一样的画布
@@ -270,7 +270,7 @@ Partial Public Class BeginDrawForm
                                         iWidth = 0
                                     End If
                                 Next
-                            Case 2
+                            Case TextHorizentalType.Middle
                                 bitmapTextPicture.Dispose()
                                 bitmapActivePicture(l) = New Bitmap(iSongRight, iTextHeight) '创建一个与文字大小一样的画布
                                 bitmapTextPicture = Graphics.FromImage(bitmapActivePicture(l))
@@ -337,7 +337,7 @@ Partial Public Class BeginDrawForm
                                         iWidth = iWidth + iSongHeight * sigTextHeightPro(l) + intTextDis(l) / 100 * iSongHeight * sigTextHeightPro(l)
                                     End If
                                 Next
-                            Case 1
+                            Case TextHorizentalType.Right
                                 bitmapTextPicture.Dispose()
                                 bitmapActivePicture(l) = New Bitmap(iSongRight, iTextHeight) '创建一个与文字大小一样的画布
                                 bitmapTextPicture = Graphics.FromImage(bitmapActivePicture(l))

@@ -188,7 +188,7 @@ Partial Public Class MainForm
                         '向位图里面写文字
                         Select Case Data.intTextHorizentalType(i)
                             ' Alignment codes: 0 left, 2 center, 1 right.
-                            Case 0
+                            Case TextHorizentalType.Left
                                 '左对齐
                                 g_W.Dispose()
                                 Data.bitmapActivePicture(i) = New Bitmap(fontWidth2, stringLines2)
@@ -248,7 +248,7 @@ Partial Public Class MainForm
                                         nx = 0
                                     End If
                                 Next
-                            Case 2
+                            Case TextHorizentalType.Middle
                                 '居中
                                 g_W.Dispose()
                                 Data.bitmapActivePicture(i) = New Bitmap(fontWidth2, stringLines2)
@@ -312,7 +312,7 @@ Partial Public Class MainForm
                                         zoomy = zoomy + fontHeight * Data.sigTextHeightPro(i) + Data.intTextDis(i) / 100 * fontHeight * Data.sigTextHeightPro(i)
                                     End If
                                 Next
-                            Case 1
+                            Case TextHorizentalType.Right
                                 '右对齐
                                 g_W.Dispose()
                                 Data.bitmapActivePicture(i) = New Bitmap(fontWidth2, stringLines2)
