@@ -45,14 +45,14 @@ Partial Public Class ActiveForm
                     End Select
 
                     Select Case intMirror(intFor)
-                        Case 1
+                        Case Mirror.Vertical
                             bitmapActivePicture(intFor).RotateFlip(RotateFlipType.RotateNoneFlipX)
                             ' The flip is also applied to the stored bitmap in place, so the
                             ' pending mirror is cleared for the same reason as the turn.
-                            intMirror(intFor) = 0
-                        Case 2
+                            intMirror(intFor) = Mirror.None
+                        Case Mirror.Horizental
                             bitmapActivePicture(intFor).RotateFlip(RotateFlipType.RotateNoneFlipY)
-                            intMirror(intFor) = 0
+                            intMirror(intFor) = Mirror.None
                     End Select
                     gpaintActive.DrawImage(bitmapActivePicture(intFor), New Rectangle(pointPictureStartPosition(intFor), sizePictureSize(intFor)))
 
@@ -494,9 +494,9 @@ Partial Public Class ActiveForm
                             RefreshPictureSize(sigDrawPictureSizeHeight(intFor), sigDrawPictureSizeWidth(intFor), intFor)
                     End Select
                     Select Case intMirror(intFor)
-                        Case 1
+                        Case Mirror.Vertical
                             bitmapActivePicture(intFor).RotateFlip(RotateFlipType.RotateNoneFlipX)
-                        Case 2
+                        Case Mirror.Horizental
                             bitmapActivePicture(intFor).RotateFlip(RotateFlipType.RotateNoneFlipY)
                     End Select
                     gpaintActive.DrawImage(bitmapActivePicture(intFor), New Rectangle(pointPictureStartPosition(intFor), sizePictureSize(intFor)))

@@ -49,13 +49,13 @@ Partial Public Class BeginDrawForm
                             intTurn(l) = 0
                     End Select
                     Select Case intMirror(l) '0 不翻转（默认） 1翻转  2 高度不变，宽度取反 3 宽度不变，高度取反
-                        Case 1
+                        Case Mirror.Vertical
                             bitmapActivePicture(l).RotateFlip(RotateFlipType.RotateNoneFlipX)
-                            intMirror(l) = 0
-                        Case 2
+                            intMirror(l) = Mirror.None
+                        Case Mirror.Horizental
                             ' Rotate180FlipX gives the same result as flipping top to bottom.
                             bitmapActivePicture(l).RotateFlip(RotateFlipType.Rotate180FlipX)
-                            intMirror(l) = 0
+                            intMirror(l) = Mirror.None
                     End Select
                     ' The bitmap is stretched into the element's stored rectangle, so its own
                     ' pixel size does not have to match that rectangle.
@@ -425,9 +425,9 @@ Partial Public Class BeginDrawForm
                             RefreshPictureSize(sigDrawPictureSizeHeight(l), sigDrawPictureSizeWidth(l), l)
                     End Select
                     Select Case intMirror(l) '0 不翻转（默认） 1翻转  2 高度不变，宽度取反 3 宽度不变，高度取反
-                        Case 1
+                        Case Mirror.Vertical
                             bitmapActivePicture(l).RotateFlip(RotateFlipType.RotateNoneFlipX)
-                        Case 2
+                        Case Mirror.Horizental
                             bitmapActivePicture(l).RotateFlip(RotateFlipType.Rotate180FlipX)
                     End Select
                     DrawPicture.DrawImage(bitmapActivePicture(l), New Rectangle(pointPictureStartPosition(l), sizePictureSize(l)))

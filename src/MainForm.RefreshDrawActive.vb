@@ -42,10 +42,10 @@ Partial Public Class MainForm
                     Select Case Data.intMirror(i)
                         Case Is = 1
                             Data.bitmapActivePicture(i).RotateFlip(RotateFlipType.RotateNoneFlipX)
-                            Data.intMirror(i) = 0
+                            Data.intMirror(i) = Mirror.None
                         Case Is = 2
                             Data.bitmapActivePicture(i).RotateFlip(RotateFlipType.RotateNoneFlipY)
-                            Data.intMirror(i) = 0
+                            Data.intMirror(i) = Mirror.None
                     End Select
 
                     ' Position and size are multiplied by intAccurance, the same factor that sets
