@@ -25,23 +25,23 @@ Partial Public Class ActiveForm
                     Dim sigBoxCenterPositionX As Single = sigPictureDrawStartPositionX(intFor) + sigDrawPictureSizeWidth(intFor) / 2 '设置缩放中心点坐标(相对窗体坐标)
                     Dim sigBoxCenterPositiony As Single = sigPictureDrawStartPositiony(intFor) + sigDrawPictureSizeHeight(intFor) / 2 '设置缩放中心点坐标(相对窗体坐标)
                     Select Case intTurn(intFor)
-                        Case 0
-                        Case 1
+                        Case Turn.Zero
+                        Case Turn.NineZero
                             bitmapActivePicture(intFor).RotateFlip(RotateFlipType.Rotate90FlipNone)
                             RefreshPictureSize(sigDrawPictureSizeHeight(intFor), sigDrawPictureSizeWidth(intFor), intFor)
                             RefreshPictureLocation(sigBoxCenterPositionX - sigDrawPictureSizeWidth(intFor) / 2, sigBoxCenterPositiony - sigDrawPictureSizeHeight(intFor) / 2, intFor)
                             ' RotateFlip changes the stored bitmap itself, so the pending turn is
                             ' cleared once applied. If it stayed set, the same picture would turn
                             ' again on every repaint.
-                            intTurn(intFor) = 0
-                        Case 2
+                            intTurn(intFor) = Turn.Zero
+                        Case Turn.OneEightZero
                             bitmapActivePicture(intFor).RotateFlip(RotateFlipType.Rotate180FlipNone)
-                            intTurn(intFor) = 0
-                        Case 3
+                            intTurn(intFor) = Turn.Zero
+                        Case Turn.TwoSevenZero
                             bitmapActivePicture(intFor).RotateFlip(RotateFlipType.Rotate270FlipNone)
                             RefreshPictureSize(sigDrawPictureSizeHeight(intFor), sigDrawPictureSizeWidth(intFor), intFor)
                             RefreshPictureLocation(sigBoxCenterPositionX - sigDrawPictureSizeWidth(intFor) / 2, sigBoxCenterPositiony - sigDrawPictureSizeHeight(intFor) / 2, intFor)
-                            intTurn(intFor) = 0
+                            intTurn(intFor) = Turn.Zero
                     End Select
 
                     Select Case intMirror(intFor)
@@ -483,13 +483,13 @@ Partial Public Class ActiveForm
                     ' just set from the measured text. The start position is not moved, so the box
                     ' turns about its start corner rather than its centre.
                     Select Case intTurn(intFor)
-                        Case 0
-                        Case 1
+                        Case Turn.Zero
+                        Case Turn.NineZero
                             bitmapActivePicture(intFor).RotateFlip(RotateFlipType.Rotate90FlipNone)
                             RefreshPictureSize(sigDrawPictureSizeHeight(intFor), sigDrawPictureSizeWidth(intFor), intFor)
-                        Case 2
+                        Case Turn.OneEightZero
                             bitmapActivePicture(intFor).RotateFlip(RotateFlipType.Rotate180FlipNone)
-                        Case 3
+                        Case Turn.TwoSevenZero
                             bitmapActivePicture(intFor).RotateFlip(RotateFlipType.Rotate270FlipNone)
                             RefreshPictureSize(sigDrawPictureSizeHeight(intFor), sigDrawPictureSizeWidth(intFor), intFor)
                     End Select
@@ -502,8 +502,8 @@ Partial Public Class ActiveForm
                     gpaintActive.DrawImage(bitmapActivePicture(intFor), New Rectangle(pointPictureStartPosition(intFor), sizePictureSize(intFor)))
                 Case ContainType.Line
                     Select Case intTurn(intFor)
-                        Case 0
-                        Case 1
+                        Case Turn.Zero
+                        Case Turn.NineZero
                             ' Turning a segment by 90 or by 270 degrees about its midpoint gives
                             ' the same set of points, so cases 1 and 3 share this code and case 2
                             ' changes nothing. The sign of the height picks the form that keeps
@@ -517,9 +517,9 @@ Partial Public Class ActiveForm
                                 RefreshPictureLocation((sigPictureDrawStartPositionX(intFor) + sigPictureDrawStartPositionX(intFor) + sigDrawPictureSizeWidth(intFor)) / 2 + sigDrawPictureSizeHeight(intFor) / 2, (sigPictureDrawStartPositiony(intFor) + sigPictureDrawStartPositiony(intFor) + sigDrawPictureSizeHeight(intFor)) / 2 - sigDrawPictureSizeWidth(intFor) / 2, intFor)
                                 RefreshPictureSize(-sigDrawPictureSizeHeight(intFor), sigDrawPictureSizeWidth(intFor), intFor)
                             End If
-                            intTurn(intFor) = 0
-                        Case 2
-                        Case 3
+                            intTurn(intFor) = Turn.Zero
+                        Case Turn.OneEightZero
+                        Case Turn.TwoSevenZero
                             If sizePictureSize(intFor).Height > 0 Then
                                 RefreshPictureLocation((sigPictureDrawStartPositionX(intFor) + sigPictureDrawStartPositionX(intFor) + sigDrawPictureSizeWidth(intFor)) / 2 - sigDrawPictureSizeHeight(intFor) / 2, (sigPictureDrawStartPositiony(intFor) + sigPictureDrawStartPositiony(intFor) + sigDrawPictureSizeHeight(intFor)) / 2 + sigDrawPictureSizeWidth(intFor) / 2, intFor)
                                 RefreshPictureSize(sigDrawPictureSizeHeight(intFor), -sigDrawPictureSizeWidth(intFor), intFor)
@@ -527,7 +527,7 @@ Partial Public Class ActiveForm
                                 RefreshPictureLocation((sigPictureDrawStartPositionX(intFor) + sigPictureDrawStartPositionX(intFor) + sigDrawPictureSizeWidth(intFor)) / 2 + sigDrawPictureSizeHeight(intFor) / 2, (sigPictureDrawStartPositiony(intFor) + sigPictureDrawStartPositiony(intFor) + sigDrawPictureSizeHeight(intFor)) / 2 - sigDrawPictureSizeWidth(intFor) / 2, intFor)
                                 RefreshPictureSize(-sigDrawPictureSizeHeight(intFor), sigDrawPictureSizeWidth(intFor), intFor)
                             End If
-                            intTurn(intFor) = 0
+                            intTurn(intFor) = Turn.Zero
                     End Select
 
                     ' The line runs from the start point to start plus size, so a negative width
@@ -538,8 +538,8 @@ Partial Public Class ActiveForm
 
                 Case ContainType.Rectangle
                     Select Case intTurn(intFor)
-                        Case 0
-                        Case 1
+                        Case Turn.Zero
+                        Case Turn.NineZero
                             ' The box becomes -height wide and width tall, anchored at its old
                             ' right edge, so the top-right corner stays fixed. Example: start (10,
                             ' 10) and size 100 × 40 give start (110, 10) and size -40 × 100,
@@ -547,12 +547,12 @@ Partial Public Class ActiveForm
                             ' why the drawing below handles each sign combination.
                             RefreshPictureLocation(sigPictureDrawStartPositionX(intFor) + sigDrawPictureSizeWidth(intFor), sigPictureDrawStartPositiony(intFor), intFor)
                             RefreshPictureSize(-sigDrawPictureSizeHeight(intFor), sigDrawPictureSizeWidth(intFor), intFor)
-                            intTurn(intFor) = 0
-                        Case 2
-                        Case 3
+                            intTurn(intFor) = Turn.Zero
+                        Case Turn.OneEightZero
+                        Case Turn.TwoSevenZero
                             RefreshPictureLocation(sigPictureDrawStartPositionX(intFor) + sigDrawPictureSizeWidth(intFor), sigPictureDrawStartPositiony(intFor), intFor)
                             RefreshPictureSize(-sigDrawPictureSizeHeight(intFor), sigDrawPictureSizeWidth(intFor), intFor)
-                            intTurn(intFor) = 0
+                            intTurn(intFor) = Turn.Zero
                     End Select
 
                     ' The pen is centred on the outline, so the rectangle is inset by half the pen
@@ -574,16 +574,16 @@ Partial Public Class ActiveForm
 
                 Case ContainType.Ellipse
                     Select Case intTurn(intFor)
-                        Case 0
-                        Case 1
+                        Case Turn.Zero
+                        Case Turn.NineZero
                             RefreshPictureLocation(sigPictureDrawStartPositionX(intFor) + sigDrawPictureSizeWidth(intFor), sigPictureDrawStartPositiony(intFor), intFor)
                             RefreshPictureSize(-sigDrawPictureSizeHeight(intFor), sigDrawPictureSizeWidth(intFor), intFor)
-                            intTurn(intFor) = 0
-                        Case 2
-                        Case 3
+                            intTurn(intFor) = Turn.Zero
+                        Case Turn.OneEightZero
+                        Case Turn.TwoSevenZero
                             RefreshPictureLocation(sigPictureDrawStartPositionX(intFor) + sigDrawPictureSizeWidth(intFor), sigPictureDrawStartPositiony(intFor), intFor)
                             RefreshPictureSize(-sigDrawPictureSizeHeight(intFor), sigDrawPictureSizeWidth(intFor), intFor)
-                            intTurn(intFor) = 0
+                            intTurn(intFor) = Turn.Zero
                     End Select
 
                     ' For a positive size the ellipse is inset by half the pen width, as with the

@@ -25,8 +25,8 @@ Partial Public Class BeginDrawForm
                     x = sigPictureDrawStartPositionX(l) + sigDrawPictureSizeWidth(l) / 2
                     y = sigPictureDrawStartPositiony(l) + sigDrawPictureSizeHeight(l) / 2
                     Select Case intTurn(l) '确定图片的状态（镜子 翻转）
-                        Case 0  '不旋转
-                        Case 3  '逆时针90度
+                        Case Turn.Zero '不旋转
+                        Case Turn.TwoSevenZero '逆时针90度
                             bitmapActivePicture(l).RotateFlip(RotateFlipType.Rotate270FlipNone)
                             ' Height and width are passed swapped because a quarter turn trades
                             ' them. The centre x, y was taken before this call, and the new
@@ -38,15 +38,15 @@ Partial Public Class BeginDrawForm
                             ' RotateFlip changes the stored bitmap itself, so the turn is cleared
                             ' once it is done. If it stayed set, the picture would turn again on
                             ' every refresh. The mirror reset below follows the same rule.
-                            intTurn(l) = 0
-                        Case 2  '翻转180度
+                            intTurn(l) = Turn.Zero
+                        Case Turn.OneEightZero '翻转180度
                             bitmapActivePicture(l).RotateFlip(RotateFlipType.Rotate180FlipNone)
-                            intTurn(l) = 0
-                        Case 1 '顺时针90度
+                            intTurn(l) = Turn.Zero
+                        Case Turn.NineZero '顺时针90度
                             bitmapActivePicture(l).RotateFlip(RotateFlipType.Rotate90FlipNone)
                             RefreshPictureSize(sigDrawPictureSizeHeight(l), sigDrawPictureSizeWidth(l), l)
                             RefreshPictureLocation(x - sigDrawPictureSizeWidth(l) / 2, y - sigDrawPictureSizeHeight(l) / 2, l)
-                            intTurn(l) = 0
+                            intTurn(l) = Turn.Zero
                     End Select
                     Select Case intMirror(l) '0 不翻转（默认） 1翻转  2 高度不变，宽度取反 3 宽度不变，高度取反
                         Case Mirror.Vertical
@@ -411,16 +411,16 @@ Partial Public Class BeginDrawForm
                     ' the bitmap is rebuilt unrotated from the string on every refresh, so the
                     ' turn and mirror have to be applied again each time instead of being cleared.
                     Select Case intTurn(l) '确定图片的状态（镜子 翻转）
-                        Case 0  '不旋转
-                        Case 3  '逆时针90度
+                        Case Turn.Zero '不旋转
+                        Case Turn.TwoSevenZero '逆时针90度
                             bitmapActivePicture(l).RotateFlip(RotateFlipType.Rotate270FlipNone)
                             ' Height and width are swapped here because the size set by
                             ' RefreshPictureSize above came from the unrotated text. Each refresh
                             ' therefore ends with the rotated box.
                             RefreshPictureSize(sigDrawPictureSizeHeight(l), sigDrawPictureSizeWidth(l), l)
-                        Case 2  '翻转180度
+                        Case Turn.OneEightZero '翻转180度
                             bitmapActivePicture(l).RotateFlip(RotateFlipType.Rotate180FlipNone)
-                        Case 1 '顺时针90度
+                        Case Turn.NineZero '顺时针90度
                             bitmapActivePicture(l).RotateFlip(RotateFlipType.Rotate90FlipNone)
                             RefreshPictureSize(sigDrawPictureSizeHeight(l), sigDrawPictureSizeWidth(l), l)
                     End Select
@@ -433,8 +433,8 @@ Partial Public Class BeginDrawForm
                     DrawPicture.DrawImage(bitmapActivePicture(l), New Rectangle(pointPictureStartPosition(l), sizePictureSize(l)))
                 Case ContainType.Line '画的是直线
                     Select Case intTurn(l) '确定直线的状态
-                        Case 0
-                        Case 3
+                        Case Turn.Zero
+                        Case Turn.TwoSevenZero
                             ' A segment turned 90 degrees either way about its midpoint covers the
                             ' same points, so turns 1 and 3 share this formula. Both branches
                             ' leave the new width non-negative, so the start is always the left
@@ -449,11 +449,11 @@ Partial Public Class BeginDrawForm
                                 RefreshPictureLocation((sigPictureDrawStartPositionX(l) + sigPictureDrawStartPositionX(l) + sigDrawPictureSizeWidth(l)) / 2 + sigDrawPictureSizeHeight(l) / 2, (sigPictureDrawStartPositiony(l) + sigPictureDrawStartPositiony(l) + sigDrawPictureSizeHeight(l)) / 2 - sigDrawPictureSizeWidth(l) / 2, l)
                                 RefreshPictureSize(-sigDrawPictureSizeHeight(l), sigDrawPictureSizeWidth(l), l)
                             End If
-                            intTurn(l) = 0
+                            intTurn(l) = Turn.Zero
                         ' Turning a segment, rectangle or ellipse 180 degrees about its centre
                         ' gives the same shape, so nothing changes here.
-                        Case 2
-                        Case 1
+                        Case Turn.OneEightZero
+                        Case Turn.NineZero
                             If sizePictureSize(l).Height > 0 Then
                                 RefreshPictureLocation((sigPictureDrawStartPositionX(l) + sigPictureDrawStartPositionX(l) + sigDrawPictureSizeWidth(l)) / 2 - sigDrawPictureSizeHeight(l) / 2, (sigPictureDrawStartPositiony(l) + sigPictureDrawStartPositiony(l) + sigDrawPictureSizeHeight(l)) / 2 + sigDrawPictureSizeWidth(l) / 2, l)
                                 RefreshPictureSize(sigDrawPictureSizeHeight(l), -sigDrawPictureSizeWidth(l), l)
@@ -461,7 +461,7 @@ Partial Public Class BeginDrawForm
                                 RefreshPictureLocation((sigPictureDrawStartPositionX(l) + sigPictureDrawStartPositionX(l) + sigDrawPictureSizeWidth(l)) / 2 + sigDrawPictureSizeHeight(l) / 2, (sigPictureDrawStartPositiony(l) + sigPictureDrawStartPositiony(l) + sigDrawPictureSizeHeight(l)) / 2 - sigDrawPictureSizeWidth(l) / 2, l)
                                 RefreshPictureSize(-sigDrawPictureSizeHeight(l), sigDrawPictureSizeWidth(l), l)
                             End If
-                            intTurn(l) = 0
+                            intTurn(l) = Turn.Zero
                     End Select
                     ' These branches hold no statements, so the line below is drawn the same way
                     ' whatever the signs of the size.
@@ -478,19 +478,19 @@ Partial Public Class BeginDrawForm
                     shapePen.Dispose()
                 Case ContainType.Rectangle '画的是空心方框
                     Select Case intTurn(l) '确定直线的状态
-                        Case 0
-                        Case 3
+                        Case Turn.Zero
+                        Case Turn.TwoSevenZero
                             ' The top-right corner stays fixed, and the box is rebuilt leftward
                             ' with a negative width. A 10×4 box at (0,0) becomes start (10,0) with
                             ' size (-4,10), covering x 6 to 10 and y 0 to 10.
                             RefreshPictureLocation(sigPictureDrawStartPositionX(l) + sigDrawPictureSizeWidth(l), sigPictureDrawStartPositiony(l), l)
                             RefreshPictureSize(-sigDrawPictureSizeHeight(l), sigDrawPictureSizeWidth(l), l)
-                            intTurn(l) = 0
-                        Case 2
-                        Case 1
+                            intTurn(l) = Turn.Zero
+                        Case Turn.OneEightZero
+                        Case Turn.NineZero
                             RefreshPictureLocation(sigPictureDrawStartPositionX(l) + sigDrawPictureSizeWidth(l), sigPictureDrawStartPositiony(l), l)
                             RefreshPictureSize(-sigDrawPictureSizeHeight(l), sigDrawPictureSizeWidth(l), l)
-                            intTurn(l) = 0
+                            intTurn(l) = Turn.Zero
                     End Select
                     ' The four branches turn the signed size into a top-left corner and a positive
                     ' size. The pen is centred on the outline, so the box is moved in by half the
@@ -510,18 +510,18 @@ Partial Public Class BeginDrawForm
                     shapePen.Dispose()
                 Case ContainType.Ellipse '画的是椭圆
                     Select Case intTurn(l) '确定直线的状态
-                        Case 0
-                        Case 3
+                        Case Turn.Zero
+                        Case Turn.TwoSevenZero
                             ' This is the same corner-anchored turn as for rectangles. The signed
                             ' size it leaves is handled by the branches below.
                             RefreshPictureLocation(sigPictureDrawStartPositionX(l) + sigDrawPictureSizeWidth(l), sigPictureDrawStartPositiony(l), l)
                             RefreshPictureSize(-sigDrawPictureSizeHeight(l), sigDrawPictureSizeWidth(l), l)
-                            intTurn(l) = 0
-                        Case 2
-                        Case 1
+                            intTurn(l) = Turn.Zero
+                        Case Turn.OneEightZero
+                        Case Turn.NineZero
                             RefreshPictureLocation(sigPictureDrawStartPositionX(l) + sigDrawPictureSizeWidth(l), sigPictureDrawStartPositiony(l), l)
                             RefreshPictureSize(-sigDrawPictureSizeHeight(l), sigDrawPictureSizeWidth(l), l)
-                            intTurn(l) = 0
+                            intTurn(l) = Turn.Zero
                     End Select
                     ' As with rectangles, a zero width or height matches no branch and no ellipse
                     ' is drawn.

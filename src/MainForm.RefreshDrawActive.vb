@@ -28,14 +28,14 @@ Partial Public Class MainForm
                         Case Is = 3
                             Data.bitmapActivePicture(i).RotateFlip(RotateFlipType.Rotate270FlipNone)
                             FunctionCollection.RefreshPictureSize(Data.sigDrawPictureSizeHeight(i), Data.sigDrawPictureSizeWidth(i), i)
-                            Data.intTurn(i) = 0
+                            Data.intTurn(i) = Turn.Zero
                         Case Is = 2
                             Data.bitmapActivePicture(i).RotateFlip(RotateFlipType.Rotate180FlipNone)
-                            Data.intTurn(i) = 0
+                            Data.intTurn(i) = Turn.Zero
                         Case Is = 1
                             Data.bitmapActivePicture(i).RotateFlip(RotateFlipType.Rotate90FlipNone)
                             FunctionCollection.RefreshPictureSize(Data.sigDrawPictureSizeHeight(i), Data.sigDrawPictureSizeWidth(i), i)
-                            Data.intTurn(i) = 0
+                            Data.intTurn(i) = Turn.Zero
                     End Select
                     ' Mirroring runs after turning, in the same order as for text. A quarter turn
                     ' and a flip do not commute, so swapping the two blocks changes the result.
@@ -446,7 +446,7 @@ Partial Public Class MainForm
                                 FunctionCollection.RefreshPictureSize(-Data.sigDrawPictureSizeHeight(i), Data.sigDrawPictureSizeWidth(i), i)
                             End If
 
-                            Data.intTurn(i) = 0
+                            Data.intTurn(i) = Turn.Zero
                         Case Is = 2
                         Case Is = 1
                             If Data.sizePictureSize(i).Height > 0 Then
@@ -456,7 +456,7 @@ Partial Public Class MainForm
                                 FunctionCollection.RefreshPictureLocation((Data.sigPictureDrawStartPositionX(i) + Data.sigPictureDrawStartPositionX(i) + Data.sigDrawPictureSizeWidth(i)) / 2 + Data.sigDrawPictureSizeHeight(i) / 2, (Data.sigPictureDrawStartPositiony(i) + Data.sigPictureDrawStartPositiony(i) + Data.sigDrawPictureSizeHeight(i)) / 2 - Data.sigDrawPictureSizeWidth(i) / 2, i)
                                 FunctionCollection.RefreshPictureSize(-Data.sigDrawPictureSizeHeight(i), Data.sigDrawPictureSizeWidth(i), i)
                             End If
-                            Data.intTurn(i) = 0
+                            Data.intTurn(i) = Turn.Zero
                     End Select
                     ' The end point is start plus size. The size may be negative, which gives the
                     ' direction.
@@ -472,12 +472,12 @@ Partial Public Class MainForm
                         Case Is = 3
                             FunctionCollection.RefreshPictureLocation(Data.sigPictureDrawStartPositionX(i) + Data.sigDrawPictureSizeWidth(i), Data.sigPictureDrawStartPositiony(i), i)
                             FunctionCollection.RefreshPictureSize(-Data.sigDrawPictureSizeHeight(i), Data.sigDrawPictureSizeWidth(i), i)
-                            Data.intTurn(i) = 0
+                            Data.intTurn(i) = Turn.Zero
                         Case Is = 2
                         Case Is = 1
                             FunctionCollection.RefreshPictureLocation(Data.sigPictureDrawStartPositionX(i) + Data.sigDrawPictureSizeWidth(i), Data.sigPictureDrawStartPositiony(i), i)
                             FunctionCollection.RefreshPictureSize(-Data.sigDrawPictureSizeHeight(i), Data.sigDrawPictureSizeWidth(i), i)
-                            Data.intTurn(i) = 0
+                            Data.intTurn(i) = Turn.Zero
                     End Select
                     ' The pen is centered on the outline, so the box is inset by half the line
                     ' width and shrunk by a whole one to keep the stroke inside it. The branches
@@ -502,12 +502,12 @@ Partial Public Class MainForm
                         Case Is = 3
                             FunctionCollection.RefreshPictureLocation(Data.sigPictureDrawStartPositionX(i) + Data.sigDrawPictureSizeWidth(i), Data.sigPictureDrawStartPositiony(i), i)
                             FunctionCollection.RefreshPictureSize(-Data.sigDrawPictureSizeHeight(i), Data.sigDrawPictureSizeWidth(i), i)
-                            Data.intTurn(i) = 0
+                            Data.intTurn(i) = Turn.Zero
                         Case Is = 2
                         Case Is = 1
                             FunctionCollection.RefreshPictureLocation(Data.sigPictureDrawStartPositionX(i) + Data.sigDrawPictureSizeWidth(i), Data.sigPictureDrawStartPositiony(i), i)
                             FunctionCollection.RefreshPictureSize(-Data.sigDrawPictureSizeHeight(i), Data.sigDrawPictureSizeWidth(i), i)
-                            Data.intTurn(i) = 0
+                            Data.intTurn(i) = Turn.Zero
                     End Select
                     ' With positive width and height the ellipse is inset like the rectangle. A
                     ' zero width or height matches no branch and draws nothing.
