@@ -257,7 +257,7 @@ Partial Public Class ActiveForm
                                             ' so every advance is rounded.
                                             intLastWidthLocation = bitmapLineTotalCharacter(intFor1)(intFor2).Width * sigTextWidthPro(intFor) + intLastWidthLocation + (intWordDis(intFor) / 100) * bitmapLineTotalCharacter(intFor1)(intFor2).Width * sigTextWidthPro(intFor)
                                             Select Case intFontStyle(intFor)
-                                                Case 1
+                                                Case enumFontStyle.Underline
                                                     If bolTextOpposite(intFor) = False Then
                                                         ' The underline sits 4/5 of the 好 height below the
                                                         ' line top with a pen 1/23 of that height. The
@@ -272,7 +272,7 @@ Partial Public Class ActiveForm
                                                     Else
                                                         gdrawPicture.DrawLine(penUnderlineWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5))
                                                     End If
-                                                Case 2
+                                                Case enumFontStyle.StrikeoutAndUnderLine
                                                     If bolTextOpposite(intFor) = False Then
                                                         gdrawPicture.DrawLine(penStrikeBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2))
                                                         gdrawPicture.DrawLine(penUnderlineBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5))
@@ -280,7 +280,7 @@ Partial Public Class ActiveForm
                                                         gdrawPicture.DrawLine(penStrikeWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2))
                                                         gdrawPicture.DrawLine(penUnderlineWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5))
                                                     End If
-                                                Case 3
+                                                Case enumFontStyle.Strikeout
                                                     If bolTextOpposite(intFor) = False Then
                                                         gdrawPicture.DrawLine(penStrikeBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2))
                                                     Else
@@ -334,13 +334,13 @@ Partial Public Class ActiveForm
                                             gdrawPicture.DrawImage(bitmapLineTotalCharacter(intFor1)(intFor2), CSng(intLastWidthLocation), CSng(intLastHeightLocation), bitmapLineTotalCharacter(intFor1)(intFor2).Width * sigTextWidthPro(intFor), bitmapLineTotalCharacter(intFor1)(intFor2).Height * sigTextHeightPro(intFor))
                                             intLastWidthLocation = bitmapLineTotalCharacter(intFor1)(intFor2).Width * sigTextWidthPro(intFor) + intLastWidthLocation + (intWordDis(intFor) / 100) * bitmapLineTotalCharacter(intFor1)(intFor2).Width * sigTextWidthPro(intFor)
                                             Select Case intFontStyle(intFor)
-                                                Case 1
+                                                Case enumFontStyle.Underline
                                                     If bolTextOpposite(intFor) = False Then
                                                         gdrawPicture.DrawLine(penUnderlineBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5))
                                                     Else
                                                         gdrawPicture.DrawLine(penUnderlineWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5))
                                                     End If
-                                                Case 2
+                                                Case enumFontStyle.StrikeoutAndUnderLine
                                                     If bolTextOpposite(intFor) = False Then
                                                         gdrawPicture.DrawLine(penStrikeBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2))
                                                         gdrawPicture.DrawLine(penUnderlineBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5))
@@ -348,7 +348,7 @@ Partial Public Class ActiveForm
                                                         gdrawPicture.DrawLine(penStrikeWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2))
                                                         gdrawPicture.DrawLine(penUnderlineWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5))
                                                     End If
-                                                Case 3
+                                                Case enumFontStyle.Strikeout
                                                     If bolTextOpposite(intFor) = False Then
                                                         gdrawPicture.DrawLine(penStrikeBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2))
                                                     Else
@@ -394,13 +394,13 @@ Partial Public Class ActiveForm
                                             gdrawPicture.DrawImage(bitmapLineTotalCharacter(intFor1)(intFor2), CSng(intLastWidthLocation), CSng(intLastHeightLocation), bitmapLineTotalCharacter(intFor1)(intFor2).Width * sigTextWidthPro(intFor), bitmapLineTotalCharacter(intFor1)(intFor2).Height * sigTextHeightPro(intFor))
                                             intLastWidthLocation = bitmapLineTotalCharacter(intFor1)(intFor2).Width * sigTextWidthPro(intFor) + intLastWidthLocation + (intWordDis(intFor) / 100) * bitmapLineTotalCharacter(intFor1)(intFor2).Width * sigTextWidthPro(intFor)
                                             Select Case intFontStyle(intFor)
-                                                Case 1
+                                                Case enumFontStyle.Underline
                                                     If bolTextOpposite(intFor) = False Then
                                                         gdrawPicture.DrawLine(penUnderlineBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5))
                                                     Else
                                                         gdrawPicture.DrawLine(penUnderlineWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5))
                                                     End If
-                                                Case 2
+                                                Case enumFontStyle.StrikeoutAndUnderLine
                                                     If bolTextOpposite(intFor) = False Then
                                                         gdrawPicture.DrawLine(penStrikeBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2))
                                                         gdrawPicture.DrawLine(penUnderlineBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5))
@@ -408,7 +408,7 @@ Partial Public Class ActiveForm
                                                         gdrawPicture.DrawLine(penStrikeWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2))
                                                         gdrawPicture.DrawLine(penUnderlineWhite, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) * 4 / 5))
                                                     End If
-                                                Case 3
+                                                Case enumFontStyle.Strikeout
                                                     If bolTextOpposite(intFor) = False Then
                                                         gdrawPicture.DrawLine(penStrikeBlack, intBeforePictureLocationX, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2), intLastWidthLocation, intLastHeightLocation + CInt(intSingleCharacterHeight * sigTextHeightPro(intFor) / 2))
                                                     Else

@@ -227,8 +227,8 @@ Partial Public Class BeginDrawForm
                                             ' 10 moves on 30 + 3 = 33.
                                             iWidth = iWidth + bitmapTextItem(i)(iStringSize).Width * sigTextWidthPro(l) + intWordDis(l) / 100 * bitmapTextItem(i)(iStringSize).Width * sigTextWidthPro(l)
                                             Select Case intFontStyle(l)
-                                                Case 0  '没有划线
-                                                Case 1  '下划线
+                                                Case enumFontStyle.Regular '没有划线
+                                                Case enumFontStyle.Underline '下划线
                                                     If bolTextOpposite(l) = False Then
                                                         ' Decoration offsets come from iSongHeight scaled by
                                                         ' sigTextHeightPro, and pen widths from iSongHeight
@@ -239,7 +239,7 @@ Partial Public Class BeginDrawForm
                                                     Else
                                                         DrawDecorationLine(bitmapTextPicture, Brushes.White, iSongHeight / 23, iRight, iHeight + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5), iWidth, iHeight + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5))
                                                     End If
-                                                Case 2  '中划线
+                                                Case enumFontStyle.StrikeoutAndUnderLine '中划线
                                                     If bolTextOpposite(l) = False Then
                                                         ' Style 2 draws two lines: one at half the height
                                                         ' and the underline at four fifths.
@@ -249,7 +249,7 @@ Partial Public Class BeginDrawForm
                                                         DrawDecorationLine(bitmapTextPicture, Brushes.White, iSongHeight / 25, iRight, iHeight + CInt(iSongHeight * sigTextHeightPro(l) / 2), iWidth, iHeight + CInt(iSongHeight * sigTextHeightPro(l) / 2))
                                                         DrawDecorationLine(bitmapTextPicture, Brushes.White, iSongHeight / 23, iRight, iHeight + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5), iWidth, iHeight + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5))
                                                     End If
-                                                Case 3     '删除线
+                                                Case enumFontStyle.Strikeout '删除线
                                                     If bolTextOpposite(l) = False Then
                                                         ' The strike line sits at half of the scaled
                                                         ' iSongHeight, e.g. 15 pixels down for 30 at scale
@@ -307,14 +307,14 @@ Partial Public Class BeginDrawForm
                                             bitmapTextPicture.DrawImage(bitmapTextItem(i)(iStringSize), iLeft, iWidth, bitmapTextItem(i)(iStringSize).Width * sigTextWidthPro(l), bitmapTextItem(i)(iStringSize).Height * sigTextHeightPro(l))
                                             iLeft = iLeft + bitmapTextItem(i)(iStringSize).Width * sigTextWidthPro(l) + intWordDis(l) / 100 * bitmapTextItem(i)(iStringSize).Width * sigTextWidthPro(l)
                                             Select Case intFontStyle(l)
-                                                Case 0 '不带划线 有一个空判断
-                                                Case 1  '下划线
+                                                Case enumFontStyle.Regular '不带划线 有一个空判断
+                                                Case enumFontStyle.Underline '下划线
                                                     If bolTextOpposite(l) = False Then
                                                         DrawDecorationLine(bitmapTextPicture, Brushes.Black, iSongHeight / 23, j, iWidth + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5), iLeft, iWidth + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5))
                                                     Else
                                                         DrawDecorationLine(bitmapTextPicture, Brushes.White, iSongHeight / 23, j, iWidth + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5), iLeft, iWidth + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5))
                                                     End If
-                                                Case 2  '中划线
+                                                Case enumFontStyle.StrikeoutAndUnderLine '中划线
                                                     If bolTextOpposite(l) = False Then
                                                         DrawDecorationLine(bitmapTextPicture, Brushes.Black, iSongHeight / 25, j, iWidth + CInt(iSongHeight * sigTextHeightPro(l) / 2), iLeft, iWidth + CInt(iSongHeight * sigTextHeightPro(l) / 2))
                                                         DrawDecorationLine(bitmapTextPicture, Brushes.Black, iSongHeight / 23, j, iWidth + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5), iLeft, iWidth + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5))
@@ -322,7 +322,7 @@ Partial Public Class BeginDrawForm
                                                         DrawDecorationLine(bitmapTextPicture, Brushes.White, iSongHeight / 25, j, iWidth + CInt(iSongHeight * sigTextHeightPro(l) / 2), iLeft, iWidth + CInt(iSongHeight * sigTextHeightPro(l) / 2))
                                                         DrawDecorationLine(bitmapTextPicture, Brushes.White, iSongHeight / 23, j, iWidth + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5), iLeft, iWidth + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5))
                                                     End If
-                                                Case 3     '删除线
+                                                Case enumFontStyle.Strikeout '删除线
                                                     If bolTextOpposite(l) = False Then
                                                         DrawDecorationLine(bitmapTextPicture, Brushes.Black, iSongHeight / 25, j, iWidth + CInt(iSongHeight * sigTextHeightPro(l) / 2), iLeft, iWidth + CInt(iSongHeight * sigTextHeightPro(l) / 2))
                                                     Else
@@ -367,14 +367,14 @@ Partial Public Class BeginDrawForm
                                             bitmapTextPicture.DrawImage(bitmapTextItem(i)(iStringSize), iLeft, iWidth, bitmapTextItem(i)(iStringSize).Width * sigTextWidthPro(l), bitmapTextItem(i)(iStringSize).Height * sigTextHeightPro(l))
                                             iLeft = iLeft + bitmapTextItem(i)(iStringSize).Width * sigTextWidthPro(l) + intWordDis(l) / 100 * bitmapTextItem(i)(iStringSize).Width * sigTextWidthPro(l)
                                             Select Case intFontStyle(l)
-                                                Case 0 '不带划线 有一个空判断
-                                                Case 1  '下划线
+                                                Case enumFontStyle.Regular '不带划线 有一个空判断
+                                                Case enumFontStyle.Underline '下划线
                                                     If bolTextOpposite(l) = False Then
                                                         DrawDecorationLine(bitmapTextPicture, Brushes.Black, iSongHeight / 23, j, iWidth + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5), iLeft, iWidth + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5))
                                                     Else
                                                         DrawDecorationLine(bitmapTextPicture, Brushes.White, iSongHeight / 23, j, iWidth + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5), iLeft, iWidth + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5))
                                                     End If
-                                                Case 2  '中划线
+                                                Case enumFontStyle.StrikeoutAndUnderLine '中划线
                                                     If bolTextOpposite(l) = False Then
                                                         DrawDecorationLine(bitmapTextPicture, Brushes.Black, iSongHeight / 25, j, iWidth + CInt(iSongHeight * sigTextHeightPro(l) / 2), iLeft, iWidth + CInt(iSongHeight * sigTextHeightPro(l) / 2))
                                                         DrawDecorationLine(bitmapTextPicture, Brushes.Black, iSongHeight / 23, j, iWidth + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5), iLeft, iWidth + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5))
@@ -382,7 +382,7 @@ Partial Public Class BeginDrawForm
                                                         DrawDecorationLine(bitmapTextPicture, Brushes.White, iSongHeight / 25, j, iWidth + CInt(iSongHeight * sigTextHeightPro(l) / 2), iLeft, iWidth + CInt(iSongHeight * sigTextHeightPro(l) / 2))
                                                         DrawDecorationLine(bitmapTextPicture, Brushes.White, iSongHeight / 23, j, iWidth + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5), iLeft, iWidth + CInt(iSongHeight * sigTextHeightPro(l) * 4 / 5))
                                                     End If
-                                                Case 3     '删除线
+                                                Case enumFontStyle.Strikeout '删除线
                                                     If bolTextOpposite(l) = False Then
                                                         DrawDecorationLine(bitmapTextPicture, Brushes.Black, iSongHeight / 25, j, iWidth + CInt(iSongHeight * sigTextHeightPro(l) / 2), iLeft, iWidth + CInt(iSongHeight * sigTextHeightPro(l) / 2))
                                                     Else
