@@ -18,7 +18,7 @@ Partial Public Class ActiveForm
         Dim imoseButtonClickStatue As Integer = intButtonClickStatue
         Dim imouseDownMousePositionStatu
         Select Case imoseButtonClickStatue
-            Case 0
+            Case enumButtonClickStatue.Selected
                 ' Uses the point saved by pboxActive_MouseDown rather than a fresh position. By
                 ' the time this runs, MouseDown has already changed the selection.
                 imouseDownMousePositionStatu = Judgemousepositionstatue(pointMouseDownPositionToActive)
@@ -153,7 +153,7 @@ Partial Public Class ActiveForm
         ' to 8 a Ctrl-click creates nothing.
         If (Control.ModifierKeys And Keys.Control) = Keys.Control Then
             Select Case intButtonClickStatue
-                Case 0
+                Case enumButtonClickStatue.Selected
                     imouseDownMousePositionStatu = Judgemousepositionstatue(pointMouseDownPositionToActive)
                     If imouseDownMousePositionStatu = MousePositionStatue.InSelectedObjetAndInTopObject Then
                         ' Makes the upper bound Total+1, which always leaves room for the new
@@ -190,9 +190,9 @@ Partial Public Class ActiveForm
                         Call RefreshActive()
 
                     End If
-                Case 6
-                Case 7
-                Case 8
+                Case enumButtonClickStatue.AddLine
+                Case enumButtonClickStatue.AddRec
+                Case enumButtonClickStatue.AddEllipse
             End Select
             MainForm.RefreshButton()
             ' Called after the selection has changed, so the stored status reflects the new
@@ -201,7 +201,7 @@ Partial Public Class ActiveForm
             Call FunctionCollection.RefreshSelectOject()
         Else
             Select Case intButtonClickStatue
-                Case 0
+                Case enumButtonClickStatue.Selected
                     imouseDownMousePositionStatu = Judgemousepositionstatue(pointMouseDownPositionToActive)
                     If imouseDownMousePositionStatu = MousePositionStatue.InSelectedObjetAndInTopObject Then
                         ' Writes index 0 without a ReDim, so intSelectedPictureCount must already
@@ -227,7 +227,7 @@ Partial Public Class ActiveForm
                         Call RefreshActive()
 
                     End If
-                Case 6
+                Case enumButtonClickStatue.AddLine
                     ' RedimPreData has to come first so that slot intPictureCount exists before
                     ' the assignments below. The new object takes the index equal to the old
                     ' count. The count is raised only after the object is selected.
@@ -250,7 +250,7 @@ Partial Public Class ActiveForm
 
                     intActiveContainObject = 0
                     intSelectObject = 0
-                Case 7
+                Case enumButtonClickStatue.AddRec
                     Call FunctionCollection.RedimPreData(intPictureCount)
                     bolKeepScale(intPictureCount) = False
                     sigLineWidth(intPictureCount) = 0.1
@@ -262,7 +262,7 @@ Partial Public Class ActiveForm
 
                     intActiveContainObject = 0
                     intSelectObject = 0
-                Case 8
+                Case enumButtonClickStatue.AddEllipse
                     Call FunctionCollection.RedimPreData(intPictureCount)
                     bolKeepScale(intPictureCount) = False
                     sigLineWidth(intPictureCount) = 0.1

@@ -27,7 +27,7 @@ Partial Public Class ActiveForm
             ' it a drag, so placing objects and moving the machine only happen on a still click.
             If Data.pointMouseUpPositionToActive = Data.pointMouseDownPositionToActive Then
                 Select Case Data.intButtonClickStatue
-                    Case 1                       '放置图片
+                    Case enumButtonClickStatue.AddPicture '放置图片
                         ' The per-object arrays are resized for the current count before anything
                         ' is written at index intPictureCount.
                         RedimPreData(Data.intPictureCount)
@@ -54,12 +54,12 @@ Partial Public Class ActiveForm
                         RefreshActive()
                         Data.intActiveContainObject = 0
                         ' The mode returns to 0 so the next click does not place another object.
-                        Data.intButtonClickStatue = 0
+                        Data.intButtonClickStatue = enumButtonClickStatue.Selected
                         Data.intSelectObject = 0
                         ' The index is count - 1 because the count was already incremented above.
                         Data.bolKeepScale(Data.intPictureCount - 1) = True
                         
-                    Case 2  '添加文字
+                    Case enumButtonClickStatue.AddText '添加文字
                         RedimPreData(Data.intPictureCount)
 
                             Data.intContainType(intPictureCount) = ContainType.Text
@@ -85,7 +85,7 @@ Partial Public Class ActiveForm
                             Data.intPictureCount = Data.intPictureCount + 1
                             RefreshActive()
                             Data.intActiveContainObject = 0
-                            Data.intButtonClickStatue = 0
+                            Data.intButtonClickStatue = enumButtonClickStatue.Selected
 
                         ' This disposes the Graphics made from the bitmap. The bitmap itself stays
                         ' in bitmapActivePicture.
@@ -93,8 +93,8 @@ Partial Public Class ActiveForm
                         Data.intSelectObject = 0
                         Data.bolKeepScale(Data.intPictureCount - 1) = True
 
-                    Case 0
-                    Case 6
+                    Case enumButtonClickStatue.Selected
+                    Case enumButtonClickStatue.AddLine
                         ' In modes 6 to 8, a click without a drag drops the last object. The
                         ' arrays are resized for count - 1 and the selection is cleared. This
                         ' expects at least one object to exist.
@@ -102,21 +102,21 @@ Partial Public Class ActiveForm
                         Data.intSelectedPictureTotal = 0
                         Data.intPictureCount = Data.intPictureCount - 1
 
-                        Data.intButtonClickStatue = 0
-                    Case 7
+                        Data.intButtonClickStatue = enumButtonClickStatue.Selected
+                    Case enumButtonClickStatue.AddRec
                         RedimPreData(Data.intPictureCount - 1)
                         Data.intSelectedPictureTotal = 0
                         Data.intPictureCount = Data.intPictureCount - 1
 
-                        Data.intButtonClickStatue = 0
+                        Data.intButtonClickStatue = enumButtonClickStatue.Selected
 
-                    Case 8
+                    Case enumButtonClickStatue.AddEllipse
                         RedimPreData(Data.intPictureCount - 1)
                         Data.intSelectedPictureTotal = 0
                         Data.intPictureCount = Data.intPictureCount - 1
 
-                        Data.intButtonClickStatue = 0
-                    Case 9
+                        Data.intButtonClickStatue = enumButtonClickStatue.Selected
+                    Case enumButtonClickStatue.AnyLocation
                         ' The machine head is only moved when both coordinates are within machine
                         ' travel. Travel is parsed with Val, which reads non-numeric text as 0, so
                         ' then any positive coordinate is refused. Only the upper bounds are
@@ -131,10 +131,10 @@ Partial Public Class ActiveForm
                 End Select
             Else
                 Select Case Data.intButtonClickStatue
-                    Case 1  '放置图片
+                    Case enumButtonClickStatue.AddPicture '放置图片
 
-                    Case 2 '放置文字
-                    Case 0  '原始视图
+                    Case enumButtonClickStatue.AddText '放置文字
+                    Case enumButtonClickStatue.Selected '原始视图
                         ' A drag in the default mode enforces a minimum size on the first selected
                         ' object. Each dimension whose magnitude is at most the line width becomes
                         ' line width + 0.1, and keeps its sign. Larger dimensions stay as they
@@ -196,13 +196,13 @@ Partial Public Class ActiveForm
                             End If
                         End If
 
-                    Case 6
-                        Data.intButtonClickStatue = 0
-                    Case 7
-                        Data.intButtonClickStatue = 0
-                    Case 8
-                        Data.intButtonClickStatue = 0
-                    Case 9
+                    Case enumButtonClickStatue.AddLine
+                        Data.intButtonClickStatue = enumButtonClickStatue.Selected
+                    Case enumButtonClickStatue.AddRec
+                        Data.intButtonClickStatue = enumButtonClickStatue.Selected
+                    Case enumButtonClickStatue.AddEllipse
+                        Data.intButtonClickStatue = enumButtonClickStatue.Selected
+                    Case enumButtonClickStatue.AnyLocation
 
                 End Select
             End If
@@ -276,7 +276,7 @@ Partial Public Class ActiveForm
             Dim sizeActiveLocation() As Single = New Single(Data.intPictureCount - 1) {}
             Dim sizeActiveLocationY() As Single = New Single(Data.intPictureCount - 1) {}
             Select Case Data.intButtonClickStatue
-                Case 3  '放大视图
+                Case enumButtonClickStatue.Enlarge '放大视图
                     ' Zooming in only happens while the result stays below 150. A click that would
                     ' reach 150 or more changes nothing, not even the fonts.
                     If Data.intShowAccurance + 10 < 150 Then
@@ -314,7 +314,7 @@ Partial Public Class ActiveForm
                         RefreshActive()
                     End If
 
-                Case 4  '缩小视图
+                Case enumButtonClickStatue.Shrink '缩小视图
                     If Data.intPictureCount > 0 Then
                         For intI As Integer = 0 To Data.intPictureCount - 1
                             sizeActiveSize(intI) = ShowDistanceToDrawDistance(Data.pointPictureStartPosition(intI).X)

@@ -1005,15 +1005,15 @@ Public Class MachionControlForm
             ' Status 9 makes the cancel handler skip E03; it is set only while strActiveStatue
             ' reports an active item.
             If strActiveStatue.bolHaveActive Then
-                intButtonClickStatue = 9
+                intButtonClickStatue = enumButtonClickStatue.AnyLocation
             Else
-                intButtonClickStatue = 0
+                intButtonClickStatue = enumButtonClickStatue.Selected
             End If
         Else
             btnAnyLocation.Enabled = False
             tboxAnyLocationX.Enabled = False
             tboxAnyLocationY.Enabled = False
-            intButtonClickStatue = 0
+            intButtonClickStatue = enumButtonClickStatue.Selected
         End If
     End Sub
 
@@ -1021,7 +1021,7 @@ Public Class MachionControlForm
         ' CheckedChanged fires both when the cancel option is selected and when it is cleared, so
         ' E03 goes out on either change unless the status is 9. The result of StopAnyLocation is
         ' ignored; a failure only shows the message.
-        If intButtonClickStatue = 9 Then
+        If intButtonClickStatue = enumButtonClickStatue.AnyLocation Then
         Else
             StopAnyLocation()
         End If

@@ -6,8 +6,8 @@ Partial Public Class MainForm
 
    
     Private Sub tsbAddEllipse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbAddEllipse.Click
-        If intButtonClickStatue <> 9 Then
-            intButtonClickStatue = 8
+        If intButtonClickStatue <> enumButtonClickStatue.AnyLocation Then
+            intButtonClickStatue = enumButtonClickStatue.AddEllipse
         End If
     
     End Sub

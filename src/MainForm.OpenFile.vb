@@ -637,10 +637,10 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub tsbAddText_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbAddText.Click
-        If intButtonClickStatue = 9 Then
+        If intButtonClickStatue = enumButtonClickStatue.AnyLocation Then
             Exit Sub
         End If
-        intButtonClickStatue = 2
+        intButtonClickStatue = enumButtonClickStatue.AddText
 
     End Sub
 
@@ -663,20 +663,20 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub tsbLarge_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbLarge.Click
-        If intButtonClickStatue = 9 Then
+        If intButtonClickStatue = enumButtonClickStatue.AnyLocation Then
             Exit Sub
 
         End If
-        intButtonClickStatue = 3
+        intButtonClickStatue = enumButtonClickStatue.Enlarge
 
     End Sub
 
     Private Sub tsbShrink_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbShrink.Click
-        If intButtonClickStatue = 9 Then
+        If intButtonClickStatue = enumButtonClickStatue.AnyLocation Then
             Exit Sub
 
         End If
-        intButtonClickStatue = 4
+        intButtonClickStatue = enumButtonClickStatue.Shrink
 
     End Sub
 
@@ -684,7 +684,7 @@ Partial Public Class MainForm
     Public Sub tsbDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbDelete.Click
         Dim j As Integer
         ' Status 5 holds only while deleting and is set back to 0 at the end.
-        intButtonClickStatue = 5
+        intButtonClickStatue = enumButtonClickStatue.Delete
         ' Deleting acts only when exactly one item is selected. With several selected, no branch
         ' runs and only the refresh and the status reset happen.
         If intSelectedPictureTotal = 1 And intPictureCount > 1 And intSelectedPictureCount(0) <> intPictureCount - 1 Then
@@ -737,31 +737,31 @@ Partial Public Class MainForm
 
         End If
         NewActiveForm.Refresh()
-        intButtonClickStatue = 0
+        intButtonClickStatue = enumButtonClickStatue.Selected
 
     End Sub
 
 
     Private Sub ToolStripButton10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles stbSelected.Click
-        intButtonClickStatue = 0
+        intButtonClickStatue = enumButtonClickStatue.Selected
 
     End Sub
 
     Private Sub tsbAddLine_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbAddLine.Click
-        If intButtonClickStatue = 9 Then
+        If intButtonClickStatue = enumButtonClickStatue.AnyLocation Then
             Exit Sub
 
         End If
-        intButtonClickStatue = 6
+        intButtonClickStatue = enumButtonClickStatue.AddLine
 
     End Sub
 
     Private Sub tsbAddRec_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbAddRec.Click
-        If intButtonClickStatue = 9 Then
+        If intButtonClickStatue = enumButtonClickStatue.AnyLocation Then
             Exit Sub
 
         End If
-        intButtonClickStatue = 7
+        intButtonClickStatue = enumButtonClickStatue.AddRec
     End Sub
 
     '建立画布窗口（关闭已有的画布）；新画布取标尺的默认值，从文件读入的值保留
@@ -782,7 +782,7 @@ Partial Public Class MainForm
         If ActiveFormOption.ShowDialog = Windows.Forms.DialogResult.OK Then
             intPictureCount = 0
             RedimData(0)
-            intButtonClickStatue = 0
+            intButtonClickStatue = enumButtonClickStatue.Selected
             CreatActiveForm()
             strActiveStatue.bolHaveActive = True
             RefreshButton()

@@ -177,8 +177,8 @@ Partial Public Class MainForm
     Private Sub tsbAddPicture_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
                                     Handles tsbAddPicture.Click
         ' A click here never replaces state 9. Any other state becomes 1.
-        If Data.intButtonClickStatue <> 9 Then
-            Data.intButtonClickStatue = 1
+        If Data.intButtonClickStatue <> enumButtonClickStatue.AnyLocation Then
+            Data.intButtonClickStatue = enumButtonClickStatue.AddPicture
         End If
     End Sub
 
