@@ -26,13 +26,13 @@ Partial Public Class MainForm
         Try
         br = New BinaryReader(file)
         '读文件头标识，是E雕文件还时2007前E雕文件
-        intData = br.ReadBytes(Convert.ToInt32(4))
+        intData = br.ReadBytes(4)
         length = BitConverter.ToInt32(intData, 0)
         ' A header length is used only if it is positive and fits in the bytes left. Anything
         ' else, such as the first four bytes of an older file read as an Int32, sends the file to
         ' the "V2" scan below.
         If length > 0 AndAlso length <= file.Length - file.Position Then
-            LongData = br.ReadBytes(Convert.ToInt32(length))
+            LongData = br.ReadBytes(length)
             strFileInfo = System.Text.Encoding.Unicode.GetString(LongData, 0, LongData.Length)
         Else
             strFileInfo = " "
@@ -41,78 +41,78 @@ Partial Public Class MainForm
         ' those four bytes. Any other header string is treated as the older format.
         If strFileInfo = "V1" Then
             '读合幅画布宽度
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             intActiveFormW = BitConverter.ToInt32(intData, 0)
             '读合幅画布高度
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             intActiveFormH = BitConverter.ToInt32(intData, 0)
             '读标尺宽度
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             intRulerWidth = BitConverter.ToInt32(intData, 0)
             '读精度
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             intAccurance = BitConverter.ToInt32(intData, 0)
             '读显示精度
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             intShowAccurance = BitConverter.ToInt32(intData, 0)
             '读纯标尺精度
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             intRulerAccurance = BitConverter.ToInt32(intData, 0)
             '读合幅画布到标尺的距离
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             intActiveToRuler = BitConverter.ToInt32(intData, 0)
             '读显示合幅画布的起始点x坐标
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             pointShowActiveStartPosition.X = BitConverter.ToInt32(intData, 0)
             '读显示合幅画布的起始点y坐标
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             pointShowActiveStartPosition.Y = BitConverter.ToInt32(intData, 0)
             '读画布里图片数量
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             ' The item count is checked only against the bytes remaining. This is a loose bound,
             ' since each item takes many bytes, but it stops a negative or oversized count before
             ' the per-item arrays are sized.
             intPictureCount = CheckCount(BitConverter.ToInt32(intData, 0), file)
             '读鼠标定位的图片序号
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             intMouseOnObjectNumber = BitConverter.ToInt32(intData, 0)
             '读已选择图片总数
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             intSelectedPictureTotal = BitConverter.ToInt32(intData, 0)
             '读选择后包含的图片总数
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             intActiveContainObject = BitConverter.ToInt32(intData, 0)
             '读点中物体
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             intSelectObject = BitConverter.ToInt32(intData, 0)
             '读鼠标按下时鼠标应在的位置
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             intMouseDownMousePositionStatue = BitConverter.ToInt32(intData, 0)
             '读画图模式
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             intDrawMode = BitConverter.ToInt32(intData, 0)
             '读画图的数量，大于1为批量画图
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             intDrawCount = BitConverter.ToInt32(intData, 0)
             '读阈值
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             intThreshold = BitConverter.ToInt32(intData, 0)
             '读横向比例
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             Xscale = BitConverter.ToSingle(intData, 0)
             '读纵向比例
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             yscale = BitConverter.ToSingle(intData, 0)
             '读语言变量
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             intLanguage = BitConverter.ToInt32(intData, 0)
 
             '读取合幅所有图片
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             ' Length in bytes of the encoded whole-canvas image, which Bitmap.FromStream decodes.
             ' It is checked against the remaining bytes before the read.
             length = CheckCount(BitConverter.ToInt32(intData, 0), file)
-            LongData = br.ReadBytes(Convert.ToInt32(length))
+            LongData = br.ReadBytes(length)
             ms = New MemoryStream(LongData)
             bitmapWholeActivePicture = Bitmap.FromStream(ms)
             ms.Close()
@@ -123,136 +123,136 @@ Partial Public Class MainForm
             ' written after RedimPreData(intPictureCount).
             For i = 0 To (intPictureCount - 1)
                 '原点的D   R
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 sigMouseDownTextR(i) = BitConverter.ToSingle(intData, 0)
                 '起始角度
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 intTextStartAngel(i) = BitConverter.ToInt32(intData, 0)
                 '椭圆的高,半径（垂直)
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 sigTextEllipesHeight(i) = BitConverter.ToSingle(intData, 0)
                 '椭圆的宽，半径（水平)
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 sigTextEllipesWidth(i) = BitConverter.ToSingle(intData, 0)
                 '图片开始点的位置
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 pointPictureStartPosition(i).X = BitConverter.ToInt32(intData, 0)
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 pointPictureStartPosition(i).Y = BitConverter.ToInt32(intData, 0)
                 '图片大小
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 sizePictureSize(i).Width = BitConverter.ToInt32(intData, 0)
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 sizePictureSize(i).Height = BitConverter.ToInt32(intData, 0)
                 '图片本身
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 length = CheckCount(BitConverter.ToInt32(intData, 0), file)
-                LongData = br.ReadBytes(Convert.ToInt32(length))
+                LongData = br.ReadBytes(length)
                 msPicture = New MemoryStream(LongData)
                 bitmapActivePicture(i) = Bitmap.FromStream(msPicture)
                 ms.Close()
 
                 '图片的设置
                 '包含物体类型product类型判断--自定义，业务，载片信息
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 intContainType(i) = BitConverter.ToInt32(intData, 0)
                 '物体类型判断      text 还是线
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 intTextType(i) = BitConverter.ToInt32(intData, 0)
                 '文字横向类型  直线，弓行，圆形，扇形，弧里，自定义
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 intTextHorizentalType(i) = BitConverter.ToInt32(intData, 0)
                 '标尺的间距  像素
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 intTextDis(i) = BitConverter.ToInt32(intData, 0)
                 '文字的走向     顺时针，逆时针，
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 intTextTurnDir(i) = BitConverter.ToInt32(intData, 0)
                 '文字的首位方向  向里，向外，左边，右边，顶部，底部
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 intTextDir(i) = BitConverter.ToInt32(intData, 0)
                 '原点的D   R
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 sigTextR(i) = BitConverter.ToSingle(intData, 0)
                 '原点的角度
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 intTextAngel(i) = BitConverter.ToInt32(intData, 0)
                 ' One byte, read as True when nonzero. One-byte and four-byte reads must follow
                 ' the writer's order exactly, because a size change shifts every later field.
-                intData = br.ReadBytes(Convert.ToInt32(1))
+                intData = br.ReadBytes(1)
                 bolTextOpposite(i) = BitConverter.ToBoolean(intData, 0)
                 '文字之间的空隙  Int
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 intWordDis(i) = BitConverter.ToInt32(intData, 0)
                 '镜像--不用考虑
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 intTurn(i) = BitConverter.ToInt32(intData, 0)
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 intMirror(i) = BitConverter.ToInt32(intData, 0)
                 '缩放类型
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 intZoomStyle(i) = BitConverter.ToInt32(intData, 0)
                 '是否保持缩放
-                intData = br.ReadBytes(Convert.ToInt32(1))
+                intData = br.ReadBytes(1)
                 bolKeepScale(i) = BitConverter.ToBoolean(intData, 0)
                 '记录鼠标点中时图片的位置
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 pointMouseDownPictureStartPosition(i).X = BitConverter.ToInt32(intData, 0)
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 pointMouseDownPictureStartPosition(i).Y = BitConverter.ToInt32(intData, 0)
                 '记录鼠标点中时图片的大小，当调高宽的比例时 不能再缩放
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 sizeMouseDownPictureSize(i).Width = BitConverter.ToInt32(intData, 0)
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 sizeMouseDownPictureSize(i).Height = BitConverter.ToInt32(intData, 0)
                 '记录画图图片的高度
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 sigDrawPictureSizeHeight(i) = BitConverter.ToSingle(intData, 0)
                 '记录画图图片的宽度
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 sigDrawPictureSizeWidth(i) = BitConverter.ToSingle(intData, 0)
                 '记录画图图片的开始位置坐标
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 sigPictureDrawStartPositionX(i) = BitConverter.ToSingle(intData, 0)
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 sigPictureDrawStartPositiony(i) = BitConverter.ToSingle(intData, 0)
                 '记录文字矩框的高乘以宽的平方个像素点数的文字，默认为10000
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 sigTextHeightPro(i) = BitConverter.ToSingle(intData, 0)
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 sigTextWidthPro(i) = BitConverter.ToSingle(intData, 0)
                 '记录输入的字符String
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 length = CheckCount(BitConverter.ToInt32(intData, 0), file)
-                LongData = br.ReadBytes(Convert.ToInt32(length))
+                LongData = br.ReadBytes(length)
                 ' The length prefix counts bytes, not characters. UTF-16 uses two bytes per
                 ' character here, so "AB" is stored with length 4.
                 strTextString(i) = System.Text.Encoding.Unicode.GetString(LongData, 0, LongData.Length)
                 '记录字体类型 加粗 或者空
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 intFontStyle(i) = BitConverter.ToInt32(intData, 0)
                 '记录线的宽度
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 sigLineWidth(i) = BitConverter.ToSingle(intData, 0)
 
                 '记录字符是否有标识文字
-                intData = br.ReadBytes(Convert.ToInt32(1))
+                intData = br.ReadBytes(1)
                 bolTextAddNum(i) = BitConverter.ToBoolean(intData, 0)
                 '记录字体
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 length = CheckCount(BitConverter.ToInt32(intData, 0), file)
                 ' The font family name stays in LongData until the Font is built below. No other
                 ' read into LongData may be placed between here and there.
-                LongData = br.ReadBytes(Convert.ToInt32(length))
+                LongData = br.ReadBytes(length)
                 '是否加粗
-                intData = br.ReadBytes(Convert.ToInt32(1))
+                intData = br.ReadBytes(1)
                 '是否有下划线
-                intData = br.ReadBytes(Convert.ToInt32(1))
+                intData = br.ReadBytes(1)
                 '记录一些字体大小
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 singleVarToChange = BitConverter.ToSingle(intData, 0)
                 '记录一些字体加粗之类
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 ' Only 0, 1 and 2 build a Font, as regular, bold and italic. Any other value
                 ' leaves fontTextFont(i) unassigned by this loop.
                 Select Case BitConverter.ToInt32(intData, 0)
@@ -323,14 +323,14 @@ Partial Public Class MainForm
             ReDim SingleData(1)
             '直到读取到V2才开始读
             While True
-                SingleData = br.ReadBytes(Convert.ToInt32(1))
+                SingleData = br.ReadBytes(1)
                 If SingleData.Length = 0 Then Throw New EndOfStreamException()
                 ' The older format is found by scanning single bytes for 0x56 followed by 0x32,
                 ' the ASCII letters "V2", and reading starts right after them. After a 0x56 the
                 ' next byte is consumed either way, so a 0x56 directly after another 0x56 is not
                 ' tried as a new start.
                 If SingleData(0) = &H56 Then
-                    SingleData = br.ReadBytes(Convert.ToInt32(1))
+                    SingleData = br.ReadBytes(1)
                     If SingleData.Length = 0 Then Throw New EndOfStreamException()
                     If SingleData(0) = &H32 Then
                         Exit While
@@ -339,75 +339,75 @@ Partial Public Class MainForm
 
             End While
             '读合幅画布宽度
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             ' Same field order as the V1 branch above. A change to one branch must be made to the
             ' other, or files of that format will be misread.
             intActiveFormW = BitConverter.ToInt32(intData, 0)
             '读合幅画布高度
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             intActiveFormH = BitConverter.ToInt32(intData, 0)
             '读标尺宽度
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             intRulerWidth = BitConverter.ToInt32(intData, 0)
             '读精度
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             intAccurance = BitConverter.ToInt32(intData, 0)
             '读显示精度
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             intShowAccurance = BitConverter.ToInt32(intData, 0)
             '读纯标尺精度
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             intRulerAccurance = BitConverter.ToInt32(intData, 0)
             '读合幅画布到标尺的距离
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             intActiveToRuler = BitConverter.ToInt32(intData, 0)
             '读显示合幅画布的起始点x坐标
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             pointShowActiveStartPosition.X = BitConverter.ToInt32(intData, 0)
             '读显示合幅画布的起始点y坐标
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             pointShowActiveStartPosition.Y = BitConverter.ToInt32(intData, 0)
             '读画布里图片数量
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             intPictureCount = CheckCount(BitConverter.ToInt32(intData, 0), file)
             '读鼠标定位的图片序号
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             intMouseOnObjectNumber = BitConverter.ToInt32(intData, 0)
             '读已选择图片总数
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             intSelectedPictureTotal = BitConverter.ToInt32(intData, 0)
             '读选择后包含的图片总数
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             intActiveContainObject = BitConverter.ToInt32(intData, 0)
             '读点中物体
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             intSelectObject = BitConverter.ToInt32(intData, 0)
             '读鼠标按下时鼠标应在的位置
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             intMouseDownMousePositionStatue = BitConverter.ToInt32(intData, 0)
             '读画图模式
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             intDrawMode = BitConverter.ToInt32(intData, 0)
             '读画图的数量，大于1为批量画图
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             intDrawCount = BitConverter.ToInt32(intData, 0)
             '读阈值
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             intThreshold = BitConverter.ToInt32(intData, 0)
             '读横向比例
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             Xscale = BitConverter.ToSingle(intData, 0)
             '读纵向比例
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             yscale = BitConverter.ToSingle(intData, 0)
             '读语言变量
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             intLanguage = BitConverter.ToInt32(intData, 0)
 
             '读取合幅所有图片
-            intData = br.ReadBytes(Convert.ToInt32(4))
+            intData = br.ReadBytes(4)
             length = CheckCount(BitConverter.ToInt32(intData, 0), file)
-            LongData = br.ReadBytes(Convert.ToInt32(length))
+            LongData = br.ReadBytes(length)
             ms = New MemoryStream(LongData)
             bitmapWholeActivePicture = Bitmap.FromStream(ms)
             ms.Close()
@@ -416,130 +416,130 @@ Partial Public Class MainForm
             Call RedimPreData(intPictureCount)
             For i = 0 To (intPictureCount - 1)
                 '原点的D   R
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 sigMouseDownTextR(i) = BitConverter.ToSingle(intData, 0)
                 '起始角度
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 intTextStartAngel(i) = BitConverter.ToInt32(intData, 0)
                 '椭圆的高,半径（垂直)
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 sigTextEllipesHeight(i) = BitConverter.ToSingle(intData, 0)
                 '椭圆的宽，半径（水平)
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 sigTextEllipesWidth(i) = BitConverter.ToSingle(intData, 0)
                 '图片开始点的位置
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 pointPictureStartPosition(i).X = BitConverter.ToInt32(intData, 0)
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 pointPictureStartPosition(i).Y = BitConverter.ToInt32(intData, 0)
                 '图片大小
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 sizePictureSize(i).Width = BitConverter.ToInt32(intData, 0)
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 sizePictureSize(i).Height = BitConverter.ToInt32(intData, 0)
                 '图片本身
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 length = CheckCount(BitConverter.ToInt32(intData, 0), file)
-                LongData = br.ReadBytes(Convert.ToInt32(length))
+                LongData = br.ReadBytes(length)
                 msPicture = New MemoryStream(LongData)
                 bitmapActivePicture(i) = Bitmap.FromStream(msPicture)
                 ms.Close()
 
                 '图片的设置
                 '包含物体类型product类型判断--自定义，业务，载片信息
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 intContainType(i) = BitConverter.ToInt32(intData, 0)
                 '物体类型判断      text 还是线
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 intTextType(i) = BitConverter.ToInt32(intData, 0)
                 '文字横向类型  直线，弓行，圆形，扇形，弧里，自定义
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 intTextHorizentalType(i) = BitConverter.ToInt32(intData, 0)
                 '标尺的间距  像素
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 intTextDis(i) = BitConverter.ToInt32(intData, 0)
                 '文字的走向     顺时针，逆时针，
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 intTextTurnDir(i) = BitConverter.ToInt32(intData, 0)
                 '文字的首位方向  向里，向外，左边，右边，顶部，底部
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 intTextDir(i) = BitConverter.ToInt32(intData, 0)
                 '原点的D   R
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 sigTextR(i) = BitConverter.ToSingle(intData, 0)
                 '原点的角度
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 intTextAngel(i) = BitConverter.ToInt32(intData, 0)
-                intData = br.ReadBytes(Convert.ToInt32(1))
+                intData = br.ReadBytes(1)
                 bolTextOpposite(i) = BitConverter.ToBoolean(intData, 0)
                 '文字之间的空隙  Int
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 intWordDis(i) = BitConverter.ToInt32(intData, 0)
                 '镜像--不用考虑
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 intTurn(i) = BitConverter.ToInt32(intData, 0)
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 intMirror(i) = BitConverter.ToInt32(intData, 0)
                 '缩放类型
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 intZoomStyle(i) = BitConverter.ToInt32(intData, 0)
                 '是否保持缩放
-                intData = br.ReadBytes(Convert.ToInt32(1))
+                intData = br.ReadBytes(1)
                 bolKeepScale(i) = BitConverter.ToBoolean(intData, 0)
                 '记录鼠标点中时图片的位置
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 pointMouseDownPictureStartPosition(i).X = BitConverter.ToInt32(intData, 0)
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 pointMouseDownPictureStartPosition(i).Y = BitConverter.ToInt32(intData, 0)
                 '记录鼠标点中时图片的大小，当调高宽的比例时 不能再缩放
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 sizeMouseDownPictureSize(i).Width = BitConverter.ToInt32(intData, 0)
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 sizeMouseDownPictureSize(i).Height = BitConverter.ToInt32(intData, 0)
                 '记录画图图片的高度
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 sigDrawPictureSizeHeight(i) = BitConverter.ToSingle(intData, 0)
                 '记录画图图片的宽度
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 sigDrawPictureSizeWidth(i) = BitConverter.ToSingle(intData, 0)
                 '记录画图图片的开始位置坐标
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 sigPictureDrawStartPositionX(i) = BitConverter.ToSingle(intData, 0)
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 sigPictureDrawStartPositiony(i) = BitConverter.ToSingle(intData, 0)
                 '记录文字矩框的高乘以宽的平方个像素点数的文字，默认为10000
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 sigTextHeightPro(i) = BitConverter.ToSingle(intData, 0)
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 sigTextWidthPro(i) = BitConverter.ToSingle(intData, 0)
                 '记录输入的字符String
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 length = CheckCount(BitConverter.ToInt32(intData, 0), file)
-                LongData = br.ReadBytes(Convert.ToInt32(length))
+                LongData = br.ReadBytes(length)
                 strTextString(i) = System.Text.Encoding.Unicode.GetString(LongData, 0, LongData.Length)
                 '记录字体类型 加粗 或者空
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 intFontStyle(i) = BitConverter.ToInt32(intData, 0)
                 '记录线的宽度
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 sigLineWidth(i) = BitConverter.ToSingle(intData, 0)
 
                 '记录字符是否有标识文字
-                intData = br.ReadBytes(Convert.ToInt32(1))
+                intData = br.ReadBytes(1)
                 bolTextAddNum(i) = BitConverter.ToBoolean(intData, 0)
                 '记录字体
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 length = CheckCount(BitConverter.ToInt32(intData, 0), file)
-                LongData = br.ReadBytes(Convert.ToInt32(length))
+                LongData = br.ReadBytes(length)
                 '是否加粗
-                intData = br.ReadBytes(Convert.ToInt32(1))
+                intData = br.ReadBytes(1)
                 '是否有下划线
-                intData = br.ReadBytes(Convert.ToInt32(1))
+                intData = br.ReadBytes(1)
                 '记录一些字体大小
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 singleVarToChange = BitConverter.ToSingle(intData, 0)
                 '记录一些字体加粗之类
-                intData = br.ReadBytes(Convert.ToInt32(4))
+                intData = br.ReadBytes(4)
                 Select Case BitConverter.ToInt32(intData, 0)
                     Case 0
                         fontTextFont(i) = New System.Drawing.Font(System.Text.Encoding.Unicode.GetString(LongData, 0, LongData.Length), singleVarToChange, FontStyle.Regular)
