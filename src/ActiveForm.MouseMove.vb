@@ -8,7 +8,7 @@ Partial Public Class ActiveForm
         ' Status bar: X and Y each go through ShowDistanceToDrawDistance and Format ".00". That
         ' means two decimals and no forced leading zero, so 0.5 shows as .50 and 3.14159 as 3.14.
         ' The unit text follows the Y value only.
-        MainForm.tsslMouseNowPosition.Text = Format(ShowDistanceToDrawDistance(e.X), ".00").ToString + "," + Format(ShowDistanceToDrawDistance(e.Y), ".00") + "毫米"
+        MainForm.tsslMouseNowPosition.Text = Format(ShowDistanceToDrawDistance(e.X), ".00") + "," + Format(ShowDistanceToDrawDistance(e.Y), ".00") + "毫米"
         ' The ruler is redrawn on every move, hover or drag, before any cursor or drag work.
         DrawRuler()
         ' Scratch values for one-object resizing: the sigScale values serve keep-scale text and

@@ -145,8 +145,8 @@ Partial Public Class BeginDrawForm
                         '整个第一个包含进第二个
                         sngDraw1RegionX2 = CSng(sigPictureDrawStartPositionX(j) + sigDrawPictureSizeWidth(j))
                         sngDraw1RegionY2 = CSng(sigPictureDrawStartPositiony(j) + sigDrawPictureSizeHeight(j))
-                        sngDraw1RegionX1 = CSng(sigPictureDrawStartPositionX(j))
-                        sngDraw1RegionY1 = CSng(sigPictureDrawStartPositiony(j))
+                        sngDraw1RegionX1 = sigPictureDrawStartPositionX(j)
+                        sngDraw1RegionY1 = sigPictureDrawStartPositiony(j)
 
                         ' Only the high ends are capped and only the start is floored. A start
                         ' already beyond the form is kept, which leaves X1 above X2: x = 700,
@@ -188,8 +188,8 @@ Partial Public Class BeginDrawForm
                         '整个第一个包含进第二个
                         sngDraw1RegionX2 = CSng(sigPictureDrawStartPositionX(j) + sigDrawPictureSizeWidth(j))
                         sngDraw1RegionY2 = CSng(sigPictureDrawStartPositiony(j) + sigDrawPictureSizeHeight(j))
-                        sngDraw1RegionX1 = CSng(sigPictureDrawStartPositionX(j))
-                        sngDraw1RegionY1 = CSng(sigPictureDrawStartPositiony(j))
+                        sngDraw1RegionX1 = sigPictureDrawStartPositionX(j)
+                        sngDraw1RegionY1 = sigPictureDrawStartPositiony(j)
 
                         If sngDraw1RegionX2 > intActiveFormW Then
                             sngDraw1RegionX2 = intActiveFormW
@@ -401,8 +401,8 @@ Partial Public Class BeginDrawForm
                         '整个第一个包含进第二个
                         sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(k) + sigDrawPictureSizeWidth(k))
                         sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(k) + sigDrawPictureSizeHeight(k))
-                        sngDraw2RegionX1 = CSng(sigPictureDrawStartPositionX(k))
-                        sngDraw2RegionY1 = CSng(sigPictureDrawStartPositiony(k))
+                        sngDraw2RegionX1 = sigPictureDrawStartPositionX(k)
+                        sngDraw2RegionY1 = sigPictureDrawStartPositiony(k)
 
                         If sngDraw2RegionX2 > intActiveFormW Then
                             sngDraw2RegionX2 = intActiveFormW
@@ -437,8 +437,8 @@ Partial Public Class BeginDrawForm
                         '整个第一个包含进第二个
                         sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(k) + sigDrawPictureSizeWidth(k))
                         sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(k) + sigDrawPictureSizeHeight(k))
-                        sngDraw2RegionX1 = CSng(sigPictureDrawStartPositionX(k))
-                        sngDraw2RegionY1 = CSng(sigPictureDrawStartPositiony(k))
+                        sngDraw2RegionX1 = sigPictureDrawStartPositionX(k)
+                        sngDraw2RegionY1 = sigPictureDrawStartPositiony(k)
 
                         If sngDraw2RegionX2 > intActiveFormW Then
                             sngDraw2RegionX2 = intActiveFormW
@@ -749,8 +749,8 @@ break:
                         Case ContainType.Text
                             sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(j) + sigDrawPictureSizeWidth(j))
                             sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(j) + sigDrawPictureSizeHeight(j))
-                            sngDraw2RegionX1 = CSng(sigPictureDrawStartPositionX(j))
-                            sngDraw2RegionY1 = CSng(sigPictureDrawStartPositiony(j))
+                            sngDraw2RegionX1 = sigPictureDrawStartPositionX(j)
+                            sngDraw2RegionY1 = sigPictureDrawStartPositiony(j)
 
                             If sngDraw2RegionX2 > intActiveFormW Then
                                 sngDraw2RegionX2 = intActiveFormW
@@ -785,8 +785,8 @@ break:
                             '整个第一个包含进第二个
                             sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(j) + sigDrawPictureSizeWidth(j))
                             sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(j) + sigDrawPictureSizeHeight(j))
-                            sngDraw2RegionX1 = CSng(sigPictureDrawStartPositionX(j))
-                            sngDraw2RegionY1 = CSng(sigPictureDrawStartPositiony(j))
+                            sngDraw2RegionX1 = sigPictureDrawStartPositionX(j)
+                            sngDraw2RegionY1 = sigPictureDrawStartPositiony(j)
 
                             If sngDraw2RegionX2 > intActiveFormW Then
                                 sngDraw2RegionX2 = intActiveFormW
@@ -1006,8 +1006,8 @@ break:
                             Case ContainType.Text
                                 sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(intFirst(j, k)) + sigDrawPictureSizeWidth(intFirst(j, k)))
                                 sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(intFirst(j, k)) + sigDrawPictureSizeHeight(intFirst(j, k)))
-                                sngDraw2RegionX1 = CSng(sigPictureDrawStartPositionX(intFirst(j, k)))
-                                sngDraw2RegionY1 = CSng(sigPictureDrawStartPositiony(intFirst(j, k)))
+                                sngDraw2RegionX1 = sigPictureDrawStartPositionX(intFirst(j, k))
+                                sngDraw2RegionY1 = sigPictureDrawStartPositiony(intFirst(j, k))
 
                                 If sngDraw2RegionX2 > intActiveFormW Then
                                     sngDraw2RegionX2 = intActiveFormW
@@ -1042,8 +1042,8 @@ break:
                                 '整个第一个包含进第二个
                                 sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(intFirst(j, k)) + sigDrawPictureSizeWidth(intFirst(j, k)))
                                 sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(intFirst(j, k)) + sigDrawPictureSizeHeight(intFirst(j, k)))
-                                sngDraw2RegionX1 = CSng(sigPictureDrawStartPositionX(intFirst(j, k)))
-                                sngDraw2RegionY1 = CSng(sigPictureDrawStartPositiony(intFirst(j, k)))
+                                sngDraw2RegionX1 = sigPictureDrawStartPositionX(intFirst(j, k))
+                                sngDraw2RegionY1 = sigPictureDrawStartPositiony(intFirst(j, k))
 
                                 If sngDraw2RegionX2 > intActiveFormW Then
                                     sngDraw2RegionX2 = intActiveFormW
@@ -1261,8 +1261,8 @@ break:
                         Case ContainType.Text
                             sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(j) + sigDrawPictureSizeWidth(j))
                             sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(j) + sigDrawPictureSizeHeight(j))
-                            sngDraw2RegionX1 = CSng(sigPictureDrawStartPositionX(j))
-                            sngDraw2RegionY1 = CSng(sigPictureDrawStartPositiony(j))
+                            sngDraw2RegionX1 = sigPictureDrawStartPositionX(j)
+                            sngDraw2RegionY1 = sigPictureDrawStartPositiony(j)
 
                             If sngDraw2RegionX2 > intActiveFormW Then
                                 sngDraw2RegionX2 = intActiveFormW
@@ -1297,8 +1297,8 @@ break:
                             '整个第一个包含进第二个
                             sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(j) + sigDrawPictureSizeWidth(j))
                             sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(j) + sigDrawPictureSizeHeight(j))
-                            sngDraw2RegionX1 = CSng(sigPictureDrawStartPositionX(j))
-                            sngDraw2RegionY1 = CSng(sigPictureDrawStartPositiony(j))
+                            sngDraw2RegionX1 = sigPictureDrawStartPositionX(j)
+                            sngDraw2RegionY1 = sigPictureDrawStartPositiony(j)
 
                             If sngDraw2RegionX2 > intActiveFormW Then
                                 sngDraw2RegionX2 = intActiveFormW
@@ -1504,8 +1504,8 @@ break:
                             Case ContainType.Text
                                 sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(intFirst(j, k)) + sigDrawPictureSizeWidth(intFirst(j, k)))
                                 sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(intFirst(j, k)) + sigDrawPictureSizeHeight(intFirst(j, k)))
-                                sngDraw2RegionX1 = CSng(sigPictureDrawStartPositionX(intFirst(j, k)))
-                                sngDraw2RegionY1 = CSng(sigPictureDrawStartPositiony(intFirst(j, k)))
+                                sngDraw2RegionX1 = sigPictureDrawStartPositionX(intFirst(j, k))
+                                sngDraw2RegionY1 = sigPictureDrawStartPositiony(intFirst(j, k))
 
                                 If sngDraw2RegionX2 > intActiveFormW Then
                                     sngDraw2RegionX2 = intActiveFormW
@@ -1540,8 +1540,8 @@ break:
                                 '整个第一个包含进第二个
                                 sngDraw2RegionX2 = CSng(sigPictureDrawStartPositionX(intFirst(j, k)) + sigDrawPictureSizeWidth(intFirst(j, k)))
                                 sngDraw2RegionY2 = CSng(sigPictureDrawStartPositiony(intFirst(j, k)) + sigDrawPictureSizeHeight(intFirst(j, k)))
-                                sngDraw2RegionX1 = CSng(sigPictureDrawStartPositionX(intFirst(j, k)))
-                                sngDraw2RegionY1 = CSng(sigPictureDrawStartPositiony(intFirst(j, k)))
+                                sngDraw2RegionX1 = sigPictureDrawStartPositionX(intFirst(j, k))
+                                sngDraw2RegionY1 = sigPictureDrawStartPositiony(intFirst(j, k))
 
                                 If sngDraw2RegionX2 > intActiveFormW Then
                                     sngDraw2RegionX2 = intActiveFormW
@@ -1776,7 +1776,7 @@ break:
                         ' / is floating-point division in VB. Assigning the Double result to Width
                         ' rounds halves to even, so 250.5 becomes 250.
                         pboxPreview.Width = bitmapWholeDrawPicture.Width * (Me.Height - StatusStrip1.Height - i - ToolStrip1.Height * 2) / bitmapWholeDrawPicture.Height
-                        pboxPreview.Height = CInt(Me.Height - StatusStrip1.Height - i - ToolStrip1.Height * 2)
+                        pboxPreview.Height = Me.Height - StatusStrip1.Height - i - ToolStrip1.Height * 2
                     Else
                         ' Width times (Me.Width - 20) divided by Width is just Me.Width - 20. The
                         ' height is scaled by the same ratio.
@@ -1796,7 +1796,7 @@ break:
                 If Me.Width - 20 < bitmapWholeDrawPicture.Width Or Me.Height - i - ToolStrip1.Height * 2 - StatusStrip1.Height < bitmapWholeDrawPicture.Height Then
                     If (Me.Width - 20) / bitmapWholeDrawPicture.Width > (Me.Height - StatusStrip1.Height - i - ToolStrip1.Height * 2) / bitmapWholeDrawPicture.Height Then
                         pboxPreview.Width = bitmapWholeDrawPicture.Width * (Me.Height - StatusStrip1.Height - i - ToolStrip1.Height * 2) / bitmapWholeDrawPicture.Height
-                        pboxPreview.Height = CInt(Me.Height - StatusStrip1.Height - i - ToolStrip1.Height * 2)
+                        pboxPreview.Height = Me.Height - StatusStrip1.Height - i - ToolStrip1.Height * 2
                     Else
                         pboxPreview.Width = bitmapWholeDrawPicture.Width * (Me.Width - 20) / bitmapWholeDrawPicture.Width
                         pboxPreview.Height = bitmapWholeDrawPicture.Height * (Me.Width - 20) / bitmapWholeDrawPicture.Width
@@ -1815,7 +1815,7 @@ break:
                 If Me.Width - 20 < bitmapWholeBlackActivePicture.Width Or Me.Height - i - ToolStrip1.Height * 2 - StatusStrip1.Height < bitmapWholeBlackActivePicture.Height Then
                     If (Me.Width - 20) / bitmapWholeBlackActivePicture.Width > (Me.Height - StatusStrip1.Height - i - ToolStrip1.Height * 2) / bitmapWholeBlackActivePicture.Height Then
                         pboxPreview.Width = bitmapWholeBlackActivePicture.Width * (Me.Height - StatusStrip1.Height - i - ToolStrip1.Height * 2) / bitmapWholeBlackActivePicture.Height
-                        pboxPreview.Height = CInt(Me.Height - StatusStrip1.Height - i - ToolStrip1.Height * 2)
+                        pboxPreview.Height = Me.Height - StatusStrip1.Height - i - ToolStrip1.Height * 2
                     Else
                         pboxPreview.Width = bitmapWholeBlackActivePicture.Width * (Me.Width - 20) / bitmapWholeBlackActivePicture.Width
                         pboxPreview.Height = bitmapWholeBlackActivePicture.Height * (Me.Width - 20) / bitmapWholeBlackActivePicture.Width

@@ -197,13 +197,13 @@ Partial Public Class BeginDrawForm
                                     ' Integer and stored back into a Byte, so it must be 0
                                     ' before its first bit. Otherwise more than 8 shifts would
                                     ' overflow it.
-                                    intDataPackage(intDotCount) = CInt(intDataPackage(intDotCount) * 2) + 1
+                                    intDataPackage(intDotCount) = intDataPackage(intDotCount) * 2 + 1
                                     ' Color.Red has R = 255, so a pixel already sent reads as
                                     ' blank if a later region covers it again. Overlapping
                                     ' regions therefore burn each pixel only once.
                                     bitmapWholeBlackPicture.SetPixel(intK, intJ, Color.Red)
                                 Else
-                                    intDataPackage(intDotCount) = CInt(intDataPackage(intDotCount) * 2)
+                                    intDataPackage(intDotCount) = intDataPackage(intDotCount) * 2
                                 End If
 
                                 intByteCount = intByteCount + 1
@@ -254,7 +254,7 @@ Partial Public Class BeginDrawForm
                             Dim intCount = intByteCount
                             intByteCount = 8 - intByteCount
                             For intS As Integer = 0 To intByteCount - 1
-                                intDataPackage(intDotCount) = CInt(intDataPackage(intDotCount) * 2)
+                                intDataPackage(intDotCount) = intDataPackage(intDotCount) * 2
                             Next
 
                             intDotCount = intDotCount + 1
@@ -288,7 +288,7 @@ Partial Public Class BeginDrawForm
                         ' The pass stops after the forward row when no reverse row is left.
                         ' For rows 0 to 4, the passes cover 0-1, then 2-3, then row 4 alone.
                         ShowSchedule(intI, intJ)
-                        If CInt(intJ + 1) > CInt(Data.intEndPointY(intI) * Data.intAccurance) Then
+                        If intJ + 1 > CInt(Data.intEndPointY(intI) * Data.intAccurance) Then
                             Exit For
                         End If
 
@@ -312,10 +312,10 @@ Partial Public Class BeginDrawForm
                                 Dim cColor As Color = bitmapWholeBlackPicture.GetPixel(intK, intJ)
                                 Dim l As Long = cColor.R
                                 If l = 0 Then
-                                    intDataPackage(intDotCount) = CInt(intDataPackage(intDotCount) * 2) + 1
+                                    intDataPackage(intDotCount) = intDataPackage(intDotCount) * 2 + 1
                                     bitmapWholeBlackPicture.SetPixel(intK, intJ, Color.Red)
                                 Else
-                                    intDataPackage(intDotCount) = CInt(intDataPackage(intDotCount) * 2)
+                                    intDataPackage(intDotCount) = intDataPackage(intDotCount) * 2
                                 End If
 
                                 intByteCount = intByteCount + 1
@@ -351,7 +351,7 @@ Partial Public Class BeginDrawForm
                             Dim intCount = intByteCount
                             intByteCount = 8 - intByteCount
                             For intS As Integer = 0 To intByteCount - 1
-                                intDataPackage(intDotCount) = CInt(intDataPackage(intDotCount) * 2)
+                                intDataPackage(intDotCount) = intDataPackage(intDotCount) * 2
                             Next
                             intDotCount = intDotCount + 1
                             intByteCount = 0
@@ -551,10 +551,10 @@ Partial Public Class BeginDrawForm
                                 Dim cColor As Color = bitmapWholeGrayPicture.GetPixel(intK, intJ)
                                 Dim l As Long = cColor.R
                                 If l = 0 Then
-                                    intDataPackage(intDotCount) = CInt(intDataPackage(intDotCount) * 2) + 1
+                                    intDataPackage(intDotCount) = intDataPackage(intDotCount) * 2 + 1
                                     bitmapWholeGrayPicture.SetPixel(intK, intJ, Color.Red)
                                 Else
-                                    intDataPackage(intDotCount) = CInt(intDataPackage(intDotCount) * 2)
+                                    intDataPackage(intDotCount) = intDataPackage(intDotCount) * 2
                                 End If
 
                                 intByteCount = intByteCount + 1
@@ -592,7 +592,7 @@ Partial Public Class BeginDrawForm
                             Dim intCount = intByteCount
                             intByteCount = 8 - intByteCount
                             For intS As Integer = 0 To intByteCount - 1
-                                intDataPackage(intDotCount) = CInt(intDataPackage(intDotCount) * 2)
+                                intDataPackage(intDotCount) = intDataPackage(intDotCount) * 2
                             Next
 
                             intDotCount = intDotCount + 1
@@ -622,7 +622,7 @@ Partial Public Class BeginDrawForm
                         End If
 
                         ShowSchedule(intI, intJ)
-                        If CInt(intJ + 1) > CInt(Data.intEndPointY(intI) * Data.intAccurance) Then
+                        If intJ + 1 > CInt(Data.intEndPointY(intI) * Data.intAccurance) Then
                             Exit For
                         End If
 
@@ -641,10 +641,10 @@ Partial Public Class BeginDrawForm
                                 Dim cColor As Color = bitmapWholeGrayPicture.GetPixel(intK, intJ)
                                 Dim l As Long = cColor.R
                                 If l = 0 Then
-                                    intDataPackage(intDotCount) = CInt(intDataPackage(intDotCount) * 2) + 1
+                                    intDataPackage(intDotCount) = intDataPackage(intDotCount) * 2 + 1
                                     bitmapWholeGrayPicture.SetPixel(intK, intJ, Color.Red)
                                 Else
-                                    intDataPackage(intDotCount) = CInt(intDataPackage(intDotCount) * 2)
+                                    intDataPackage(intDotCount) = intDataPackage(intDotCount) * 2
                                 End If
 
                                 intByteCount = intByteCount + 1
@@ -682,7 +682,7 @@ Partial Public Class BeginDrawForm
                             Dim intCount = intByteCount
                             intByteCount = 8 - intByteCount
                             For intS As Integer = 0 To intByteCount - 1
-                                intDataPackage(intDotCount) = CInt(intDataPackage(intDotCount) * 2)
+                                intDataPackage(intDotCount) = intDataPackage(intDotCount) * 2
                             Next
                             intDotCount = intDotCount + 1
                             intByteCount = 0

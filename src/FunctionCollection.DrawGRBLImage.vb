@@ -78,7 +78,7 @@ Partial Module FunctionCollection
         If lngWidth / 500 > lngHeight / 500 Then
             ' Example: a width of 200 and a height of 100 give a 510 by 255 bitmap and a scale of
             ' 2.5, so the job covers 500 by 250 pixels.
-            bitmapWholeBlackActivePicture = New Bitmap(CInt(510), CInt(lngHeight / (lngWidth / 510)))
+            bitmapWholeBlackActivePicture = New Bitmap(510, CInt(lngHeight / (lngWidth / 510)))
             Xscale = 500 / lngWidth
             ' This reduces to 500 / lngWidth, the same as Xscale. Equal scales keep the job's
             ' proportions and keep arcs circular.
@@ -87,7 +87,7 @@ Partial Module FunctionCollection
             ' Example: a width of 100 and a height of 400 give 100 / (400 / 510) = 127.5, which
             ' Bitmap receives as a rounded whole number of 128 pixels. Both scales are 1.25, so
             ' the job covers 125 by 500 pixels.
-            bitmapWholeBlackActivePicture = New Bitmap(CInt(lngWidth / (lngHeight / 510)), CInt(510))
+            bitmapWholeBlackActivePicture = New Bitmap(CInt(lngWidth / (lngHeight / 510)), 510)
             Xscale = (lngWidth / (lngHeight / 500)) / lngWidth
             yscale = 500 / lngHeight
         End If
