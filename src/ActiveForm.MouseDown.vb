@@ -15,9 +15,8 @@ Partial Public Class ActiveForm
     ''' canvas is redrawn only when the dialog returns OK.
     ''' </summary>
     Private Sub pboxActive_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles pboxActive.DoubleClick
-        Dim imoseButtonClickStatue As Integer = intButtonClickStatue
         Dim imouseDownMousePositionStatu
-        Select Case imoseButtonClickStatue
+        Select Case intButtonClickStatue
             Case enumButtonClickStatue.Selected
                 ' Uses the point saved by pboxActive_MouseDown rather than a fresh position. By
                 ' the time this runs, MouseDown has already changed the selection.

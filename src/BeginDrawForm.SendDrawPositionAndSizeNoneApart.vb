@@ -23,11 +23,10 @@ Partial Public Class BeginDrawForm
         Dim y1 As Single
         Dim x2 As Single
         Dim y2 As Single
-        Dim draw As Integer = 0
         ' intDrawCount is not reset here, so each call appends intPictureCount new entries after
         ' whatever pointDrawStartPoint and sizeDrawSize already hold. ReDim Preserve grows both
         ' arrays to intDrawCount + 1 slots and keeps the earlier entries.
-        For k = draw To intPictureCount - 1
+        For k = 0 To intPictureCount - 1
             intDrawCount = intDrawCount + 1
             ReDim Preserve pointDrawStartPoint(intDrawCount)
             ReDim Preserve sizeDrawSize(intDrawCount)

@@ -19,15 +19,11 @@ Partial Module FunctionCollection
             ' Modes not listed here fall out of the Select and also return Nothing.
             Select Case a
                 Case Data.CursorStatue.AddPicture
-                    Dim newCursor As Cursor
                     ' Image modes build their Bitmap and icon handle once per mode, and later calls
                     ' return the same Cursor object for that mode.
-                    newCursor = ImageCursor(a, Function() My.Resources.image)
-                    Return newCursor
+                    Return ImageCursor(a, Function() My.Resources.image)
                 Case Data.CursorStatue.AddText
-                    Dim newCursor As Cursor
-                    newCursor = ImageCursor(a, Function() My.Resources.base_text)
-                    Return newCursor
+                    Return ImageCursor(a, Function() My.Resources.base_text)
                 Case Data.CursorStatue.Normal
                     ' Resize, move and normal modes return the shared system pointers from Cursors
                     ' instead of building new ones.
@@ -45,29 +41,17 @@ Partial Module FunctionCollection
                 ' Enlarge and Shrink use separate image resources, so the zoom direction is shown
                 ' by the pointer alone.
                 Case Data.CursorStatue.Enlarge
-                    Dim newCursor As Cursor
-                    newCursor = ImageCursor(a, Function() My.Resources.d)
-                    Return newCursor
+                    Return ImageCursor(a, Function() My.Resources.d)
                 Case Data.CursorStatue.Shrink
-                    Dim newCursor As Cursor
-                    newCursor = ImageCursor(a, Function() My.Resources.x)
-                    Return newCursor
+                    Return ImageCursor(a, Function() My.Resources.x)
                 Case Data.CursorStatue.AddLine
-                    Dim newCursor As Cursor
-                    newCursor = ImageCursor(a, Function() My.Resources.LineControl_10293)
-                    Return newCursor
+                    Return ImageCursor(a, Function() My.Resources.LineControl_10293)
                 Case Data.CursorStatue.AddRec
-                    Dim newCursor As Cursor
-                    newCursor = ImageCursor(a, Function() My.Resources.RectangleElement_10723)
-                    Return newCursor
+                    Return ImageCursor(a, Function() My.Resources.RectangleElement_10723)
                 Case Data.CursorStatue.AddEllipse
-                    Dim newCursor As Cursor
-                    newCursor = ImageCursor(a, Function() My.Resources.EllipseElement_10707)
-                    Return newCursor
+                    Return ImageCursor(a, Function() My.Resources.EllipseElement_10707)
                 Case Data.CursorStatue.AnyLocation
-                    Dim newCursor As Cursor
-                    newCursor = ImageCursor(a, Function() My.Resources._1859961616)
-                    Return newCursor
+                    Return ImageCursor(a, Function() My.Resources._1859961616)
             End Select
         Catch e As Exception
         End Try
