@@ -5,15 +5,12 @@ Partial Module FunctionCollection
     ''' changed in place and returned; with no As clause, the declared return type is Object.
     ''' </summary>
     Function Gray(ByVal SourcePicture As Bitmap, ByVal x As Integer, ByVal y As Integer, ByVal h As Integer, ByVal w As Integer)
-        Dim pic As Bitmap
-        ' From here on pic is the caller's bitmap, so every write below lands in SourcePicture
-        ' itself.
-        pic = SourcePicture
+        ' Every write below lands in SourcePicture itself, the caller's bitmap.
         Dim PicData As System.Drawing.Imaging.BitmapData
         ' When the region reaches the right or bottom border, it is shrunk by one, so the bitmap's
         ' last column or row is outside the locked rectangle and is never read or written.
-        If x + w = pic.Width Then w = w - 1
-        If y + h = pic.Height Then h = h - 1
+        If x + w = SourcePicture.Width Then w = w - 1
+        If y + h = SourcePicture.Height Then h = h - 1
         Dim myw As Integer = w
         Dim myh As Integer = h
 
@@ -25,7 +22,7 @@ Partial Module FunctionCollection
         ' bitmap must use 4 bytes per pixel. The alpha byte at +3 is never touched.
         ' The whole bitmap is locked and PicPtr moved to (x, y): Mono's LockBits of a part puts
         ' Scan0 at (0, 0).
-        PicData = pic.LockBits(New Rectangle(Point.Empty, pic.Size), Imaging.ImageLockMode.ReadWrite, pic.PixelFormat)
+        PicData = SourcePicture.LockBits(New Rectangle(Point.Empty, SourcePicture.Size), Imaging.ImageLockMode.ReadWrite, SourcePicture.PixelFormat)
 
         ' PicPtr is the top-left pixel of the region, so i and j are offsets inside the region
         ' rather than bitmap coordinates. For example, with Stride 400, pixel (3, 2) starts at byte
@@ -423,9 +420,9 @@ Partial Module FunctionCollection
         Next
 
         ' All pointer access must happen before this call; PicPtr no longer refers to the pixels
-        ' afterwards. With ReadWrite mode, the changes made through it remain in pic.
-        pic.UnlockBits(PicData)
-        Return pic
+        ' afterwards. With ReadWrite mode, the changes made through it remain in SourcePicture.
+        SourcePicture.UnlockBits(PicData)
+        Return SourcePicture
     End Function
 
 

@@ -352,17 +352,15 @@ Partial Module FunctionCollection
         Dim Gray As Long
         Dim DifBytes As Integer
 
-        Dim TestPicture As Bitmap
         ' SourcePicture itself is locked, changed in place and returned, so the caller's bitmap is
         ' altered.
-        TestPicture = SourcePicture
 
         ' When the area reaches the right or bottom edge it is shrunk by one pixel, so the last
         ' column or row of the picture stays unchanged.
-        If x + w = TestPicture.Width Then
+        If x + w = SourcePicture.Width Then
             w = w - 1
         End If
-        If y + h = TestPicture.Height Then
+        If y + h = SourcePicture.Height Then
             h = h - 1
         End If
 
@@ -376,7 +374,7 @@ Partial Module FunctionCollection
         ' PassDataFromDifArray have the default 32bppArgb format.
         ' The whole bitmap is locked and the pointer moved to (x, y): Mono's LockBits of a part puts
         ' Scan0 at (0, 0).
-        Bmd = TestPicture.LockBits(New Rectangle(Point.Empty, TestPicture.Size), Imaging.ImageLockMode.ReadWrite, TestPicture.PixelFormat)
+        Bmd = SourcePicture.LockBits(New Rectangle(Point.Empty, SourcePicture.Size), Imaging.ImageLockMode.ReadWrite, SourcePicture.PixelFormat)
         Dim ptr As IntPtr = Bmd.Scan0() + y * Bmd.Stride + x * 4
         '表示一行图像数据的大小
         Bytes = PlanWidth * 4
@@ -452,8 +450,8 @@ Partial Module FunctionCollection
         Next
         Next
         ' Changes reach the bitmap only once it is unlocked.
-        TestPicture.UnlockBits(Bmd)
-        Return TestPicture
+        SourcePicture.UnlockBits(Bmd)
+        Return SourcePicture
     End Function
 
 End Module
