@@ -187,7 +187,10 @@ Partial Public Class ActiveForm
                         ' underline and strike positions.
                         Dim intSingleCharacterWidth As Integer = gpaintActive.MeasureString("好", fontTextFont(intFor)).Width
                         Dim intSingleCharacterHeight As Integer = gpaintActive.MeasureString("好", fontTextFont(intFor)).Height
-                        gdrawPicture.Dispose()
+                        If gdrawPicture IsNot Nothing Then gdrawPicture.Dispose()
+                        ' A text with no character at all has no glyph row. It gets one blank cell
+                        ' of the 好 size, so it keeps a box of one 好 by its lines.
+                        If bitmapLineTotalCharacter.Length = 0 Then bitmapLineTotalCharacter = {New Bitmap() {New Bitmap(intSingleCharacterWidth, intSingleCharacterHeight)}}
 
                         For intFor1 = 0 To bitmapLineTotalCharacter(intRealLine).Length - 1
                             If intFor1 <> 0 Then

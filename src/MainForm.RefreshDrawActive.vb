@@ -148,7 +148,10 @@ Partial Public Class MainForm
                         fontWidth = g.MeasureString("好", newfont).Width
 
                         fontHeight = g.MeasureString("好", newfont).Height
-                        g_W.Dispose()
+                        If g_W IsNot Nothing Then g_W.Dispose()
+                        ' A text with no character at all gets one blank cell of the 好 size, as on
+                        ' the canvas.
+                        If textString.Length = 0 Then textString = {New Bitmap() {New Bitmap(fontWidth, fontHeight)}}
 
                         ' Width of the longest line: each character after the first adds its width
                         ' plus intWordDis percent of the character before it as the gap. Example: three 20 px

@@ -270,6 +270,15 @@ Public Class EditTests
                    Ui.Main.RefreshDrawActive()
                    Dim engraveFont As New Font("Arial", 15 * 100 / intShowAccurance)
                    Assert.True(bitmapActivePicture(0).Height > NewActiveForm.pboxActive.CreateGraphics().MeasureString("好", engraveFont).Height * 1.5)
+                   ' Line feeds alone leave no character: the text keeps a box one 好 wide on both.
+                   Ui.AnswerDialog(Of TextPropertyForm)(Sub(d)
+                                                            d.tboxTextString.Text = vbCrLf
+                                                            d.btnOK.PerformClick()
+                                                        End Sub, DialogResult.OK)
+                   DoubleClickOn(0)
+                   Assert.Equal(CInt(NewActiveForm.pboxActive.CreateGraphics().MeasureString("好", fontTextFont(0)).Width), bitmapActivePicture(0).Width)
+                   Ui.Main.RefreshDrawActive()
+                   Assert.Equal(CInt(NewActiveForm.pboxActive.CreateGraphics().MeasureString("好", engraveFont).Width), bitmapActivePicture(0).Width)
                End Sub)
     End Sub
 End Class
