@@ -2418,11 +2418,9 @@ a1:
                         ' Font.Size is a Single, so four bytes are written.
                         bw.Write(fontTextFont(pictureActiveCount).Size)
                         Dim fontSize As Integer
-                        ' Only a style exactly equal to Bold, Italic or Regular maps to 1, 2 or 0.
-                        ' Underline and Strikeout are style flags too, so Bold with Underline, or
-                        ' Bold with Italic, matches no case. fontSize then keeps the value from
-                        ' the previous object, or 0 for the first, because this local has no
-                        ' initializer.
+                        ' Bold, Italic and Regular map to 1, 2 and 0, their FontStyle values. A
+                        ' combined style, such as Bold with Italic, is written as its FontStyle
+                        ' value too, which OpenFile reads back.
                         Select Case fontTextFont(pictureActiveCount).Style
                             Case FontStyle.Bold
                                 fontSize = 1
@@ -2430,6 +2428,8 @@ a1:
                                 fontSize = 2
                             Case FontStyle.Regular
                                 fontSize = 0
+                            Case Else
+                                fontSize = fontTextFont(pictureActiveCount).Style
                         End Select
                         bw.Write(fontSize)
                     Next

@@ -253,8 +253,8 @@ Partial Public Class MainForm
                 singleVarToChange = BitConverter.ToSingle(intData, 0)
                 '记录一些字体加粗之类
                 intData = br.ReadBytes(4)
-                ' Only 0, 1 and 2 build a Font, as regular, bold and italic. Any other value
-                ' leaves fontTextFont(i) unassigned by this loop.
+                ' 0, 1 and 2 are regular, bold and italic. Any other value is the FontStyle that
+                ' SaveFile writes for a combined style, such as 3 for bold italic.
                 Select Case BitConverter.ToInt32(intData, 0)
                     Case 0
                         fontTextFont(i) = New System.Drawing.Font(System.Text.Encoding.Unicode.GetString(LongData, 0, LongData.Length), singleVarToChange, FontStyle.Regular)
@@ -262,7 +262,8 @@ Partial Public Class MainForm
                         fontTextFont(i) = New System.Drawing.Font(System.Text.Encoding.Unicode.GetString(LongData, 0, LongData.Length), singleVarToChange, FontStyle.Bold)
                     Case 2
                         fontTextFont(i) = New System.Drawing.Font(System.Text.Encoding.Unicode.GetString(LongData, 0, LongData.Length), singleVarToChange, FontStyle.Italic)
-
+                    Case Else
+                        fontTextFont(i) = New System.Drawing.Font(System.Text.Encoding.Unicode.GetString(LongData, 0, LongData.Length), singleVarToChange, CType(BitConverter.ToInt32(intData, 0), FontStyle))
                 End Select
 
             Next
@@ -547,7 +548,8 @@ Partial Public Class MainForm
                         fontTextFont(i) = New System.Drawing.Font(System.Text.Encoding.Unicode.GetString(LongData, 0, LongData.Length), singleVarToChange, FontStyle.Bold)
                     Case 2
                         fontTextFont(i) = New System.Drawing.Font(System.Text.Encoding.Unicode.GetString(LongData, 0, LongData.Length), singleVarToChange, FontStyle.Italic)
-
+                    Case Else
+                        fontTextFont(i) = New System.Drawing.Font(System.Text.Encoding.Unicode.GetString(LongData, 0, LongData.Length), singleVarToChange, CType(BitConverter.ToInt32(intData, 0), FontStyle))
                 End Select
 
             Next

@@ -102,6 +102,25 @@ Public Class CanvasTests
     End Sub
 
     <Fact>
+    Public Sub SavedTextKeepsABoldItalicFont()
+        Dim path = Folder("text-test.edtx")
+        File.Delete(path)
+        Ui.Run(Sub()
+                   NewCanvas(100, 60, 1)
+                   Ui.Main.tsmAddText.PerformClick()
+                   MouseTests.Click(100, 100)
+                   Data.fontTextFont(0) = New Font("Arial", 15, FontStyle.Bold Or FontStyle.Italic)
+                   AnswerFile(path)
+                   Ui.AnswerDialog(Of MassageBoxForm)(Nothing, DialogResult.OK)
+                   Ui.Main.tsmSaveFile.PerformClick()
+                   Ui.Main.tsmCloseFile.PerformClick()
+                   AnswerFile(path)
+                   Ui.Main.打开ToolStripMenuItem.PerformClick()
+                   Assert.Equal(FontStyle.Bold Or FontStyle.Italic, Data.fontTextFont(0).Style)
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ReviseGivesTheNewSizeAndPrecisionAndKeepsTheItems()
         Ui.Run(Sub()
                    NewCanvas(100, 60, 1)
