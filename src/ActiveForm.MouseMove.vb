@@ -617,9 +617,9 @@ Partial Public Class ActiveForm
                                                         intMouseDownMousePositionStatue = MousePositionStatue.InSelectedObjetLeftTop
                                                     End If
                                                 End If
-                                            ' The line case resizes with no guard. The factor
-                                            ' comes from the mouse-down width, so a line with zero
-                                            ' width at mouse-down has no usable factor.
+                                            ' The factor comes from the mouse-down width, so a
+                                            ' line with zero width at mouse-down, such as one
+                                            ' drawn with Shift, is left as it is.
                                             Case ContainType.Line
                                                 ' Keep-scale line: width = mouse-down width +
                                                 ' horizontal offset, and height follows by the same
@@ -628,7 +628,9 @@ Partial Public Class ActiveForm
                                                 ' flip applies to lines here, and this right-bottom
                                                 ' handle is the only one that resizes a line in
                                                 ' keep-scale mode.
-                                                RefreshPictureSize(ShowDistanceToDrawDistance(sizeMouseDownPictureSize(intSelectedPictureCount(0)).Width + pointMouseNowPositionToActive.X - pointMouseDownPositionToActive.X), ShowDistanceToDrawDistance((sizeMouseDownPictureSize(intSelectedPictureCount(0)).Width + pointMouseNowPositionToActive.X - pointMouseDownPositionToActive.X) / sizeMouseDownPictureSize(intSelectedPictureCount(0)).Width * sizeMouseDownPictureSize(intSelectedPictureCount(0)).Height), intSelectedPictureCount(0))
+                                                If sizeMouseDownPictureSize(intSelectedPictureCount(0)).Width <> 0 Then
+                                                    RefreshPictureSize(ShowDistanceToDrawDistance(sizeMouseDownPictureSize(intSelectedPictureCount(0)).Width + pointMouseNowPositionToActive.X - pointMouseDownPositionToActive.X), ShowDistanceToDrawDistance((sizeMouseDownPictureSize(intSelectedPictureCount(0)).Width + pointMouseNowPositionToActive.X - pointMouseDownPositionToActive.X) / sizeMouseDownPictureSize(intSelectedPictureCount(0)).Width * sizeMouseDownPictureSize(intSelectedPictureCount(0)).Height), intSelectedPictureCount(0))
+                                                End If
                                             Case ContainType.Ellipse
                                                 ' Ellipse follows the rectangle rules for this
                                                 ' handle but has no zero-to-−1 step.
