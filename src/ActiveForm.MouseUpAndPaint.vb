@@ -325,6 +325,7 @@ Partial Public Class ActiveForm
                     End If
                     ' The scale is only lowered while it stays above zero. The zoom-in ratio
                     ' divides by the previous scale, so that scale must stay positive.
+                    Dim intOldShowAccurance As Integer = Data.intShowAccurance
                     If Data.intShowAccurance - 10 > 0 Then
                         Data.intShowAccurance = Data.intShowAccurance - 10
                     End If
@@ -337,10 +338,9 @@ Partial Public Class ActiveForm
 
                             If Data.intContainType(intI) = ContainType.Text Then
                                 Dim sigSize As Single
-                                ' The ratio assumes the scale just dropped by 10. When the guard
-                                ' above held the scale unchanged, the font is still multiplied by
-                                ' scale / (scale + 10).
-                                sigSize = Data.fontTextFont(intI).Size * (Data.intShowAccurance / (Data.intShowAccurance + 10))
+                                ' The font is scaled by new scale over old scale, so it keeps its
+                                ' size when the guard above held the scale at its minimum.
+                                sigSize = Data.fontTextFont(intI).Size * (Data.intShowAccurance / intOldShowAccurance)
                                 Data.fontTextFont(intI) = New System.Drawing.Font(Data.fontTextFont(intI).Name, sigSize, Data.fontTextFont(intI).Style)
                             End If
                         Next

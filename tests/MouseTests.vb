@@ -165,6 +165,15 @@ Public Class MouseTests
                    Assert.Equal(90, Data.intShowAccurance)
                    Assert.Equal(New Size(1440, 864), Data.NewActiveForm.pboxActive.Size)
                    Assert.Equal(New Rectangle(144, 144, 144, 144), Box(0))
+                   ' At the smallest scale a further zoom-out changes neither the scale nor a text's font.
+                   Ui.Main.tsmAddText.PerformClick()
+                   Click(600, 600)
+                   Ui.Main.tsmShrink.PerformClick()
+                   For i = 1 To 9 : Click(10, 10) : Next
+                   Assert.Equal(10, Data.intShowAccurance)
+                   Dim size = Data.fontTextFont(1).Size
+                   Click(10, 10)
+                   Assert.Equal(size, Data.fontTextFont(1).Size)
                End Sub)
     End Sub
 End Class
